@@ -1,0 +1,64 @@
+Partial Class FormWorkspace
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PanelTabBase As System.Windows.Forms.Panel
+    Friend WithEvents TabControlWorkspace As Crownwood.DotNetMagic.Controls.TabControl
+    Friend WithEvents PanelHideLeft As System.Windows.Forms.Panel
+    Friend WithEvents MyToolTips As System.Windows.Forms.ToolTip
+    Friend WithEvents PanelActivities As System.Windows.Forms.Panel
+    Friend WithEvents SplitterLeft As System.Windows.Forms.Splitter
+    Friend WithEvents PanelSplitterLineRightSide As System.Windows.Forms.Panel
+
+    Friend WithEvents ToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripButtonOpen As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonSave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuStrip As System.Windows.Forms.MenuStrip
+    Friend WithEvents ToolStripMenuItemFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemPrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButtonWizard As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonPageSetup As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonGenerate As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonShowAnswers As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonFirstPage As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonPreviousPage As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonNextPage As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonLastPage As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonZoomIn As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonZoomOut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButtonSelectPicture As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButtonSelectQuotationOrRiddle As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripDropDownButtonEditors As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ContextMenuStripEditors As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItemOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemClose As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemPageSetup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemExportPageAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemEditors As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemSaveAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemShowAnswers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemZoomIn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemZoomOut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItemFirstPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemPreviousPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemNextPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItemLastPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
+End Class

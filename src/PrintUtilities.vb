@@ -1,0 +1,161 @@
+Option Strict On
+Option Explicit On
+Imports System.Drawing.Printing
+'Note that when run on laptop w/o printer paper sizes are as follows:
+'Executive 7.25,10.5
+'Legal    8.5,14
+'Letter   8.5,11
+Friend Module PrintUtilities
+    ''' <summary>
+    ''' Copies stored page settings onto AppPrinterSettings. With no printer installed, it only
+    ''' makes sure a paper name exists, defaulting to "Letter".
+    ''' </summary>
+    Public Sub SetApplicationPrinterAndPageSettings()
+        'pass printer setting based on what the user has on this machine
+
+        If Not (PrinterInstalled()) Then
+            If MySettings.AppSettings.CurrentPageSettings.PaperName = String.Empty Then
+                MySettings.AppSettings.CurrentPageSettings.PaperName = "Letter"
+            End If
+            Return
+        End If
+        Dim paperSizeSet As Boolean
+        'PrinterSettings
+        If MySettings.AppSettings.CurrentPrinterSettings.PrinterName <> String.Empty Then
+            ' A stored printer name is applied only if it is still valid. Otherwise
+            ' AppPrinterSettings keeps its current printer.
+            If IsValidPrinter(MySettings.AppSettings.CurrentPrinterSettings.PrinterName) Then
+                MySettings.AppPrinterSettings.PrinterName = MySettings.AppSettings.CurrentPrinterSettings.PrinterName
+            End If
+        End If
+        'Page settings
+        '1. Paper Size
+        If MySettings.AppSettings.CurrentPageSettings.PaperName.Trim <> String.Empty Then
+            Try
+                For Each candidateSize As PaperSize In MySettings.AppPrinterSettings.PaperSizes
+                    ' Papers are matched by PaperKind name, the same form
+                    ' SaveApplicationPrinterAndPageSettings stores. If enumeration throws,
+                    ' paperSizeSet stays False and the custom size below is used.
+                    If CType(candidateSize.Kind, PaperKind).ToString = MySettings.AppSettings.CurrentPageSettings.PaperName.Trim Then
+                        MySettings.AppPrinterSettings.DefaultPageSettings.PaperSize = candidateSize
+                        paperSizeSet = True
+                        Exit For
+                    End If
+                Next
+            Catch ex As Drawing.Printing.InvalidPrinterException
+            Catch ex As AccessViolationException
+            End Try
+            If Not (paperSizeSet) Then
+                ' Width and height are in hundredths of an inch, as PaperSize expects; for
+                ' example, Letter is 850 by 1100.
+                Dim newPageSize As New PaperSize(MySettings.AppSettings.CurrentPageSettings.PaperName, MySettings.AppSettings.CurrentPageSettings.PaperWidth, MySettings.AppSettings.CurrentPageSettings.PaperHeight)
+                MySettings.AppPrinterSettings.DefaultPageSettings.PaperSize = newPageSize
+            End If
+        End If
+        '2. PaperSource
+        Try
+            If MySettings.AppSettings.CurrentPageSettings.PaperSource <> String.Empty Then
+                ' Only the name of the current paper source is written; its kind is left
+                ' unchanged.
+                MySettings.AppPrinterSettings.DefaultPageSettings.PaperSource.SourceName = MySettings.AppSettings.CurrentPageSettings.PaperSource
+            End If
+        Catch ex As Drawing.Printing.InvalidPrinterException
+        Catch ex As AccessViolationException
+        End Try
+        '3. landscape
+        MySettings.AppPrinterSettings.DefaultPageSettings.Landscape = MySettings.AppSettings.CurrentPageSettings.Landscape
+        '4 margins
+        MySettings.AppPrinterSettings.DefaultPageSettings.Margins.Left = MySettings.AppSettings.CurrentPageSettings.MarginLeft
+        MySettings.AppPrinterSettings.DefaultPageSettings.Margins.Top = MySettings.AppSettings.CurrentPageSettings.MarginTop
+        MySettings.AppPrinterSettings.DefaultPageSettings.Margins.Right = MySettings.AppSettings.CurrentPageSettings.MarginRight
+        MySettings.AppPrinterSettings.DefaultPageSettings.Margins.Bottom = MySettings.AppSettings.CurrentPageSettings.MarginBottom
+    End Sub
+    ''' <summary>
+    ''' Leaves the stored settings unchanged when no printer is installed, when the settings are
+    ''' invalid, or when the check itself fails.
+    ''' </summary>
+    Public Sub SaveApplicationPrinterAndPageSettings()
+        Try
+            If Not (PrinterInstalled()) Then
+                Return
+            Else
+                If Not (MySettings.AppPrinterSettings.IsValid) Then
+                    Return
+                End If
+            End If
+        Catch ex As AccessViolationException
+            Return
+        End Try
+
+        'PrinterSettings
+        MySettings.AppSettings.CurrentPrinterSettings.PrinterName = MySettings.AppPrinterSettings.PrinterName
+        'Paper Size
+        Try
+            ' Stored as a kind name such as "Letter" so it can be matched against PaperKind names
+            ' when the settings are loaded.
+            MySettings.AppSettings.CurrentPageSettings.PaperName = CType(MySettings.AppPrinterSettings.DefaultPageSettings.PaperSize.Kind, PaperKind).ToString
+        Catch ex As Drawing.Printing.InvalidPrinterException
+        Catch ex As AccessViolationException
+        End Try
+        'PaperSource
+        Try
+
+            MySettings.AppSettings.CurrentPageSettings.PaperSource = MySettings.AppPrinterSettings.DefaultPageSettings.PaperSource.SourceName
+
+        Catch ex As Drawing.Printing.InvalidPrinterException
+        Catch ex As AccessViolationException
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
+        'landscape
+        MySettings.AppSettings.CurrentPageSettings.Landscape = MySettings.AppPrinterSettings.DefaultPageSettings.Landscape
+        'margins
+        MySettings.AppSettings.CurrentPageSettings.MarginLeft = MySettings.AppPrinterSettings.DefaultPageSettings.Margins.Left
+        MySettings.AppSettings.CurrentPageSettings.MarginTop = MySettings.AppPrinterSettings.DefaultPageSettings.Margins.Top
+        MySettings.AppSettings.CurrentPageSettings.MarginRight = MySettings.AppPrinterSettings.DefaultPageSettings.Margins.Right
+        MySettings.AppSettings.CurrentPageSettings.MarginBottom = MySettings.AppPrinterSettings.DefaultPageSettings.Margins.Bottom
+
+    End Sub
+    Public Function PrinterInstalled() As Boolean
+        Try
+            ' If the installed printers cannot be listed, that is treated as no printer.
+            If PrinterSettings.InstalledPrinters.Count > 0 Then
+                Return True
+            Else
+                Return False
+            End If
+        Catch ex As System.ComponentModel.Win32Exception
+            Return False
+        End Try
+    End Function
+    Public Function IsValidPrinter(ByVal printerName As String) As Boolean
+        If Not (PrinterInstalled()) Then Return False
+        ' The temporary document is disposed on every path, including the exception path.
+        Dim doc As New PrintDocument()
+        Try
+            doc.PrinterSettings.PrinterName = printerName
+            Return doc.PrinterSettings.IsValid
+        Catch e As InvalidPrinterException
+            Return False
+        Finally
+            doc.Dispose()
+        End Try
+    End Function
+    ''' <summary>
+    ''' Returns False only when cloning the settings raises Win32Exception. The clone is discarded
+    ''' either way.
+    ''' </summary>
+    Public Function PrinterSettingsIsAccessible(ByVal settings As System.Drawing.Printing.PrinterSettings) As Boolean
+        'from msdn: Retrieves an object from the list of installed printers. Potentially slow, as it creates a new thread to retrieve the data.
+        Dim tempHold As System.Drawing.Printing.PrinterSettings = Nothing
+        Try
+            tempHold = CType(DeepClone(settings), System.Drawing.Printing.PrinterSettings)
+        Catch ex As System.ComponentModel.Win32Exception
+            Return False
+        Finally
+            If Not (tempHold Is Nothing) Then
+                tempHold = Nothing
+            End If
+        End Try
+        Return True
+    End Function
+End Module
