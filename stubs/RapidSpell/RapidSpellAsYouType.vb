@@ -292,7 +292,7 @@ Namespace Keyoti.RapidSpell
                             Dim p2 As Point = Box.GetPositionFromCharIndex(w.EndPosition)
                             If p2.Y = p1.Y AndAlso p2.X > p1.X Then x2 = p2.X
                         End If
-                        Dim y As Integer = p1.Y + CInt(Box.Font.Height * zoom) - 2
+                        Dim y As Integer = p1.Y + CInt(Box.Font.Height * zoom)
                         If m_Owner.UnderlineStyle = UnderlineStyle.DotOnBaseline Then
                             g.DrawLine(pen, p1.X, y, x2, y)
                         Else

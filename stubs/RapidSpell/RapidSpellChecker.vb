@@ -208,8 +208,10 @@ Namespace Keyoti.RapidSpell
                 For Each candidate As String In list.ByLength(length)
                     Dim d As Integer = Distance(lower, candidate.ToLower(CultureInfo.InvariantCulture), maxDistance)
                     If d <= maxDistance Then
-                        ' Same first letter and a lower-case entry rank first among equal distances.
-                        Dim rank As Integer = d * 4 + If(Char.ToLowerInvariant(candidate(0)) = lower(0), 0, 2) + If(Char.IsUpper(candidate(0)), 1, 0)
+                        ' Among equal distances the same letters in another order, then the same first
+                        ' letter, then a lower-case entry rank first.
+                        Dim rank As Integer = d * 8 + If(String.Concat(lower.OrderBy(Function(ch) ch)) = String.Concat(candidate.ToLower(CultureInfo.InvariantCulture).OrderBy(Function(ch) ch)), 0, 4) +
+                            If(Char.ToLowerInvariant(candidate(0)) = lower(0), 0, 2) + If(Char.IsUpper(candidate(0)), 1, 0)
                         found.Add(Tuple.Create(rank, candidate))
                     End If
                 Next

@@ -247,8 +247,7 @@ Namespace Keyoti.RapidSpell
             m_Box.ScrollToCaret()
             Dim first As Integer = m_Bad.StartPosition, last As Integer = m_Bad.EndPosition
             If ShowContextSentence Then
-                first = text.LastIndexOfAny(".!?" & vbCr & vbLf, Math.Max(m_Bad.StartPosition - 1, 0)) + 1
-                If first > m_Bad.StartPosition Then first = 0
+                first = text.LastIndexOfAny((".!?" & vbCr & vbLf).ToCharArray, Math.Max(m_Bad.StartPosition - 1, 0)) + 1
                 While first < m_Bad.StartPosition AndAlso Char.IsWhiteSpace(text(first))
                     first += 1
                 End While
@@ -327,6 +326,7 @@ Namespace Keyoti.RapidSpell
         Private Sub OnUndo(ByVal sender As Object, ByVal e As EventArgs) Implements IDialogViewEventHandler.DialogView_UndoButtonClick
             If m_Undo.Count = 0 Then Return
             Dim last As Tuple(Of Integer, String, String) = m_Undo.Pop
+            m_ChangeAll.Remove(last.Item2)
             If last.Item2 <> last.Item3 Then
                 m_Box.Select(last.Item1, last.Item3.Length)
                 m_Box.SelectedText = last.Item2
