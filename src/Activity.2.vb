@@ -15,6 +15,36 @@ Public Class LoadActivityWordlistEventArgs : Inherits EventArgs
     End Sub
 End Class
 
+Public Class LoadActivitySentencesEventArgs : Inherits EventArgs
+    Private _path As String = String.Empty
+    Public Property Path() As String
+        Get
+            Return _path
+        End Get
+        Set(ByVal value As String)
+            _path = value
+        End Set
+    End Property
+    Public Sub New(ByVal path As String)
+        _path = path
+    End Sub
+End Class
+
+Public Class LoadActivityTextEventArgs : Inherits EventArgs
+    Private _path As String = String.Empty
+    Public Property Path() As String
+        Get
+            Return _path
+        End Get
+        Set(ByVal value As String)
+            _path = value
+        End Set
+    End Property
+    Public Sub New(ByVal path As String)
+        _path = path
+    End Sub
+End Class
+
 ''' <summary>
 ''' Lays the word list out in a fixed number of columns and splits the rows across pages, one
 ''' Table per page, indexed by page number.

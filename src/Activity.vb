@@ -549,15 +549,15 @@ Public MustInherit Class Activity
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Friend Sub OnEditTitleGroup(ByVal sender As Object, ByVal e As EventArgs.EditEventArgs)
+    Friend Sub OnEditTitleGroup(ByVal sender As Object, ByVal e As Events.EditEventArgs)
         FormWorkspace.OpenTitleGroupDialog()
     End Sub
 
-    Friend Sub OnExerciseSetGenerate(ByVal sender As Object, ByVal e As EventArgs.MyEventArgs)
+    Friend Sub OnExerciseSetGenerate(ByVal sender As Object, ByVal e As Events.MyEventArgs)
         Regenerate()
     End Sub
 
-    Friend Sub OnDocumentRefresh(ByVal sender As Object, ByVal e As EventArgs.RefreshEventArgs)
+    Friend Sub OnDocumentRefresh(ByVal sender As Object, ByVal e As Events.RefreshEventArgs)
         Refresh(e.Level)
     End Sub
 
@@ -1907,7 +1907,7 @@ Public MustInherit Class Activity
 
         ' Goes through OnDocumentRefresh, which calls the overridable Refresh with this level
         ' so the activity can lay out again with the new bounds.
-        OnDocumentRefresh(Me, New EventArgs.RefreshEventArgs(EventArgs.RefreshLevelEnumerations.Level1Refresh))
+        OnDocumentRefresh(Me, New Events.RefreshEventArgs(Events.RefreshLevelEnumerations.Level1Refresh))
     End Sub
 
 #End Region
@@ -2818,7 +2818,7 @@ Public MustInherit Class Activity
         Return True
     End Function
 
-    Private Sub ExportCanceled(ByVal sender As Object, ByVal e As EventArgs.MyEventArgs)
+    Private Sub ExportCanceled(ByVal sender As Object, ByVal e As Events.MyEventArgs)
         m_ExportCanceled = True
     End Sub
 

@@ -298,7 +298,7 @@ Public Class AlphabetSoupActivity
 
     End Sub
 
-    Private Sub OnEdit(ByVal sender As Object, ByVal e As ZallaLor.VocabularyWF4.EventArgs.EditEventArgs)
+    Private Sub OnEdit(ByVal sender As Object, ByVal e As ZallaLor.VocabularyWF4.Events.EditEventArgs)
         ' Every activity instance subscribes, so each receives grid edits. Only the edit button is
         ' handled, and confirming the dialog regenerates the puzzle with new random decoys.
         If e.PropertyId = PropertyIdEnumeration.EditButton Then
@@ -688,7 +688,7 @@ Public Class AlphabetSoupActivity
                         theCapsule.Y1 = blank.Top + (blank.Height / 2)
                         theCapsule.CellWidth = blank.Width
                         With theCapsule
-                            .Direction = CapsuleDirections.East
+                            .Direction = 2 ' pointing right (Capsule.vb numbers the directions)
                             .Visible = True
                             .Color = KeyLineColor
                             .LineWidth = KeyLineWidth

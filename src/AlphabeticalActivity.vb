@@ -206,23 +206,23 @@ Public Class AlphabeticalActivity
         propGrid = GetInitialProperties(propGrid)
 
         'Get Activity Category
-        activityCat = propGrid.AppendRootCategory(PropertyCategoryEnumeration.None, "Activity")
+        activityCat = propGrid.AppendRootCategory(1, "Activity")
 
 
         'Activity Properties
-        activityProp = propGrid.AppendProperty(activityCat, PropertySubTypeEnumeration.Integer, "Maximum Words", Me, "MaximumWords", "")
+        activityProp = propGrid.AppendProperty(activityCat, 4, "Maximum Words", Me, "MaximumWords", "")
         activityProp.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         ' Settings tagged Generate change which words are built into the data table or their
         ' order. Display settings are tagged Refresh1 and only need a relayout.
         activityProp.Property.Tag = PropertyTagEnumeration.Generate
         activityProp.Property.Comment = "Sets the maximum number of words to use in the activity. Range 5 to 100."
 
-        activityProp = propGrid.AppendProperty(activityCat, PropertySubTypeEnumeration.None, "Alphabetical Order", Me, "AlphabeticalOrder", "")
+        activityProp = propGrid.AppendProperty(activityCat, 1, "Alphabetical Order", Me, "AlphabeticalOrder", "")
         activityProp.Property.Feel = propGrid.GetRegisteredFeel("list")
         activityProp.Property.Comment = "Specifies the alphabetical order."
         activityProp.Property.Tag = PropertyTagEnumeration.Generate
 
-        activityProp = propGrid.AppendProperty(activityCat, PropertySubTypeEnumeration.Font, "Font", Me, "TextFont", "", _
+        activityProp = propGrid.AppendProperty(activityCat, 1, "Font", Me, "TextFont", "", _
           New PropertyHideAttribute("GdiCharSet"), _
           New PropertyHideAttribute("GdiVerticalFont"), _
           New PropertyHideAttribute("Strikeout"), _
@@ -231,20 +231,20 @@ Public Class AlphabeticalActivity
         activityProp.Property.Tag = PropertyTagEnumeration.Refresh1
         activityProp.Property.Comment = "The font used to display the activity text. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
 
-        activityProp = propGrid.AppendProperty(activityCat, PropertySubTypeEnumeration.Color, "Color", Me, "TextColor", "")
+        activityProp = propGrid.AppendProperty(activityCat, 1, "Color", Me, "TextColor", "")
         activityProp.Property.Tag = PropertyTagEnumeration.Refresh1
         activityProp.Property.Comment = "Specifies the color used to display the activity text. Press the ellipsis button to display the color selection dialog."
 
-        activityProp = propGrid.AppendProperty(activityCat, PropertySubTypeEnumeration.None, "Case", Me, "TextCase", "")
+        activityProp = propGrid.AppendProperty(activityCat, 1, "Case", Me, "TextCase", "")
         activityProp.Property.Feel = propGrid.GetRegisteredFeel("list")
         activityProp.Property.Comment = "Specifies the case the activity text is displayed in."
         activityProp.Property.Tag = PropertyTagEnumeration.Refresh1
 
-        activityProp = propGrid.AppendProperty(activityCat, PropertySubTypeEnumeration.Color, "Key Color", Me, "KeyColor", "")
+        activityProp = propGrid.AppendProperty(activityCat, 1, "Key Color", Me, "KeyColor", "")
         activityProp.Property.Tag = PropertyTagEnumeration.Refresh1
         activityProp.Property.Comment = "Specifies the color used to display the answer key. Press the ellipsis button to display the color selection dialog."
 
-        activityProp = propGrid.AppendProperty(activityCat, PropertySubTypeEnumeration.None, "Columns", Me, "Columns", "")
+        activityProp = propGrid.AppendProperty(activityCat, 3, "Columns", Me, "Columns", "")
         activityProp.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
         activityProp.Property.Value.Look = New PropertyRadioButtonLook
         ' Each radio button gets its own row, so two choices make the row two lines high.
@@ -252,12 +252,12 @@ Public Class AlphabeticalActivity
         activityProp.Property.Comment = "Specifies the number of columns."
         activityProp.Property.Tag = PropertyTagEnumeration.Refresh1
 
-        activityProp = propGrid.AppendProperty(activityCat, PropertySubTypeEnumeration.Integer, "Vertical Spacing", Me, "VerticalSpacing", "")
+        activityProp = propGrid.AppendProperty(activityCat, 5, "Vertical Spacing", Me, "VerticalSpacing", "")
         activityProp.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         activityProp.Property.Tag = PropertyTagEnumeration.Refresh1
         activityProp.Property.Comment = "Specifies the spacing between the questions. Valid values: 0 to 100"
 
-        activityProp = propGrid.AppendProperty(activityCat, PropertySubTypeEnumeration.Integer, "Bottom Padding", Me, "BottomPadding", "")
+        activityProp = propGrid.AppendProperty(activityCat, 5, "Bottom Padding", Me, "BottomPadding", "")
         activityProp.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         activityProp.Property.Tag = PropertyTagEnumeration.Refresh1
         activityProp.Property.Comment = "Sets the padding between the activity and the following worksheet element, usually clues or a word bank, in hundredths of an inch. Range 5 to 400."

@@ -148,7 +148,7 @@ Public Class ChoicesProperties
         prop.Property.Comment = "Specifies the case the lettering is displayed in."
         prop.Property.Tag = PropertyTagEnumeration.Generate
 
-        prop = propGrid.AppendProperty(root, PropertyFlagsEnumeration.CaptionSubItem, _
+        prop = propGrid.AppendProperty(root, 4, _
                                                "Number of Choices", Me, "NumberOfChoices", "")
 
         prop.Property.Feel = propGrid.GetRegisteredFeel("editupdown")

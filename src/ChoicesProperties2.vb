@@ -126,7 +126,7 @@ Public Class ChoicesProperties2
         ' tagged Refresh1.
         prop.Property.Tag = PropertyTagEnumeration.Generate
 
-        prop = propGrid.AppendProperty(root, PropertyFlagsEnumeration.CaptionSubItem, _
+        prop = propGrid.AppendProperty(root, 4, _
                                                "Number of Choices", Me, "NumberOfChoices", "")
 
         prop.Property.Feel = propGrid.GetRegisteredFeel("editupdown")

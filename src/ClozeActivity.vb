@@ -68,7 +68,7 @@ Public Class ClozeActivity
         Me.WordBank.GetProperties(propGrid)
     End Sub
 
-    Private Sub OnEdit(ByVal sender As Object, ByVal e As ZallaLor.VocabularyWF4.EventArgs.EditEventArgs)
+    Private Sub OnEdit(ByVal sender As Object, ByVal e As ZallaLor.VocabularyWF4.Events.EditEventArgs)
         If e.PropertyId = PropertyIdEnumeration.EditButton Then
 
             Using editor As New ClozeEditor(Me.KeyColor)

@@ -125,7 +125,7 @@ Public Class CluesPropertiesA
         prop.Property.Tag = PropertyTagEnumeration.Refresh1
         prop.Property.Comment = "Specifies the color used to display the clues text. Press the ellipsis button to display the color selection dialog."
 
-        prop = propGrid.AppendProperty(parentCategory, PropertyFlagsEnumeration.CaptionSubItem, _
+        prop = propGrid.AppendProperty(parentCategory, 5, _
                                     "Bottom Padding", Me, "BottomPadding", "")
 
         prop.Property.Feel = propGrid.GetRegisteredFeel("editupdown")

@@ -352,11 +352,11 @@ Public Class CrosswordActivity
     Public Overrides Sub Initiate(ByVal options As WizardOptions)
         MyBase.Initiate(options)
         ActivityTitle = ActivityName & " " & m_ActivityCount
-        ' Any other option keeps the word bank's current visibility.
+        ' 0 hides the word bank, 1 shows it, and any other option keeps its current visibility.
         Select Case options.ShowWordBank
-            Case ShowWordBankExtendedEnumeration.Hide
+            Case 0
                 WordBank.Visible = False
-            Case ShowWordBankExtendedEnumeration.Show
+            Case 1
                 WordBank.Visible = True
             Case Else
         End Select

@@ -1,7 +1,7 @@
 Imports VisualHint.SmartPropertyGrid
 Imports dbAutoTrack.PDFWriter.Graphics
 Imports System.ComponentModel
-Imports ZallaLor.VocabularyWF4.EventArgs
+Imports ZallaLor.VocabularyWF4.Events
 Imports System.Xml.XPath
 Imports System.Xml
 Imports ZallaLor.VocabularyWF4.MyCollections

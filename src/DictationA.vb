@@ -9,7 +9,7 @@ Imports System.Text.RegularExpressions
 Imports dbAutoTrack.PDFWriter.Graphics
 Imports VisualHint.SmartPropertyGrid
 Imports ZallaLor.VocabularyWF4.PropertyEditors
-Imports ZallaLor.VocabularyWF4.EventArgs
+Imports ZallaLor.VocabularyWF4.Events
 
 Public Class DictationActivity
     Inherits TextActivity
@@ -143,22 +143,22 @@ Public Class DictationActivity
 
         propGrid = GetInitialProperties(propGrid)
 
-        rootCategory = propGrid.AppendRootCategory(VisualHint.SmartPropertyGrid.PropertyType.[String], "Activity")
+        rootCategory = propGrid.AppendRootCategory(1, "Activity")
 
-        property1 = propGrid.AppendProperty(rootCategory, VisualHint.SmartPropertyGrid.PropertyType.Composite, _
+        property1 = propGrid.AppendProperty(rootCategory, 7, _
               "Text Editor", Me, "TextEditor", "")
         property1.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
 
         property1.Property.Tag = PropertyTagEnumeration.Refresh1
         property1.Property.Comment = "Edit and format the text. Press the ellipsis button to open the editor."
 
-        property1 = propGrid.AppendProperty(rootCategory, VisualHint.SmartPropertyGrid.PropertyType.[String], _
+        property1 = propGrid.AppendProperty(rootCategory, 1, _
             "Key Color", Me, "KeyColor", "")
 
         property1.Property.Tag = PropertyTagEnumeration.Refresh2
         property1.Property.Comment = "Specifies the color used to display the answer key. Press the ellipsis button to display the color selection dialog."
 
-        property1 = propGrid.AppendProperty(rootCategory, VisualHint.SmartPropertyGrid.PropertyType.Bool, _
+        property1 = propGrid.AppendProperty(rootCategory, 2, _
             "Numbering", Me, "Numbering", "")
 
         property1.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
@@ -167,21 +167,21 @@ Public Class DictationActivity
         property1.Property.Tag = PropertyTagEnumeration.Generate
         property1.Property.Comment = "Determines whether the words are numbered."
 
-        property1 = propGrid.AppendProperty(rootCategory, VisualHint.SmartPropertyGrid.PropertyType.[String], _
+        property1 = propGrid.AppendProperty(rootCategory, 1, _
             "Replacement", Me, "Replacement", "")
 
         property1.Property.Feel = propGrid.GetRegisteredFeel("list")
         property1.Property.Comment = "Specifies the minimum number of replacement characters."
         property1.Property.Tag = PropertyTagEnumeration.Generate
 
-        property1 = propGrid.AppendProperty(rootCategory, VisualHint.SmartPropertyGrid.PropertyType.Integer, _
+        property1 = propGrid.AppendProperty(rootCategory, 5, _
             "Vertical Spacing", Me, "VerticalSpacing", "")
         property1.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
 
         property1.Property.Tag = PropertyTagEnumeration.Refresh1
         property1.Property.Comment = "Specifies the spacing between the lines. Valid values: 0 to 100"
 
-        property1 = propGrid.AppendProperty(rootCategory, VisualHint.SmartPropertyGrid.PropertyType.Integer, _
+        property1 = propGrid.AppendProperty(rootCategory, 5, _
             "Bottom Padding", Me, "BottomPadding", "")
 
         property1.Property.Feel = propGrid.GetRegisteredFeel("editupdown")

@@ -79,6 +79,14 @@ Public Enum SentenceMixUpLevelEnumeration
     SentencesAndParagraphs
 End Enum
 
+''' <summary>
+''' Character codes (Asc) of the white space that separates words in rich text.
+''' </summary>
+Public Enum CharConvert
+    Tab = 9
+    Space = 32
+End Enum
+
 #End Region
 
 

@@ -8,15 +8,9 @@ Public Module Enumerations
 #Region "Exercises"
 #Region "FillIn"
 
-    ' This is for a single or two column fillin
-    Public Enum ColumnsEnumeration
-        Columns1 = 1
-        Columns2 = 2
-    End Enum
-
     ''' <summary>
-    ''' Matches "1" or "2" exactly. Any other text, including Nothing, returns 0, which is not a
-    ''' named member; GetColumnsFromEnumeration reads that as one column.
+    ''' Matches "1" or "2" exactly. Any other text, including Nothing, returns 0, which is
+    ''' Columns1; GetColumnsFromEnumeration reads that as one column.
     ''' </summary>
     Public Function ColumnsStringToEnumeration(ByVal columns As String) As ColumnsEnumeration
         Dim columnsEnumerationValue As ColumnsEnumeration
@@ -27,16 +21,9 @@ Public Module Enumerations
         Return columnsEnumerationValue
     End Function
 
-    ' This is for a single, two or three column fillin
-    Public Enum Columns3Enumeration
-        Columns1 = 1
-        Columns2 = 2
-        Columns3 = 3
-    End Enum
-
     ''' <summary>
-    ''' Matches "1", "2" or "3" exactly. Any other text returns 0, which GetColumns3FromEnumeration
-    ''' reads as one column.
+    ''' Matches "1", "2" or "3" exactly. Any other text returns 0, Columns1, which
+    ''' GetColumns3FromEnumeration reads as one column.
     ''' </summary>
     Public Function Columns3StringToEnumeration(ByVal columns As String) As Columns3Enumeration
         Dim columnsEnumerationValue As Columns3Enumeration
@@ -47,19 +34,6 @@ Public Module Enumerations
         End Select
         Return columnsEnumerationValue
     End Function
-
-    Public Enum MissingLettersEnumeration
-        Consonants = 0
-        Custom = 1
-        FiveLetters = 2
-        FourLetters = 3
-        OneLetter = 4
-        Random = 5
-        SixLetters = 6
-        ThreeLetters = 7
-        TwoLetters = 8
-        Vowels = 9
-    End Enum
 
     ''' <summary>
     ''' Case-insensitive, so "1 letter" and "1 LETTER" both match. Counts are written as digits, and
@@ -103,21 +77,6 @@ Public Module Enumerations
 #Region "Cross Word"
 
     ''' <summary>
-    ''' Members have implicit values 0 and 1, in the order listed.
-    ''' </summary>
-    Public Enum SquareSizeEnumeration
-        ThreeByThree
-        FourByFour
-    End Enum
-
-    Public Enum ReplacementEnumeration
-        Dash = 0
-        Dot = 1
-        [None] = 2
-        Underline = 3
-    End Enum
-
-    ''' <summary>
     ''' Matching is exact and case-sensitive, so "4X4" is not matched and yields ThreeByThree.
     ''' </summary>
     Public Function SquareSizeStringToEnumeration(ByVal squareSize As String) As SquareSizeEnumeration
@@ -146,15 +105,6 @@ Public Module Enumerations
 #End Region
 
 #Region "Decoder"
-    Public Enum DecoderTypeEnumeration
-        Alphabetic = 0
-        LetterAfter = 1
-        LetterBefore = 2
-        Numeric = 3
-        NumericOrdered = 4
-        RandomNumeric = 5
-    End Enum
-
     Public Function DecoderTypeStringToEnumeration(ByVal decoderType As String) As DecoderTypeEnumeration
         Select Case decoderType.ToUpperInvariant
             Case "ALPHABETIC" : Return DecoderTypeEnumeration.Alphabetic
@@ -181,19 +131,10 @@ Public Module Enumerations
         Return LineStyleEnumeration.Solid
     End Function
 
-    Public Enum DecoderSolutionLettersEnumeration
-        All = 0
-        Five = 1
-        None = 2
-        One = 3
-        Ten = 4
-    End Enum
-
     ''' <summary>
     ''' Counts are written as digits ("1", "5", "10"), while ALL and NONE are words.
     ''' </summary>
     Public Function DecoderSolutionLettersStringToEnumeration(ByVal solutionLetters As String) As DecoderSolutionLettersEnumeration
-        Dim decoderSolutionLettersEnumerationValue As DecoderSolutionLettersEnumeration
         Select Case solutionLetters.ToUpperInvariant
             Case "ALL" : Return DecoderSolutionLettersEnumeration.All
             Case "5" : Return DecoderSolutionLettersEnumeration.Five
@@ -201,20 +142,13 @@ Public Module Enumerations
             Case "1" : Return DecoderSolutionLettersEnumeration.One
             Case "10" : Return DecoderSolutionLettersEnumeration.Ten
         End Select
-        ' Unmatched text returns the enum's zero value, All.
-        Return decoderSolutionLettersEnumerationValue
+        ' Unmatched text returns All.
+        Return DecoderSolutionLettersEnumeration.All
     End Function
 
 #End Region
 
 #Region "Word scan"
-    ' WordScan, insert jumbled words in phrases
-    Public Enum JumbleTypeEnumeration
-        Reversed = 0
-        Scrambled = 1
-        Split = 2
-    End Enum
-
     ''' <summary>
     ''' Unknown text gives Reversed.
     ''' </summary>
@@ -231,12 +165,6 @@ Public Module Enumerations
 #End Region
 
 #Region "FindWord"
-    Public Enum LineLengthEnumeration
-        Regular = 0
-        Large = 1
-        XLarge = 2
-    End Enum
-
     Public Function LineLengthStringToEnumeration(ByVal lineLength As String) As LineLengthEnumeration
         Select Case lineLength.ToUpperInvariant
             Case "REGULAR" : Return LineLengthEnumeration.Regular
@@ -250,11 +178,6 @@ Public Module Enumerations
 #End Region
 
 #Region "PhraseOrder"
-    Public Enum DirectionEnumeration
-        DirectionIn
-        DirectionOut
-    End Enum
-
     Public Function DirectionStringToEnumeration(ByVal direction As String) As DirectionEnumeration
         Select Case direction.ToUpperInvariant
             Case "IN" : Return DirectionEnumeration.DirectionIn
@@ -270,19 +193,6 @@ Public Module Enumerations
 
 #Region "Common to Exercises and Key"
     ''' <summary>
-    ''' Explicit values 0 to 5. HintsEnumerationC has the same member order with implicit values 0
-    ''' to 5, so an integer cast between the two keeps the same member.
-    ''' </summary>
-    Public Enum HintsEnumeration
-        None = 0
-        FivePercent = 1
-        TenPercent = 2
-        TwentyPercent = 3
-        ThirtyThreePercent = 4
-        FirstLetter = 5
-    End Enum
-
-    ''' <summary>
     ''' The percentage text must include the "% HINTS" suffix; "5%" alone gives None.
     ''' </summary>
     Public Function HintsStringToEnumeration(ByVal hints As String) As HintsEnumeration
@@ -297,15 +207,6 @@ Public Module Enumerations
         ' Return a default value if string cannot be parsed.
         Return HintsEnumeration.None
     End Function
-
-    Public Enum HintsEnumerationC
-        None
-        FivePercent
-        TenPercent
-        TwentyPercent
-        ThirtyThreePercent
-        FirstLetter
-    End Enum
 
     ''' <summary>
     ''' Accepts the same text as HintsStringToEnumeration and returns the member of the same name.
@@ -323,14 +224,6 @@ Public Module Enumerations
         Return HintsEnumerationC.None
     End Function
 
-    Public Enum AutoDateEnumeration
-        None
-        TopLeft
-        TopRight
-        BottomLeft
-        BottomRight
-    End Enum
-
     ''' <summary>
     ''' Positions are single words with no space, e.g. "TopLeft"; "Top Left" gives None.
     ''' </summary>
@@ -346,11 +239,6 @@ Public Module Enumerations
         Return AutoDateEnumeration.None
     End Function
 
-    Public Enum AlignmentEnumeration
-        Left
-        Right
-    End Enum
-
     Public Function AlignmentStringToEnumeration(ByVal alignment As String) As AlignmentEnumeration
         Select Case alignment.ToUpperInvariant
             Case "LEFT" : Return AlignmentEnumeration.Left
@@ -359,11 +247,6 @@ Public Module Enumerations
         ' Return a default value if string cannot be parsed.
         Return AlignmentEnumeration.Left
     End Function
-
-    Public Enum KeyStyleEnumeration
-        Capsules
-        Lines
-    End Enum
 
     Public Function KeyStyleStringToEnumeration(ByVal keyStyle As String) As KeyStyleEnumeration
         ' If turns Nothing into an empty string, so a missing value yields Capsules instead of
@@ -376,11 +259,6 @@ Public Module Enumerations
         Return KeyStyleEnumeration.Capsules
     End Function
 
-    Public Enum WordOrderEnumeration
-        Original
-        Alphabetical
-        Random
-    End Enum
     ''' <summary>
     ''' Unknown text keeps the Original order.
     ''' </summary>
@@ -394,13 +272,6 @@ Public Module Enumerations
         Return WordOrderEnumeration.Original
     End Function
 
-    Public Enum PageNumberingEnumeration
-        None
-        Left
-        Center
-        Right
-    End Enum
-
     Public Function PageNumberingStringToEnumeration(ByVal pageNumbering As String) As PageNumberingEnumeration
         Select Case pageNumbering.ToUpperInvariant
             Case "NONE" : Return PageNumberingEnumeration.None
@@ -413,8 +284,8 @@ Public Module Enumerations
     End Function
 
     ''' <summary>
-    ''' Any value outside the named members, such as the 0 returned for unmatched text, gives one
-    ''' column.
+    ''' Columns1, the 0 returned for unmatched text, and any value outside the named members give
+    ''' one column.
     ''' </summary>
     Public Function GetColumnsFromEnumeration(ByVal columns As ColumnsEnumeration) As Integer
         Select Case columns
@@ -425,7 +296,7 @@ Public Module Enumerations
     End Function
 
     ''' <summary>
-    ''' Any value outside the named members, including 0, gives one column.
+    ''' Columns1 (0) and any value outside the named members give one column.
     ''' </summary>
     Public Function GetColumns3FromEnumeration(ByVal columns As Columns3Enumeration) As Integer
         Select Case columns
@@ -435,13 +306,6 @@ Public Module Enumerations
             Case Else : Return 1
         End Select
     End Function
-
-    Public Enum AnswerLineLengthEnumeration
-        Auto
-        Standard
-        Longer
-        Longest
-    End Enum
 
     Public Function AnswerLineLengthStringToEnumeration(ByVal answerLineLength As String) As AnswerLineLengthEnumeration
         Select Case answerLineLength.ToUpperInvariant
@@ -461,11 +325,6 @@ Public Module Enumerations
         Word_scan
     End Enum
 
-    Public Enum TextCaseEnumeration
-        Lowercase
-        Uppercase
-    End Enum
-
     Public Function TextCaseStringToEnumeration(ByVal textCase As String) As TextCaseEnumeration
         Select Case textCase.ToUpperInvariant
             Case "LOWERCASE" : Return TextCaseEnumeration.Lowercase
@@ -474,11 +333,6 @@ Public Module Enumerations
         ' Return a default value if string cannot be parsed.
         Return TextCaseEnumeration.Lowercase
     End Function
-    Public Enum TextCaseExtendedEnumeration
-        Lowercase
-        Uppercase
-        OriginalCase
-    End Enum
 
     ''' <summary>
     ''' "ORIGINAL", not "ORIGINALCASE", selects OriginalCase. Unknown text also gives OriginalCase,
@@ -494,13 +348,6 @@ Public Module Enumerations
         Return TextCaseExtendedEnumeration.OriginalCase
     End Function
 
-    Public Enum ShapesEnumeration
-        Rectangle
-        Frame
-        LShape
-        Holes
-    End Enum
-
     ''' <summary>
     ''' "LSHAPE" is matched as one word; unknown text gives Rectangle.
     ''' </summary>
@@ -515,12 +362,6 @@ Public Module Enumerations
         Return ShapesEnumeration.Rectangle
     End Function
 
-    Public Enum VisibleEnumeration
-        Yes
-        No
-        BorderOnly
-    End Enum
-
     ''' <summary>
     ''' "BORDERONLY" is matched as one word; unknown text gives Yes.
     ''' </summary>
@@ -533,12 +374,6 @@ Public Module Enumerations
         ' Return a default value if string cannot be parsed.
         Return VisibleEnumeration.Yes
     End Function
-
-    Public Enum ConcatenationEnumeration
-        Concatenation
-        NoConcatenation
-        NoConcatenationWithFill
-    End Enum
 
     ''' <summary>
     ''' Names are matched without spaces; unknown text gives Concatenation.
@@ -555,11 +390,6 @@ Public Module Enumerations
 #End Region
 
 #Region "Key"
-    Public Enum AlphabeticalOrderEnumeration
-        Ascending
-        Descending
-    End Enum
-
     ''' <summary>
     ''' Unmatched text returns Ascending, the enum's zero value; Nothing throws.
     ''' </summary>

@@ -3,6 +3,7 @@ Option Explicit On
 Imports System.Drawing
 
 Friend Module FontUtilities
+    Public Const ERROR_MESSAGE_FONT_OVERFLOW As String = "Maximum font size is 144 points."
 #Region "Default Fonts"
     ''' <summary>
     ''' Each of the four fonts is replaced when its family is not installed or lacks any of Regular,

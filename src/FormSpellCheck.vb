@@ -3,7 +3,7 @@ Public Class FormSpellCheck
 
     '----- Member -----
     Private m_CurrentCell As DataGridViewCell
-    Private m_BadWord As BadWord
+    Private m_BadWord As Keyoti.RapidSpell.BadWord
     Private m_NewWord As String
     Private m_StartPosition As Integer
     ''' <summary>

@@ -1,4 +1,4 @@
-Imports ZallaLor.VocabularyWF4.EventArgs
+Imports ZallaLor.VocabularyWF4.Events
 
 
 Public Class FormTitleGroupDialog

@@ -42,7 +42,7 @@ Public Class FormWordlistSearch
         Utilities.PauseForEvents(100)
 
         ' The chosen folder is stored before it is read, so it is kept even if listing it fails.
-        My.MySettings.AppSettings.WordlistsFolder = directory
+        MySettings.AppSettings.WordlistsFolder = directory
 
         OpenFiles(directory)
     End Sub

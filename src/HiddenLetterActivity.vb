@@ -152,10 +152,10 @@ Public Class HiddenLetterActivity : Inherits WordlistActivity
         ' Add the initial properties.
         propGrid = GetInitialProperties(propGrid)
         ' Add root category.
-        catBagel = propGrid.AppendRootCategory(PropertyCategory.Category, "Activity")
+        catBagel = propGrid.AppendRootCategory(1, "Activity")
         ' Add property.
         prpBagel = propGrid.AppendProperty(catBagel, _
-            PropertyType.Numeric, _
+            4, _
             "Maximum Words", _
             Me, _
             "MaximumWords")
@@ -165,7 +165,7 @@ Public Class HiddenLetterActivity : Inherits WordlistActivity
         prpBagel.Property.Tag = PropertyTagEnumeration.Generate
         prpBagel.Property.Comment = "Sets the maximum number of words to use in the activity. Range 2 to 100."
         prpBagel = propGrid.AppendProperty(catBagel, _
-            PropertyType.Boolean, _
+            2, _
             "Randomized", _
             Me, _
             "Randomized")
@@ -174,7 +174,7 @@ Public Class HiddenLetterActivity : Inherits WordlistActivity
         prpBagel.Property.Tag = PropertyTagEnumeration.Generate
         prpBagel.Property.Comment = "Determines whether the words in the activity are randomized or in the original word list order."
         prpBagel = propGrid.AppendProperty(catBagel, _
-            PropertyType.Integer, _
+            4, _
             "Hidden Letters", _
             Me, _
             "HiddenLetters")
@@ -183,7 +183,7 @@ Public Class HiddenLetterActivity : Inherits WordlistActivity
         prpBagel.Property.Comment = "Specifies the number of letters to hide."
         ' Add property.
         prpBagel = propGrid.AppendProperty(catBagel, _
-            PropertyType.Generic, _
+            1, _
             "Font", _
             Me, _
             "TextFont", , _
@@ -194,14 +194,14 @@ Public Class HiddenLetterActivity : Inherits WordlistActivity
         prpBagel.Property.Tag = PropertyTagEnumeration.Refresh1
         prpBagel.Property.Comment = "The font used to display the activity text. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
         prpBagel = propGrid.AppendProperty(catBagel, _
-            PropertyType.Color, _
+            1, _
             "Color", _
             Me, _
             "TextColor")
         prpBagel.Property.Tag = PropertyTagEnumeration.Refresh1
         prpBagel.Property.Comment = "Specifies the color used to display the activity text. Press the ellipsis button to display the color selection dialog."
         prpBagel = propGrid.AppendProperty(catBagel, _
-            PropertyType.Char, _
+            1, _
             "Case", _
             Me, _
             "TextCase")
@@ -209,14 +209,14 @@ Public Class HiddenLetterActivity : Inherits WordlistActivity
         prpBagel.Property.Comment = "Specifies the case the activity text is displayed in."
         prpBagel.Property.Tag = PropertyTagEnumeration.Refresh1
         prpBagel = propGrid.AppendProperty(catBagel, _
-        PropertyType.Color, _
+        1, _
         "Key Color", _
         Me, _
         "KeyColor")
         prpBagel.Property.Tag = PropertyTagEnumeration.Refresh1
         prpBagel.Property.Comment = "Specifies the color used to display the answer key. Press the ellipsis button to display the color selection dialog."
         prpBagel = propGrid.AppendProperty(catBagel, _
-            PropertyType.SelectableList, _
+            3, _
             "Columns", _
             Me, _
             "Columns")
@@ -227,7 +227,7 @@ Public Class HiddenLetterActivity : Inherits WordlistActivity
         prpBagel.Property.Comment = "Specifies the number of columns."
         prpBagel.Property.Tag = PropertyTagEnumeration.Refresh1
         prpBagel = propGrid.AppendProperty(catBagel, _
-            PropertyType.Integer, _
+            5, _
             "Vertical Spacing", _
             Me, _
             "VerticalSpacing")

@@ -211,7 +211,7 @@ Public Class JumblesActivity
         Me.disposedValue = True
     End Sub
 
-    Private Sub OnEdit(ByVal sender As Object, ByVal e As EventArgs.EditEventArgs)
+    Private Sub OnEdit(ByVal sender As Object, ByVal e As Events.EditEventArgs)
 
         ' Any edit-button click in the shared grid opens the bad word options. The activity is
         ' regenerated only when the dialog returns OK.

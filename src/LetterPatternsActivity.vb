@@ -138,7 +138,7 @@ Public Class LetterPatternsActivity
         Dim child As PropertyEnumerator = Nothing
 
         propGrid = GetInitialProperties(propGrid)
-        parent = propGrid.AppendRootCategory(PropertyCategoryEnumeration.Activity, "Activity")
+        parent = propGrid.AppendRootCategory(1, "Activity")
 
         'Number of Questions
         child = propGrid.AppendProperty(parent, 4, "Number of Questions", Me, "NumberOfQuestions", "")

@@ -119,15 +119,15 @@ Public Class MagicSquareActivity
     End Sub
 
     Public Overrides Sub SelectDataFile(ByVal name As String)
-        Activity.Display.SelectDataFile(name)
+        Me.Display.SelectDataFile(name)
     End Sub
 
     Public Overrides Sub GenerateOriginal()
         Try
             Cursor.Current = Cursors.WaitCursor
-            Activity.AddNewPage()
+            Me.AddNewPage()
 
-            Activity.Display.LoadPropertyGrid(Me)
+            Me.Display.LoadPropertyGrid(Me)
             Me.Zoom = MySettings.AppSettings.Zoom
             Me.DrawPage()
 
@@ -144,8 +144,8 @@ Public Class MagicSquareActivity
 
             Me.Zoom = MySettings.AppSettings.Zoom
 
-            Activity.Display.LoadPropertyGrid(Me)
-            Activity.AddNewPage()
+            Me.Display.LoadPropertyGrid(Me)
+            Me.AddNewPage()
 
             If MyBase.WorkingWordlist.Count > 0 Then
                 If MyBase.OpenedFromLegacyFile = True Then
@@ -170,8 +170,8 @@ Public Class MagicSquareActivity
             Cursor.Current = Cursors.WaitCursor
             Cursor.Show()
 
-            Activity.Pages.Clear()
-            Activity.AddNewPage()
+            Me.Pages.Clear()
+            Me.AddNewPage()
 
             Me.UpdateWordlistSelectionChanges()
             Me.LoadWorkingWordlist()
@@ -456,11 +456,11 @@ Public Class MagicSquareActivity
         yHeader = 0
 
         ' The delegate lets the clue block add pages when the clues do not fit below the square.
-        Dim aa As New Activity.AddNewPageDelegate(AddressOf Activity.AddNewPage)
+        Dim aa As New Activity.AddNewPageDelegate(AddressOf Me.AddNewPage)
 
         'First Clue Block
         m_MyClues.Build(PlacedWordlist, True, Me.Clues.TextFont, Me.Clues.TextColor, _
-                    columnCount, columnWidth, yWordBank, yHeight, yHeader, aa)
+                    columnCount, columnWidth, yWordBank, yHeight, 0, aa) ' the clues start on page 0, below the square
         ' Clues.BottomPadding is added to the last clue table so the word bank starts that far
         ' below the final clues.
         m_MyClues.Tables(m_MyClues.Tables.Count - 1).ActualHeight += Me.Clues.BottomPadding
@@ -489,7 +489,7 @@ Public Class MagicSquareActivity
         ' the last page gives the y position.
         yString = CType(m_MyClues.Tables(pageIndex).Top + m_MyClues.Tables(pageIndex).ActualHeight, Single)
 
-        Dim aa As New Activity.AddNewPageDelegate(AddressOf Activity.AddNewPage)
+        Dim aa As New Activity.AddNewPageDelegate(AddressOf Me.AddNewPage)
 
         m_MyWordBank.Build(xString, CSng(columnCount), yString, _
             CSng(yHeight), pageIndex, arrayWordSet, WordBank.Border.Color, WordBank.Border.LineWidth, WordBank.Border.Visible, _
@@ -1248,8 +1248,8 @@ Public Class MagicSquareActivity
             Return True
         End If
 
-        Activity.Display.FilterLevels.ReadProperties(navigator)
-        Activity.Display.FilterClassifications.ReadProperties(navigator)
+        Me.Display.FilterLevels.ReadProperties(navigator)
+        Me.Display.FilterClassifications.ReadProperties(navigator)
         MyBase.ActivityWordlist.ReadProperties(navigator, "Wordlist")
         MyBase.WorkingWordlist.ReadProperties(navigator, "WorkingWordlist")
         MyBase.ActiveWordlist.ReadProperties(navigator, "ActiveWordlist")
@@ -1274,8 +1274,8 @@ Public Class MagicSquareActivity
         'Skip the data if only saving settings
         If Not saveSettingsOnly Then
 
-            writer = Activity.Display.FilterLevels.WriteProperties(writer)
-            writer = Activity.Display.FilterClassifications.WriteProperties(writer)
+            writer = Me.Display.FilterLevels.WriteProperties(writer)
+            writer = Me.Display.FilterClassifications.WriteProperties(writer)
             writer = MyBase.ActivityWordlist.WriteProperties(writer, "Wordlist")
             writer = MyBase.WorkingWordlist.WriteProperties(writer, "WorkingWordlist")
             writer = MyBase.ActiveWordlist.WriteProperties(writer, "ActiveWordlist")

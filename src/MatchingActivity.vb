@@ -91,9 +91,9 @@ Public Property Columns() As ColumnsEnumeration = ColumnsEnumeration.Columns1
         ' Common properties are appended first, and the Activity category follows them.
         propGrid = MyBase.GetInitialProperties(propGrid)
 
-        rootEnum = propGrid.AppendRootCategory(PropertyCategoryEnumeration.Activity, "Activity")
+        rootEnum = propGrid.AppendRootCategory(1, "Activity")
 
-        propEnum = propGrid.AppendProperty(rootEnum, PropertyTypeEnumeration.EditUpDown, "Maximum Words", _
+        propEnum = propGrid.AppendProperty(rootEnum, 4, "Maximum Words", _
                                            Me, "MaximumWords", "")
         propEnum.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         ' Maximum Words and Randomized are tagged Generate, while display settings are tagged
@@ -101,14 +101,14 @@ Public Property Columns() As ColumnsEnumeration = ColumnsEnumeration.Columns1
         propEnum.Property.Tag = PropertyTagEnumeration.Generate
         propEnum.Property.Comment = "Sets the maximum number of words to use in the activity. Range 5 to 100."
 
-        propEnum = propGrid.AppendProperty(rootEnum, PropertyTypeEnumeration.CheckBox, "Randomized", _
+        propEnum = propGrid.AppendProperty(rootEnum, 2, "Randomized", _
                                            Me, "Randomized", "")
         propEnum.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
         propEnum.Property.Value.Look = New PropertyCheckboxLook
         propEnum.Property.Tag = PropertyTagEnumeration.Generate
         propEnum.Property.Comment = "Determines whether the words in the activity are randomized or in the original word list order."
 
-        propEnum = propGrid.AppendProperty(rootEnum, PropertyTypeEnumeration.Font, "Font", _
+        propEnum = propGrid.AppendProperty(rootEnum, 1, "Font", _
                                            Me, "TextFont", "", _
                                            New PropertyHideAttribute("GdiCharSet"), _
                                            New PropertyHideAttribute("GdiVerticalFont"), _
@@ -117,20 +117,20 @@ Public Property Columns() As ColumnsEnumeration = ColumnsEnumeration.Columns1
         propEnum.Property.Tag = PropertyTagEnumeration.Refresh1
         propEnum.Property.Comment = "The font used to display the activity text. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
 
-        propEnum = propGrid.AppendProperty(rootEnum, PropertyTypeEnumeration.StandardFont, "Color", Me, "TextColor", "")
+        propEnum = propGrid.AppendProperty(rootEnum, 1, "Color", Me, "TextColor", "")
         propEnum.Property.Tag = PropertyTagEnumeration.Refresh1
         propEnum.Property.Comment = "Specifies the color used to display the activity text. Press the ellipsis button to display the color selection dialog."
 
-        propEnum = propGrid.AppendProperty(rootEnum, PropertyTypeEnumeration.StandardFont, "Case", Me, "TextCase", "")
+        propEnum = propGrid.AppendProperty(rootEnum, 1, "Case", Me, "TextCase", "")
         propEnum.Property.Feel = propGrid.GetRegisteredFeel("list")
         propEnum.Property.Comment = "Specifies the case the activity text is displayed in."
         propEnum.Property.Tag = PropertyTagEnumeration.Refresh1
 
-        propEnum = propGrid.AppendProperty(rootEnum, PropertyTypeEnumeration.StandardFont, "Key Color", Me, "KeyColor", "")
+        propEnum = propGrid.AppendProperty(rootEnum, 1, "Key Color", Me, "KeyColor", "")
         propEnum.Property.Tag = PropertyTagEnumeration.Refresh1
         propEnum.Property.Comment = "Specifies the color used to display the answer key. Press the ellipsis button to display the color selection dialog."
 
-        propEnum = propGrid.AppendProperty(rootEnum, PropertyTypeEnumeration.RadioButtonList, "Columns", _
+        propEnum = propGrid.AppendProperty(rootEnum, 3, "Columns", _
           Me, "Columns", "")
         propEnum.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
         propEnum.Property.Value.Look = New PropertyRadioButtonLook
@@ -139,12 +139,12 @@ Public Property Columns() As ColumnsEnumeration = ColumnsEnumeration.Columns1
         propEnum.Property.Comment = "Specifies the number of columns."
         propEnum.Property.Tag = PropertyTagEnumeration.Refresh1
 
-        propEnum = propGrid.AppendProperty(rootEnum, PropertyTypeEnumeration.EditUpDown, "Vertical Spacing", Me, "VerticalSpacing", "")
+        propEnum = propGrid.AppendProperty(rootEnum, 5, "Vertical Spacing", Me, "VerticalSpacing", "")
         propEnum.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         propEnum.Property.Tag = PropertyTagEnumeration.Refresh1
         propEnum.Property.Comment = "Specifies the spacing between the questions. Valid values: 0 to 100"
 
-        propEnum = propGrid.AppendProperty(rootEnum, PropertyTypeEnumeration.EditUpDown, "Bottom Padding", Me, "BottomPadding", "")
+        propEnum = propGrid.AppendProperty(rootEnum, 5, "Bottom Padding", Me, "BottomPadding", "")
         propEnum.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         propEnum.Property.Tag = PropertyTagEnumeration.Refresh1
         propEnum.Property.Comment = "Sets the padding between the activity and the following worksheet element, usually clues or a word bank, in hundredths of an inch. Range 5 to 400."

@@ -96,7 +96,7 @@ Public Class MissingLettersTextActivity : Inherits TextActivity
 
         ' Add the activity properties
         '-------------------------------------------------------------------------
-        catActivities = propGrid.AppendRootCategory(PropertyCategoryEnumeration.Activity, "Activity")
+        catActivities = propGrid.AppendRootCategory(1, "Activity")
 
         ' text editor
         '-------------------------------------------------------------------------

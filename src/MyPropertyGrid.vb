@@ -1,4 +1,4 @@
-Imports ZallaLor.VocabularyWF4.EventArgs
+Imports ZallaLor.VocabularyWF4.Events
 Imports System.ComponentModel.Design.ObjectSelectorEditor
 Imports System.Drawing.Design
 Imports System.Windows.Forms.Design

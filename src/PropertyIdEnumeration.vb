@@ -13,4 +13,21 @@ Public Enum PropertyIdEnumeration
     EditText
     EditTitleGroup
 
+    ' Other names that MyPropertyGrid tests for the same ids.
+    Title1 = EditButton
+    PrimaryText1 = EditText
+    TitleGroup = EditTitleGroup
+    LeftMargin = UpDownButton1
+    TopMargin = UpDownButton5
+
+End Enum
+
+''' <summary>
+''' Property ids under other names, used by the settings classes of the choices, clues, border
+''' and bad word filter rows: CaptionSubItem for categories and plain rows, CaptionRightValue for
+''' checkbox rows.
+''' </summary>
+Public Enum PropertyFlagsEnumeration
+    CaptionSubItem = PropertyIdEnumeration.General
+    CaptionRightValue = PropertyIdEnumeration.CheckBox
 End Enum

@@ -870,7 +870,8 @@ Public Class RichTextSentence : Implements IDisposable
       Try
         myRichTextBox.Select(myCharacterIndex, 1)
         Dim myCharacter As New RichTextCharacter
-        myCharacter.Text = myRichTextBox.SelectedText
+        ' Taken from Text: Mono selects nothing at the end of an empty paragraph.
+        myCharacter.Text = myRichTextBox.Text.Substring(myCharacterIndex, 1)
         myCharacter.SelectionCharOffset = myRichTextBox.SelectionCharOffset
         ' As on the writing side, the kept font is replaced only when the selection's font
         ' differs, and each character gets its own clone.

@@ -133,7 +133,8 @@ Public Class RichText
                 temp.Select(k, 1)
 
                 character = New RichTextCharacter
-                character.Text = temp.SelectedText
+                ' Taken from Text: Mono selects nothing at the end of an empty paragraph.
+                character.Text = temp.Text.Substring(k, 1)
                 character.SelectionCharOffset = temp.SelectionCharOffset
 
                 ' Reuses the previous clone while the font is unchanged. Each character still

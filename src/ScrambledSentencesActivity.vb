@@ -180,21 +180,21 @@ Public Class ScrambledSentencesActivity
       ' Load the default activity properties
       propGrid = MyBase.GetInitialProperties(propGrid)
       ' Add Activity Category and Properties
-      activityCategory = propGrid.AppendRootCategory(root_categories.Activity, Constants.Activity)
-      propItem = propGrid.AppendProperty(activityCategory, property_type.number, _
+      activityCategory = propGrid.AppendRootCategory(1, Constants.Activity)
+      propItem = propGrid.AppendProperty(activityCategory, 4, _
                                          Constants.MaximumSentences, Me, "MaximumSentences")
       propItem.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
       ' Generate marks the settings that feed sentence selection and scrambling; Refresh1 below
       ' marks those that only affect appearance.
       propItem.Property.Tag = PropertyTagEnumeration.Generate
       propItem.Property.Comment = PropertyComments.Activity_Maximum_Sentences
-      propItem = propGrid.AppendProperty(activityCategory, property_type.boolean, _
+      propItem = propGrid.AppendProperty(activityCategory, 2, _
                                          Constants.Randomized, Me, "Randomized")
       propItem.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
       propItem.Property.Value.Look = New PropertyCheckboxLook
       propItem.Property.Tag = PropertyTagEnumeration.Generate
       propItem.Property.Comment = PropertyComments.Activity_Randomized
-      propItem = propGrid.AppendProperty(activityCategory, property_type.list, _
+      propItem = propGrid.AppendProperty(activityCategory, 2, _
                                          Constants.ScrambleLevels, Me, "ScrambleLevels")
       propItem.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
       propItem.Property.Value.Look = New PropertyCheckboxLook
@@ -203,19 +203,19 @@ Public Class ScrambledSentencesActivity
       propItem.Property.HeightMultiplier = propItem.Property.Value.GetDisplayedValues.Length
       propItem.Property.Tag = PropertyTagEnumeration.Generate
       propItem.Property.Comment = PropertyComments.Scrambled_Sentences_Scramble_Levels
-      propItem = propGrid.AppendProperty(activityCategory, property_type.boolean, _
+      propItem = propGrid.AppendProperty(activityCategory, 2, _
                                          Constants.RemovePunctuation, Me, "RemovePunctuation")
       propItem.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
       propItem.Property.Value.Look = New PropertyCheckboxLook
       propItem.Property.Tag = PropertyTagEnumeration.Generate
       propItem.Property.Comment = PropertyComments.Scrambled_Sentences_Remove_Punctuation
-      propItem = propGrid.AppendProperty(activityCategory, property_type.boolean, _
+      propItem = propGrid.AppendProperty(activityCategory, 2, _
                                          Constants.RemoveInitialCapitalization, Me, "RemoveInitialCapitalization")
       propItem.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
       propItem.Property.Value.Look = New PropertyCheckboxLook
       propItem.Property.Tag = PropertyTagEnumeration.Generate
       propItem.Property.Comment = PropertyComments.Scrambled_Sentences_Remove_Initial_Capitalization
-      propItem = propGrid.AppendProperty(activityCategory, property_type.font, _
+      propItem = propGrid.AppendProperty(activityCategory, 1, _
                                           Constants.Font, Me, "TextFont", CStr(Nothing), _
                                           New PropertyHideAttribute("GdiCharSet"), _
                                           New PropertyHideAttribute("GdiVerticalFont"), _
@@ -223,15 +223,15 @@ Public Class ScrambledSentencesActivity
                                           New PropertyHideAttribute("Unit"))
       propItem.Property.Tag = PropertyTagEnumeration.Refresh1
       propItem.Property.Comment = PropertyComments.Activity_Font
-      propItem = propGrid.AppendProperty(activityCategory, property_type.color, _
+      propItem = propGrid.AppendProperty(activityCategory, 1, _
                                          Constants.Color, Me, "TextColor")
       propItem.Property.Tag = PropertyTagEnumeration.Refresh1
       propItem.Property.Comment = PropertyComments.Activity_Text_Color
-      propItem = propGrid.AppendProperty(activityCategory, property_type.color, _
+      propItem = propGrid.AppendProperty(activityCategory, 1, _
                                          Constants.KeyColor, Me, "KeyColor")
       propItem.Property.Tag = PropertyTagEnumeration.Refresh1
       propItem.Property.Comment = PropertyComments.Activity_Key_Color
-      propItem = propGrid.AppendProperty(activityCategory, property_type.number, _
+      propItem = propGrid.AppendProperty(activityCategory, 5, _
                                          Constants.VerticalSpacing, Me, "VerticalSpacing")
       propItem.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
       propItem.Property.Tag = PropertyTagEnumeration.Refresh1

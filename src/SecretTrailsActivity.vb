@@ -4,7 +4,7 @@ Imports VisualHint.SmartPropertyGrid
 Imports ZallaLor.VocabularyWF4.Enumerations
 Imports ZallaLor.VocabularyWF4.PropertyEditors
 Imports System.Xml.XPath
-Imports ZallaLor.VocabularyWF4.EventArgs
+Imports ZallaLor.VocabularyWF4.Events
 Imports System.Xml
 
 Public Class SecretTrailsActivity : Inherits WordlistActivity
@@ -818,7 +818,7 @@ Public Class SecretTrailsActivity : Inherits WordlistActivity
         Dim badWordsFound As Integer
 
         For Each trail As SecretTrail In m_MySecretTrails
-            badWordsFound = trail.BadWordCheck
+            badWordsFound += trail.BadWordCheck
         Next
 
         Utilities.ShowBadWordsMessage(badWordsFound)

@@ -155,7 +155,7 @@ Public Class SentenceFinishersActivity
 
 #Region " Shared Activity Properties "
 
-    Public Overrides Sub GetProperties(ByVal propGrid As PropertyGrid)
+    Public Overrides Sub GetProperties(ByVal propGrid As VisualHint.SmartPropertyGrid.PropertyGrid)
 
         If propGrid Is Nothing Then
             Throw New ArgumentNullException("propGrid")

@@ -118,37 +118,37 @@ Public Class SentenceSpellingActivity
 
         propGrid = GetInitialProperties(propGrid)
 
-        category = propGrid.AppendRootCategory(PropertyCategories.Activity, "Activity")
+        category = propGrid.AppendRootCategory(1, "Activity")
 
-        propEnum = propGrid.AppendProperty(category, PropertyTypes.IntegerDisplay, "Maximum Sentences", Me, "MaximumSentences", "")
+        propEnum = propGrid.AppendProperty(category, 4, "Maximum Sentences", Me, "MaximumSentences", "")
         propEnum.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         propEnum.Property.Tag = PropertyTagEnumeration.Generate
         propEnum.Property.Comment = "Sets the maximum number of sentences to use in the activity. Range 1 to 100."
 
-        propEnum = propGrid.AppendProperty(category, PropertyTypes.BooleanDisplay, "Randomized", Me, "Randomized", "")
+        propEnum = propGrid.AppendProperty(category, 2, "Randomized", Me, "Randomized", "")
         propEnum.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
         propEnum.Property.Value.Look = New PropertyCheckboxLook()
         propEnum.Property.Tag = PropertyTagEnumeration.Generate
         propEnum.Property.Comment = "Indicates whether the sentences in the activity are randomized or in the original order."
 
-        propEnum = propGrid.AppendProperty(category, PropertyTypes.Font, "Font", Me, "TextFont", "", New PropertyHideAttribute("GdiCharSet"), New PropertyHideAttribute("GdiVerticalFont"), New PropertyHideAttribute("Strikeout"), New PropertyHideAttribute("Unit"))
+        propEnum = propGrid.AppendProperty(category, 1, "Font", Me, "TextFont", "", New PropertyHideAttribute("GdiCharSet"), New PropertyHideAttribute("GdiVerticalFont"), New PropertyHideAttribute("Strikeout"), New PropertyHideAttribute("Unit"))
         propEnum.Property.Tag = PropertyTagEnumeration.Refresh1
         propEnum.Property.Comment = "The font used to display the questions. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
 
-        propEnum = propGrid.AppendProperty(category, PropertyTypes.Color, "Color", Me, "TextColor", "")
+        propEnum = propGrid.AppendProperty(category, 1, "Color", Me, "TextColor", "")
         propEnum.Property.Tag = PropertyTagEnumeration.Refresh1
         propEnum.Property.Comment = "Specifies the color used to display the activity text. Press the ellipsis button to display the color selection dialog."
 
-        propEnum = propGrid.AppendProperty(category, PropertyTypes.Color, "Key Color", Me, "KeyColor", "")
+        propEnum = propGrid.AppendProperty(category, 1, "Key Color", Me, "KeyColor", "")
         propEnum.Property.Tag = PropertyTagEnumeration.Refresh1
         propEnum.Property.Comment = "Specifies the color used to display the answer key. Press the ellipsis button to display the color selection dialog."
 
-        propEnum = propGrid.AppendProperty(category, PropertyTypes.IntegerDisplay, "Vertical Spacing", Me, "VerticalSpacing", "")
+        propEnum = propGrid.AppendProperty(category, 5, "Vertical Spacing", Me, "VerticalSpacing", "")
         propEnum.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         propEnum.Property.Tag = PropertyTagEnumeration.Generate
         propEnum.Property.Comment = "Specifies the spacing between the questions. Valid values: 0 to 100"
 
-        propEnum = propGrid.AppendProperty(category, PropertyTypes.IntegerDisplay, "Number of Spelling Errors", Me, "NumberOfSpellingMistakes", "")
+        propEnum = propGrid.AppendProperty(category, 4, "Number of Spelling Errors", Me, "NumberOfSpellingMistakes", "")
         propEnum.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         propEnum.Property.Tag = PropertyTagEnumeration.Generate
         propEnum.Property.Comment = "Sets the number of incorrectly spelled words in each sentence. Range 1 to 4."

@@ -518,7 +518,7 @@ Public Class ShortAnswerActivity
 
         itemCount = Me.ActivityDataTable.Cells.Count
 
-        Dim p As Page
+        Dim p As Table
         availableHeight = currentTable.Height
         top = currentTable.Top
 

@@ -116,7 +116,7 @@ Public Class SpellingActivity
     End Property
 
 
-    Public Overrides Sub GetProperties(ByVal propGrid As PropertyGrid)
+    Public Overrides Sub GetProperties(ByVal propGrid As VisualHint.SmartPropertyGrid.PropertyGrid)
 
         If propGrid Is Nothing Then Throw New ArgumentNullException("propGrid")
 

@@ -4,7 +4,7 @@ Imports VisualHint.SmartPropertyGrid
 Imports System.Drawing.Text
 Imports dbAutoTrack.PDFWriter.Graphics
 Imports ZallaLor.VocabularyWF4.PropertyEditors
-Imports ZallaLor.VocabularyWF4.EventArgs
+Imports ZallaLor.VocabularyWF4.Events
 Imports ZallaLor.VocabularyWF4.MyCollections
 Imports System.Xml.XPath
 
@@ -135,22 +135,22 @@ Public Class SpellingTextActivity
         propGrid = GetInitialProperties(propGrid)
 
         ' Append root category of TextActivity-specific properties
-        root = propGrid.AppendRootCategory(PropertyCategory.Activity, "Activity")
+        root = propGrid.AppendRootCategory(1, "Activity")
 
         ' Add Text Editor option
-        pe = propGrid.AppendProperty(root, PropertyType.String, "Text Editor", Me, "TextEditor", "")
+        pe = propGrid.AppendProperty(root, 7, "Text Editor", Me, "TextEditor", "")
         pe.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         pe.Property.Tag = PropertyTagEnumeration.Refresh1
         pe.Property.Comment = "Edit and format the text. Press the ellipsis button to open the editor."
 
         ' Add vertical spacing option
-        pe = propGrid.AppendProperty(root, PropertyType.Int, "Vertical Spacing", Me, "VerticalSpacing", "")
+        pe = propGrid.AppendProperty(root, 5, "Vertical Spacing", Me, "VerticalSpacing", "")
         pe.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         pe.Property.Tag = PropertyTagEnumeration.Refresh1
         pe.Property.Comment = "Specifies the spacing between the lines. Valid values: 0 to 100"
 
         ' Add key font option
-        pe = propGrid.AppendProperty(root, PropertyType.Font, "Key Font", Me, "KeyFont", "", _
+        pe = propGrid.AppendProperty(root, 1, "Key Font", Me, "KeyFont", "", _
                                      New PropertyHideAttribute("GdiCharSet"), _
                                      New PropertyHideAttribute("GdiVerticalFont"), _
                                      New PropertyHideAttribute("Strikeout"), _
@@ -159,12 +159,12 @@ Public Class SpellingTextActivity
         pe.Property.Comment = "The font used to display the answer key. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
 
         ' Add key color option
-        pe = propGrid.AppendProperty(root, PropertyType.Color, "Key Color", Me, "KeyColor", "")
+        pe = propGrid.AppendProperty(root, 1, "Key Color", Me, "KeyColor", "")
         pe.Property.Tag = PropertyTagEnumeration.Refresh2
         pe.Property.Comment = "Specifies the color used to display the answer key. Press the ellipsis button to display the color selection dialog."
 
         ' Add bottom padding option
-        pe = propGrid.AppendProperty(root, PropertyType.Int, "Bottom Padding", Me, "BottomPadding", "")
+        pe = propGrid.AppendProperty(root, 5, "Bottom Padding", Me, "BottomPadding", "")
         pe.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         pe.Property.Tag = PropertyTagEnumeration.Refresh1
         pe.Property.Comment = "Sets the padding between the text and answer bank in hundredths of an inch. Range 5 to 400."

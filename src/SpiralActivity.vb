@@ -4,7 +4,7 @@ Imports System.ComponentModel
 Imports System.Windows.Forms
 Imports VisualHint.SmartPropertyGrid
 Imports ZallaLor.VocabularyWF4.MyCollections
-Imports ZallaLor.VocabularyWF4.EventArgs
+Imports ZallaLor.VocabularyWF4.Events
 
 Imports dbAutoTrack.PDFWriter.Graphics
 Imports System.Diagnostics.CodeAnalysis

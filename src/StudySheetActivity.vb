@@ -125,29 +125,29 @@ Public Class StudySheetActivity
         propGrid = MyBase.GetInitialProperties(propGrid)
 
         'Activity Options
-        category = propGrid.AppendRootCategory(PropertyCategoryImportance.[Default], "Activity")
+        category = propGrid.AppendRootCategory(1, "Activity")
 
-        element = propGrid.AppendProperty(category, PropertyImportance.Important, "Maximum Words", Me, "MaximumWords")
+        element = propGrid.AppendProperty(category, 4, "Maximum Words", Me, "MaximumWords")
         element.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         ' MaximumWords and Randomized are tagged Generate and feed AcquireMaximumWords and
         ' IsRandomized. The display settings below are tagged Refresh1.
         element.Property.Tag = PropertyTagEnumeration.Generate
         element.Property.Comment = "Sets the maximum number of words to use in the activity. Range 5 to 200."
 
-        element = propGrid.AppendProperty(category, PropertyImportance.Important, "Randomized", Me, "Randomized")
+        element = propGrid.AppendProperty(category, 2, "Randomized", Me, "Randomized")
         element.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
         element.Property.Value.Look = New PropertyCheckboxLook()
         element.Property.Tag = PropertyTagEnumeration.Generate
         element.Property.Comment = "Determines whether the words in the activity are randomized or in the original word list order."
 
 
-        element = propGrid.AppendProperty(category, PropertyImportance.Important, "Show Clues", Me, "ShowClues")
+        element = propGrid.AppendProperty(category, 2, "Show Clues", Me, "ShowClues")
         element.Property.Feel = propGrid.GetRegisteredFeel("checkbox")
         element.Property.Value.Look = New PropertyCheckboxLook()
         element.Property.Tag = PropertyTagEnumeration.Refresh1
         element.Property.Comment = "Determines whether the clue for each word is also displayed."
 
-        element = propGrid.AppendProperty(category, PropertyImportance.Important, "Font", Me, "TextFont", _
+        element = propGrid.AppendProperty(category, 1, "Font", Me, "TextFont", _
                                                                 "", New PropertyHideAttribute() {New PropertyHideAttribute("GdiCharSet"), _
                                                                                                  New PropertyHideAttribute("GdiVerticalFont"), _
                                                                                                  New PropertyHideAttribute("Strikeout"), _
@@ -156,17 +156,17 @@ Public Class StudySheetActivity
         element.Property.Comment = "The font used to display the activity text. Press the ellipsis button to display the font selection dialog. Maximum font size is 144 points."
 
 
-        element = propGrid.AppendProperty(category, PropertyImportance.Important, "Color", Me, "TextColor")
+        element = propGrid.AppendProperty(category, 1, "Color", Me, "TextColor")
         element.Property.Tag = PropertyTagEnumeration.Refresh1
         element.Property.Comment = "Specifies the color used to display the activity text. Press the ellipsis button to display the color selection dialog."
 
 
-        element = propGrid.AppendProperty(category, PropertyImportance.Important, "Word Case", Me, "TextCase")
+        element = propGrid.AppendProperty(category, 1, "Word Case", Me, "TextCase")
         element.Property.Feel = propGrid.GetRegisteredFeel("list")
         element.Property.Comment = "Specifies the case the words are displayed in."
         element.Property.Tag = PropertyTagEnumeration.Refresh1
 
-        element = propGrid.AppendProperty(category, PropertyImportance.Important, "Columns", Me, "Columns")
+        element = propGrid.AppendProperty(category, 3, "Columns", Me, "Columns")
         element.Property.Feel = propGrid.GetRegisteredFeel("radiobutton")
         element.Property.Value.Look = New PropertyRadioButtonLook()
         ' One row per option, so each radio button gets its own line.
@@ -174,7 +174,7 @@ Public Class StudySheetActivity
         element.Property.Comment = "Specifies the number of columns."
         element.Property.Tag = PropertyTagEnumeration.Refresh1
 
-        element = propGrid.AppendProperty(category, PropertyImportance.Important, "Vertical Spacing", Me, "VerticalSpacing")
+        element = propGrid.AppendProperty(category, 5, "Vertical Spacing", Me, "VerticalSpacing")
         element.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         element.Property.Tag = PropertyTagEnumeration.Refresh1
         element.Property.Comment = "Specifies the spacing between the questions. Valid values: 0 to 100"

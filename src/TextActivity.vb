@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Text
 Imports System.Xml.XPath
 Imports ZallaLor.VocabularyWF4.DataMethods
-Imports ZallaLor.VocabularyWF4.EventArgs
+Imports ZallaLor.VocabularyWF4.Events
 
 ''' <summary>
 ''' Base for activities built on one reading passage. It owns the display and the rich text

@@ -2,6 +2,16 @@ Imports System.ComponentModel.Design
 Imports System.Drawing.Design
 Imports VisualHint.SmartPropertyGrid
 
+''' <summary>
+''' Property ids of the title group rows (see PropertyIdEnumeration): categories and plain rows
+''' are General, the Visible rows CheckBox.
+''' </summary>
+Friend Module TitleGroupPropertyIds
+    Public Const BasicImageLook As Integer = PropertyIdEnumeration.General
+    Public Const BasicEditLook As Integer = PropertyIdEnumeration.General
+    Public Const CheckLook As Integer = PropertyIdEnumeration.CheckBox
+End Module
+
 #Region "TitleGroup Classes"
 
 #Region "Header Classes"

@@ -147,7 +147,7 @@ Public Class TitleGroup
             ' right. SetupFields repeats this calculation, so the two must stay in step.
             If Me.Picture.Visible Then
                 labelWidth = width - Me.Picture.Width - 10
-                If Me.Picture.Align = enpAlign.Left Then
+                If Me.Picture.Align = AlignmentEnumeration.Left Then
                     textLeft = left + Me.Picture.Width + 10
                 Else
                     textLeft = left
@@ -324,11 +324,11 @@ Public Class TitleGroup
 
             ' A right-aligned picture ends flush with the right edge of the given width.
             If objProperties.Picture.PictureAlign = AlignmentEnumeration.Right Then
-                Me.Picture.Align = enpAlign.Right
+                Me.Picture.Align = AlignmentEnumeration.Right
                 Me.Picture.Left = left + width - Me.Picture.Width
                 Me.Picture.Top = top
             Else
-                Me.Picture.Align = enpAlign.Left
+                Me.Picture.Align = AlignmentEnumeration.Left
                 Me.Picture.Left = left
                 Me.Picture.Top = top
             End If
@@ -424,7 +424,7 @@ Public Class TitleGroup
         Dim labelWidth As Integer
         If Me.Picture.Visible = True Then
             labelWidth = width - Me.Picture.Width - 10
-            If Me.Picture.Align = enpAlign.Left Then
+            If Me.Picture.Align = AlignmentEnumeration.Left Then
                 textLeft = left + Me.Picture.Width + 10
             Else
                 textLeft = left

@@ -1,4 +1,4 @@
-Imports ZallaLor.VocabularyWF4.EventArgs
+Imports ZallaLor.VocabularyWF4.Events
 Imports VisualHint.SmartPropertyGrid
 
 Public Class TitleGroupPropertyGrid

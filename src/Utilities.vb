@@ -839,7 +839,7 @@ Module Utilities
 	''' <returns>Returns an image</returns>
 	Public Function SetImageOpacity(ByVal img As Image, ByVal opacity As Single) As Image
 		Dim ReturnImage As Bitmap
-		Dim ImageGraphics As Graphics
+		Dim ImageGraphics As System.Drawing.Graphics
 		Dim ImageAttributes As ImageAttributes
 		Dim ImageMatrix As ColorMatrix
 		Dim ImageRectangle As Rectangle
@@ -851,7 +851,7 @@ Module Utilities
 		' The result is a new bitmap of the same size, owned by the caller. The source image is
 		' not changed or disposed.
 		ReturnImage = New Bitmap(img.Width, img.Height)
-		ImageGraphics = Graphics.FromImage(ReturnImage)
+		ImageGraphics = System.Drawing.Graphics.FromImage(ReturnImage)
 
 		'Make the matrix
 		ImageMatrix = New ColorMatrix

@@ -47,12 +47,12 @@ Public Class WordCountsActivity
         Dim FolderCategory As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
         Dim PropertyEnumerator As VisualHint.SmartPropertyGrid.PropertyEnumerator = Nothing
         propGrid = GetInitialProperties(propGrid)
-        FolderCategory = propGrid.AppendRootCategory(PropertyCategoryEnumeration.Custom, "Activity")
-        PropertyEnumerator = propGrid.AppendProperty(FolderCategory, PropertyTypeEnumeration.CustomEditor, "Text Editor", Me, "TextEditor", "")
+        FolderCategory = propGrid.AppendRootCategory(1, "Activity")
+        PropertyEnumerator = propGrid.AppendProperty(FolderCategory, 7, "Text Editor", Me, "TextEditor", "")
         PropertyEnumerator.Property.Feel = propGrid.GetRegisteredFeel("editbutton")
         PropertyEnumerator.Property.Tag = PropertyTagEnumeration.Refresh1
         PropertyEnumerator.Property.Comment = "Edit and format the text. Press the ellipsis button to open the editor."
-        PropertyEnumerator = propGrid.AppendProperty(FolderCategory, PropertyTypeEnumeration.Integer, "Vertical Spacing", Me, "VerticalSpacing", "")
+        PropertyEnumerator = propGrid.AppendProperty(FolderCategory, 5, "Vertical Spacing", Me, "VerticalSpacing", "")
         PropertyEnumerator.Property.Feel = propGrid.GetRegisteredFeel("editupdown")
         PropertyEnumerator.Property.Tag = PropertyTagEnumeration.Refresh1
         PropertyEnumerator.Property.Comment = "Specifies the spacing between the lines. Valid values: 0 to 100"

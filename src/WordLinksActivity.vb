@@ -183,7 +183,7 @@ Public Class WordLinksActivity
 
 #Region "SetupProperties"
 
-	Public Overrides Sub GetProperties(ByVal propGrid As PropertyGrid)
+	Public Overrides Sub GetProperties(ByVal propGrid As VisualHint.SmartPropertyGrid.PropertyGrid)
 		If propGrid Is Nothing Then
 			Throw New ArgumentNullException("propGrid")
 		End If

@@ -1,7 +1,7 @@
 Option Explicit On
 Option Strict On
 
-Imports ZallaLor.VocabularyWF4.EventArgs
+Imports ZallaLor.VocabularyWF4.Events
 
 
 Imports System.IO
@@ -202,7 +202,7 @@ Public Class WordSearchActivity
 
     End Sub
 
-    Private Sub OnEdit(ByVal sender As Object, ByVal e As EventArgs.EditEventArgs)
+    Private Sub OnEdit(ByVal sender As Object, ByVal e As Events.EditEventArgs)
         If e.PropertyId = PropertyIdEnumeration.EditButton Then
             Using frmBadWordOptions As New FormBadWordOptions()
                 Dim result As DialogResult = frmBadWordOptions.ShowDialog()

@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports System.Drawing.Printing
 
-Namespace EventArgs
+Namespace Events
 ''' <summary>
 ''' Carries no data; use it where a handler needs only the notification.
 ''' </summary>
@@ -54,4 +54,10 @@ Public Class RefreshEventArgs
     End Sub
 
 End Class
+''' <summary>
+''' Refresh levels passed to RefreshEventArgs; level 1 lays the document out again.
+''' </summary>
+Public Enum RefreshLevelEnumerations
+    Level1Refresh = 1
+End Enum
 End Namespace

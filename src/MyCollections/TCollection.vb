@@ -34,7 +34,7 @@ Public Class TCollection(Of TGenericType)
     ''' element through reflection and converts it to a string. The first match wins, and elements
     ''' without Key are skipped. Returns Nothing when there is no match.
     ''' </summary>
-    Public Default ReadOnly Property Item(ByVal key As String) As TGenericType
+    Public Default Overloads ReadOnly Property Item(ByVal key As String) As TGenericType
         Get
             ' In Visual Basic an empty string also equals Nothing, so an empty key returns
             ' Nothing.

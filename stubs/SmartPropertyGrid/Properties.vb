@@ -199,10 +199,10 @@ Namespace Global.VisualHint.SmartPropertyGrid
         ''' <summary>The texts shown for the row's values: those given by PropertyValueDisplayedAs,
         ''' else the converter's.</summary>
         Public Function GetDisplayedValues() As String()
-            Dim values = ValueList()
+            Dim values = ValueList(), names = Labels()
             Dim result(values.Length - 1) As String
             For i = 0 To values.Length - 1
-                result(i) = ToText(values(i))
+                result(i) = If(names IsNot Nothing AndAlso i < names.Length, names(i), ToText(values(i), Nothing))
             Next
             Return result
         End Function
@@ -213,8 +213,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
             Return shown(0).Values.Skip(If(_owner.IsChild, 1, 0)).ToArray()
         End Function
 
-        Friend Function ToText(ByVal value As Object) As String
-            Dim names = Labels()
+        Friend Function ToText(ByVal value As Object, ByVal names As String()) As String
             If names IsNot Nothing Then
                 Dim i = Array.IndexOf(ValueList(), value)
                 If i >= 0 AndAlso i < names.Length Then Return names(i)
@@ -229,7 +228,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
 
         Friend ReadOnly Property Text As String
             Get
-                Return ToText(Current)
+                Return ToText(Current, Labels())
             End Get
         End Property
 
@@ -310,14 +309,6 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Public Shared Operator <>(ByVal a As PropertyEnumerator, ByVal b As PropertyEnumerator) As Boolean
             Return Not a = b
         End Operator
-
-        Public Overrides Function Equals(ByVal obj As Object) As Boolean
-            Return Me = TryCast(obj, PropertyEnumerator)
-        End Function
-
-        Public Overrides Function GetHashCode() As Integer
-            Return _list.GetHashCode() Xor _index
-        End Function
     End Class
 
     ''' <summary>How a value is edited; got by name from PropertyGrid.GetRegisteredFeel.</summary>

@@ -232,7 +232,6 @@ Namespace Global.VisualHint.SmartPropertyGrid
         ''' row builds a new value for its parent) and raises OnPropertyChanged.</summary>
         Friend Sub SetValue(ByVal p As [Property], ByVal value As Object)
             If Not p.Value.IsValid(value) Then
-                Beep()
                 DirectCast(p.Row, RowControl).ShowValue()
                 Return
             End If
@@ -283,7 +282,6 @@ Namespace Global.VisualHint.SmartPropertyGrid
                 Dim value = p.Value.Parse(e.Value)
                 If Not Equals(value, p.Value.Current) Then SetValue(p, value)
             Catch ex As Exception
-                Beep()
             End Try
             If p.Row IsNot Nothing AndAlso Not p.Row.IsDisposed Then DirectCast(p.Row, RowControl).ShowValue()
         End Sub
@@ -299,10 +297,6 @@ Namespace Global.VisualHint.SmartPropertyGrid
 
         ''' <summary>Called when an arrow of an up-down row is pressed, before the value changes.</summary>
         Protected Overridable Sub OnPropertyUpDown(ByVal e As PropertyUpDownEventArgs)
-        End Sub
-
-        Private Shared Sub Beep()
-            Media.SystemSounds.Beep.Play()
         End Sub
 
 #End Region
@@ -321,7 +315,8 @@ Namespace Global.VisualHint.SmartPropertyGrid
                 BackColor = _grid.GridBackColor
                 Dim shown As New HashSet(Of [Property])(_grid.AllRows(True))
                 Dim y = AutoScrollPosition.Y
-                Dim width = ClientSize.Width
+                Dim total = shown.Sum(Function(p) _grid.LineHeight * p.HeightMultiplier)
+                Dim width = Me.Width - If(total > Height, SystemInformation.VerticalScrollBarWidth, 0)
                 For Each p In _grid.AllRows()
                     Dim row = DirectCast(p.Row, RowControl)
                     If row Is Nothing Then Continue For

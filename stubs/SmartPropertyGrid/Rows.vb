@@ -15,9 +15,9 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Private _updating As Boolean
         Private _box As TextBox
         Private _combo As ComboBox
-        Private _check As CheckBox
+        Private ReadOnly _checks As New List(Of CheckBox)
         Private ReadOnly _radios As New List(Of RadioButton)
-        Private ReadOnly _buttons As New List(Of Button)
+        Private ReadOnly _buttons As New List(Of GlyphButton)
         Private _swatch As UITypeEditor
 
         Public Sub New(ByVal grid As PropertyGrid, ByVal p As [Property])
@@ -59,7 +59,7 @@ Namespace Global.VisualHint.SmartPropertyGrid
             Next
             _box = Nothing
             _combo = Nothing
-            _check = Nothing
+            _checks.Clear()
             _radios.Clear()
             _buttons.Clear()
             _swatch = Nothing
@@ -68,9 +68,16 @@ Namespace Global.VisualHint.SmartPropertyGrid
             Dim feelName = Feel(), lk = Look(), values = _p.Value.GetDisplayedValues(), type = _p.Value.ValueType
             Dim context As New EditorContext(_grid, _p)
             Dim editor = _p.Value.ModalEditor(context)
-            If TypeOf lk Is PropertyCheckboxLook OrElse feelName = "checkbox" Then
-                _check = New CheckBox()
-                AddHandler _check.CheckedChanged, Sub() If Not _updating Then Commit(_p.Value.ValueList()(If(_check.Checked, 0, 1)))
+            If (TypeOf lk Is PropertyCheckboxLook OrElse feelName = "checkbox") AndAlso type Is GetType(Boolean) Then
+                _checks.Add(New CheckBox())
+                AddHandler _checks(0).CheckedChanged, Sub() If Not _updating Then Commit(_checks(0).Checked)
+            ElseIf (TypeOf lk Is PropertyCheckboxLook OrElse feelName = "checkbox") AndAlso type.IsEnum Then
+                ' One check box per flag of the enum; the value is the flags ticked.
+                For i = 0 To values.Length - 1
+                    Dim c As New CheckBox With {.Text = values(i)}
+                    AddHandler c.CheckedChanged, Sub() If Not _updating Then Commit(CheckedFlags())
+                    _checks.Add(c)
+                Next
             ElseIf (TypeOf lk Is PropertyRadioButtonLook OrElse feelName = "radiobutton") AndAlso values.Length > 0 Then
                 For i = 0 To values.Length - 1
                     Dim index = i
@@ -101,13 +108,13 @@ Namespace Global.VisualHint.SmartPropertyGrid
                                              End Sub
                     For Each b In {PropertyUpDownEventArgs.UpDownButtons.Up, PropertyUpDownEventArgs.UpDownButtons.Down}
                         Dim button = b
-                        AddButton(New ArrowButton With {.Down = (b = PropertyUpDownEventArgs.UpDownButtons.Down)}, Sub() _grid.UpDown(_p, button, _box.Text))
+                        AddButton(New GlyphButton With {.Glyph = If(b = PropertyUpDownEventArgs.UpDownButtons.Down, 2, 1)}, Sub() _grid.UpDown(_p, button, _box.Text))
                     Next
                 End If
             End If
-            If feelName = "editbutton" OrElse editor IsNot Nothing Then AddButton(New Button With {.Text = "..."}, Sub() _grid.ButtonClicked(_p))
+            If feelName = "editbutton" OrElse editor IsNot Nothing Then AddButton(New GlyphButton(), Sub() _grid.ButtonClicked(_p))
             If editor IsNot Nothing AndAlso editor.GetPaintValueSupported(context) Then _swatch = editor
-            For Each c As Control In New Control() {_box, _combo, _check}.Concat(_radios).Concat(_buttons)
+            For Each c As Control In New Control() {_box, _combo}.Concat(_checks).Concat(_radios).Concat(_buttons)
                 If c Is Nothing Then Continue For
                 If Not TypeOf c Is Button Then
                     c.BackColor = _grid.GridBackColor
@@ -120,8 +127,16 @@ Namespace Global.VisualHint.SmartPropertyGrid
             PerformLayout()
         End Sub
 
-        Private Sub AddButton(ByVal b As Button, ByVal click As Action)
-            b.FlatStyle = FlatStyle.System
+        Private Function CheckedFlags() As Object
+            Dim flags = _p.Value.ValueList(), sum As Long = 0
+            For i = 0 To _checks.Count - 1
+                If _checks(i).Checked Then sum = sum Or Convert.ToInt64(flags(i))
+            Next
+            Return [Enum].ToObject(_p.Value.ValueType, sum)
+        End Function
+
+        Private Sub AddButton(ByVal b As GlyphButton, ByVal click As Action)
+            b.BackColor = SystemColors.Control
             AddHandler b.Click, Sub() click()
             _buttons.Add(b)
         End Sub
@@ -144,7 +159,6 @@ Namespace Global.VisualHint.SmartPropertyGrid
             Try
                 value = _p.Value.Parse(text)
             Catch ex As Exception
-                Media.SystemSounds.Beep.Play()
                 ShowValue()
                 Return
             End Try
@@ -167,9 +181,14 @@ Namespace Global.VisualHint.SmartPropertyGrid
                 If _combo IsNot Nothing Then
                     If _combo.DropDownStyle = ComboBoxStyle.DropDownList Then _combo.SelectedIndex = index Else _combo.Text = text
                 End If
-                If _check IsNot Nothing Then
-                    _check.Checked = (index = 0)
-                    _check.Text = text
+                If _checks.Count = 1 AndAlso _p.Value.ValueType Is GetType(Boolean) Then
+                    _checks(0).Checked = CBool(_p.Value.Current)
+                    _checks(0).Text = text
+                Else
+                    Dim flags = _p.Value.ValueList()
+                    For i = 0 To _checks.Count - 1
+                        _checks(i).Checked = (Convert.ToInt64(_p.Value.Current) And Convert.ToInt64(flags(i))) <> 0
+                    Next
                 End If
                 For i = 0 To _radios.Count - 1
                     _radios(i).Checked = (i = index)
@@ -184,9 +203,9 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
             Dim h = _grid.LineHeight, x = ValueX + 3, right = Width - 1
             For Each b In _buttons.AsEnumerable().Reverse()
-                If TypeOf b Is ArrowButton Then
-                    b.SetBounds(right - 16, If(DirectCast(b, ArrowButton).Down, h \ 2, 1), 16, h \ 2 - 1)
-                    If DirectCast(b, ArrowButton).Down Then Continue For
+                If b.Glyph > 0 Then
+                    b.SetBounds(right - 16, If(b.Glyph = 2, h \ 2, 1), 16, h \ 2 - 1)
+                    If b.Glyph = 2 Then Continue For
                     right -= 17
                 Else
                     b.SetBounds(right - 22, 1, 22, h - 3)
@@ -196,9 +215,10 @@ Namespace Global.VisualHint.SmartPropertyGrid
             If _swatch IsNot Nothing Then x += 24
             If _box IsNot Nothing Then _box.SetBounds(x, (h - _box.Height) \ 2, right - x - 1, _box.Height)
             If _combo IsNot Nothing Then _combo.SetBounds(x - 2, (h - _combo.Height) \ 2, right - x + 2, _combo.Height)
-            If _check IsNot Nothing Then _check.SetBounds(x, 1, right - x, h - 3)
-            For i = 0 To _radios.Count - 1
-                _radios(i).SetBounds(x, i * h + 1, right - x, h - 3)
+            For Each list As IList(Of ButtonBase) In {_checks.Cast(Of ButtonBase)().ToList(), _radios.Cast(Of ButtonBase)().ToList()}
+                For i = 0 To list.Count - 1
+                    list(i).SetBounds(x, i * h + 1, right - x, h - 3)
+                Next
             Next
             MyBase.OnLayout(e)
         End Sub
@@ -252,19 +272,31 @@ Namespace Global.VisualHint.SmartPropertyGrid
             If _p.Children.Count > 0 Then Toggle()
         End Sub
 
+        Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
+            MyBase.OnMouseWheel(e)
+            Dim panel = DirectCast(Parent, ScrollableControl)
+            panel.AutoScrollPosition = New Point(0, -panel.AutoScrollPosition.Y - e.Delta \ 120 * 3 * _grid.LineHeight)
+        End Sub
+
         Private Sub Toggle()
             _grid.ExpandProperty(_grid.EnumeratorOf(_p), Not _p.IsExpanded)
         End Sub
 
-        ''' <summary>A small arrow button of an up-down row.</summary>
-        Private Class ArrowButton
+        ''' <summary>A small button showing an ellipsis (Glyph 0), an up (1) or a down (2) arrow.</summary>
+        Private Class GlyphButton
             Inherits Button
-            Public Down As Boolean
+            Public Glyph As Integer
 
             Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
                 MyBase.OnPaint(e)
-                Dim cx = Width \ 2, cy = Height \ 2, d = If(Down, 2, -2)
-                e.Graphics.FillPolygon(Brushes.Black, New Point() {New Point(cx - 3, cy - d \ 2), New Point(cx + 4, cy - d \ 2), New Point(cx, cy + d)})
+                Dim cx = Width \ 2, cy = Height \ 2, d = If(Glyph = 2, 2, -2)
+                If Glyph = 0 Then
+                    For i = -1 To 1
+                        e.Graphics.FillRectangle(Brushes.Black, cx + i * 4 - 1, cy + 2, 2, 2)
+                    Next
+                Else
+                    e.Graphics.FillPolygon(Brushes.Black, New Point() {New Point(cx - 3, cy - d \ 2), New Point(cx + 4, cy - d \ 2), New Point(cx, cy + d)})
+                End If
             End Sub
         End Class
     End Class

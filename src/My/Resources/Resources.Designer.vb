@@ -1364,6 +1364,12 @@ Namespace My.Resources
                 Return CType(obj, System.Drawing.Bitmap)
             End Get
         End Property
+        Friend ReadOnly Property titleschoolhouseonline2() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("titleschoolhouseonline2", resourceCulture)
+                Return CType(obj, System.Drawing.Bitmap)
+            End Get
+        End Property
         Friend ReadOnly Property titlezentato() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("titlezentato", resourceCulture)
