@@ -39,8 +39,9 @@ Public Module RichTextUtilities
   ''' <summary>
   ''' Breaks the characters into lines no wider than width, wrapping between words. Character Left
   ''' is relative to the line, and each line is as high as its tallest font; callers set each
-  ''' line's Left and Top. A line break, or the space where a line wraps, is not put on any line,
-  ''' so every line but the last stands for exactly one character that is not on it. With
+  ''' line's Left and Top. Every character but other control characters is put on a line, in text
+  ''' order: spaces stay at the end of the line they follow and a line break ends its line, so
+  ''' callers can walk the lines in step with the text (the cryptogram key does). With
   ''' useKerning, kerning is added after every character. A word longer than a line is split.
   ''' </summary>
   Public Function GetRichTextLines(ByVal richText As RichText, ByVal width As Single, ByVal useKerning As Boolean, ByVal kerning As Integer) As RichTextLineCollection
@@ -56,7 +57,8 @@ Public Module RichTextUtilities
       Select Case AscW(myCharacter.Text)
         Case 10, 13
           lineRight = PlaceWord(word, wordWidth, line, lines, lineRight, width, spacing)
-          line.Height = Math.Max(line.Height, myCharacter.Font.Height)
+          myCharacter.Width = 0
+          AddToLine(myCharacter, line, lineRight, spacing)
           line = CloseLine(line, lines, width)
           lineRight = 0
         Case 9, 32
@@ -66,12 +68,7 @@ Public Module RichTextUtilities
           Else
             myCharacter.Width = MeasureCharacter("T", myCharacter.Font)
           End If
-          If lineRight + myCharacter.Width > width AndAlso line.Characters.Count > 0 Then
-            line = CloseLine(line, lines, width)
-            lineRight = 0
-          Else
-            lineRight = AddToLine(myCharacter, line, lineRight, spacing)
-          End If
+          lineRight = AddToLine(myCharacter, line, lineRight, spacing)
         Case Is < 32
           ' Other control characters take no room and are not drawn.
         Case Else
@@ -88,16 +85,13 @@ Public Module RichTextUtilities
   End Function
 
   ''' <summary>
-  ''' Puts the pending word on the line, or on a new line when it does not fit; a space ending the
-  ''' line it leaves is dropped. Returns the new right edge of the line.
+  ''' Puts the pending word on the line, or on a new line when it does not fit. Returns the new
+  ''' right edge of the line.
   ''' </summary>
   Private Function PlaceWord(ByVal word As List(Of RichTextCharacter), ByRef wordWidth As Integer, ByRef line As RichTextLine, _
                              ByVal lines As RichTextLineCollection, ByVal lineRight As Integer, ByVal width As Single, ByVal spacing As Integer) As Integer
     If word.Count = 0 Then Return lineRight
     If lineRight + wordWidth - spacing > width AndAlso line.Characters.Count > 0 Then
-      If line.Characters(line.Characters.Count - 1).Text = " " Then
-        line.Characters.RemoveAt(line.Characters.Count - 1)
-      End If
       line = CloseLine(line, lines, width)
       lineRight = 0
     End If
