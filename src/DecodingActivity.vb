@@ -301,7 +301,7 @@ Public Class DecodingActivity
     End Sub
 
     ''' <summary>
-    ''' One data cell per word: "question" holds the word in code, codes separated by spaces,
+    ''' One data cell per word: "question" holds the word in code, codes separated by two spaces,
     ''' and "answer" the word. Characters not in the decoder are kept as they are.
     ''' </summary>
     Private Sub GenerateActivityData()
@@ -320,7 +320,7 @@ Public Class DecodingActivity
             Next
             Dim cell As New Cell
             Dim label As New XLabel("question")
-            label.OriginalTextCase = String.Join(" ", codes)
+            label.OriginalTextCase = String.Join("  ", codes)
             label.Text = label.OriginalTextCase
             cell.Labels.Add(label)
             label = New XLabel("answer")
@@ -462,7 +462,7 @@ Public Class DecodingActivity
                 Dim question As New XLabel("question")
                 question.Text = StringUtilities.ApplyTextCase(dataCell.Labels("question").OriginalTextCase, Me.Decoder.KeyCase)
                 question.Width = StringUtilities.GetStringWidth(question.Text, Me.TextFont)
-                question.Left = cell.Left + numberWidth + 3
+                question.Left = cell.Left + numberWidth + 6
                 Dim answer As New XLabel("answer")
                 answer.Text = StringUtilities.ApplyTextCase(dataCell.Labels("answer").OriginalTextCase, Me.Decoder.SolutionCase)
                 answer.Answer = True
