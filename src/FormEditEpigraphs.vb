@@ -1008,7 +1008,7 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
                             Try
                                 e.Graphics.FillRectangle(New SolidBrush(Drawing.Color.LightGray), New Rectangle(colLefts(i), headerHeight, colWidths(i), rowHeight))
                                 e.Graphics.DrawRectangle(Pens.Black, New Rectangle(colLefts(i), headerHeight, colWidths(i), rowHeight))
-                                e.Graphics.DrawString(dgvc.HeaderText, dgvc.InheritedStyle.Font, New SolidBrush(dgvc.InheritedStyle.ForeColor), _
+                                e.Graphics.DrawString(dgvc.HeaderText, DataGridView1.ColumnHeadersDefaultCellStyle.Font, New SolidBrush(DataGridView1.ColumnHeadersDefaultCellStyle.ForeColor), _
                                     New RectangleF(colLefts(i), headerHeight, colWidths(i), rowHeight), m_StringFormat)
                                 i += 1
                             Catch ex As NullReferenceException

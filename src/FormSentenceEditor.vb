@@ -956,7 +956,7 @@ Public Class FormSentenceEditor
                         Try
                             e.Graphics.FillRectangle(New SolidBrush(Drawing.Color.LightGray), New Rectangle(CInt(columnPosition(i)), yOffset, CInt(columnWidth(i)), rowHeight))
                             e.Graphics.DrawRectangle(Pens.Black, New Rectangle(CInt(columnPosition(i)), yOffset, CInt(columnWidth(i)), rowHeight))
-                            e.Graphics.DrawString(gridColumn.HeaderText, gridColumn.InheritedStyle.Font, New SolidBrush(gridColumn.InheritedStyle.ForeColor), New RectangleF(CSng(columnPosition(i)), yOffset, CSng(columnWidth(i)), rowHeight), m_StringFormat)
+                            e.Graphics.DrawString(gridColumn.HeaderText, DataGridView1.ColumnHeadersDefaultCellStyle.Font, New SolidBrush(DataGridView1.ColumnHeadersDefaultCellStyle.ForeColor), New RectangleF(CSng(columnPosition(i)), yOffset, CSng(columnWidth(i)), rowHeight), m_StringFormat)
                             i += 1
                         Catch ex As NullReferenceException
                             ' surprised if this happens

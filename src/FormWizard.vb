@@ -1206,7 +1206,8 @@ Public Class FormWizard
 
                 Case "Text"
                     If RadioButtonSelectText.Checked Then
-                        _options.DataFilePath = CStr(ListBoxTextSelections.SelectedItem) & ".txt"
+                        ' The list shows the names with their extensions (.rtf or .txt).
+                        _options.DataFilePath = CStr(ListBoxTextSelections.SelectedItem)
                     Else
                         _options.DataFilePath = SaveTextFile(TextBoxTextSelectionName.Text.Trim())
                     End If
@@ -1222,8 +1223,9 @@ Public Class FormWizard
             ' Fixed value passed through to the options; it is not chosen in this wizard.
             _options.ShowWordBank = 2
 
-            Me.DialogResult = DialogResult.OK
+            ' Set before DialogResult: Mono closes the dialog as soon as DialogResult is set.
             m_Finished = True
+            Me.DialogResult = DialogResult.OK
             Me.Close()
         Finally
             Cursor.Current = Cursors.Default

@@ -1217,7 +1217,7 @@ Public Class FormWordlistEditor
             End Try
             Dim str As String = String.Empty
             Dim txt As String = String.Empty
-            Dim delimit(1) As String
+            Dim delimit(0) As String
             Dim words As String = String.Empty
             Dim count As Int32
             Dim lineCount As Int32
@@ -1273,7 +1273,7 @@ Public Class FormWordlistEditor
             Loop Until opening >= txt.Length
             DataGridView1.Rows.Clear()                                                  'Clear the grid
             Dim newRow As DataGridViewRow
-            ' If no token qualifies, the bound is still 1, so one row with an empty word is added.
+            ' If no token qualifies, the bound stays 0, so no row is added.
             For count = 0 To UBound(delimit) - 1                                        'Fill grid with words
                 newRow = New DataGridViewRow   'For every line in the wordlist
                 newRow.CreateCells(DataGridView1)
@@ -1403,8 +1403,8 @@ Public Class FormWordlistEditor
                                 New Rectangle(CType(headerBounds(x), Int32), top, CType(widthList(x), Int32), rowHeight))
                             e.Graphics.DrawRectangle(Pens.Black,
                                 New Rectangle(CType(headerBounds(x), Int32), top, CType(widthList(x), Int32), rowHeight))
-                            e.Graphics.DrawString(column.HeaderText, column.InheritedStyle.Font,
-                                New SolidBrush(column.InheritedStyle.ForeColor),
+                            e.Graphics.DrawString(column.HeaderText, DataGridView1.ColumnHeadersDefaultCellStyle.Font,
+                                New SolidBrush(DataGridView1.ColumnHeadersDefaultCellStyle.ForeColor),
                                 New RectangleF(CType(headerBounds(x), Int32), top, CType(widthList(x), Int32), rowHeight),
                                 m_StringFormat)
                             x += 1

@@ -476,21 +476,5 @@ Namespace Global.VisualHint.SmartPropertyGrid
         Public Property Value As String
     End Class
 
-    ''' <summary>Row ids the program passes to AppendRootCategory/AppendProperty, numbered like its
-    ''' own PropertyIdEnumeration (2 check box, 3 radio buttons, 4/5 up-down by 1/5, 7 text editor).</summary>
-    Public Enum PropertyType
-        Generic = 1
-        Color = 1
-        [Char] = 1
-        Font = 1
-        Bool = 2
-        [Boolean] = 2
-        SelectableList = 3
-        Numeric = 4
-        [Integer] = 5
-        Int = 5
-        [String] = 7
-        Composite = 7
-    End Enum
 
 End Namespace

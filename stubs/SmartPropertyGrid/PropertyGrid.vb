@@ -328,7 +328,8 @@ Namespace Global.VisualHint.SmartPropertyGrid
                     End If
                     row.Visible = show
                 Next
-                MyBase.OnLayout(e)
+                ' Mono's scroll bars fail (Value out of range) in a client smaller than a scroll bar.
+                If ClientSize.Width > SystemInformation.VerticalScrollBarWidth AndAlso ClientSize.Height > SystemInformation.HorizontalScrollBarHeight Then MyBase.OnLayout(e)
             End Sub
 
             Protected Overrides Sub OnResize(ByVal eventargs As System.EventArgs)

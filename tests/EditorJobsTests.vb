@@ -1,0 +1,576 @@
+Imports System.Reflection
+Imports System.Threading
+Imports Res = ZallaLor.VocabularyWF4.My.Resources.Resources
+
+''' <summary>
+''' Runs a job of the program on its own STA thread, as the user would start it, and answers the
+''' modal windows it opens (message boxes, file dialogs, the program's dialogs) in the order given.
+''' Needs a display (xvfb-run -a) and MONO_IOMAP=all under Mono.
+''' </summary>
+Public MustInherit Class UiJobTestBase
+
+    ''' <summary>
+    ''' Answers one modal window: Match picks the window, Act works it and returns False to be
+    ''' called again on the next tick (e.g. until a preview has drawn).
+    ''' </summary>
+    Protected NotInheritable Class Reply
+        Public Match As Func(Of Form, String, Boolean)
+        Public Act As Func(Of Form, Boolean)
+    End Class
+
+    ''' <summary>
+    ''' Runs job; each modal window it opens goes to the next reply if that reply matches, else it is
+    ''' cancelled and noted. Fails if a reply is left unused, the job throws, or it runs over 45 s.
+    ''' Returns "type: text" of every modal window seen.
+    ''' </summary>
+    Protected Shared Function RunJob(ByVal job As Action, ByVal ParamArray replies() As Reply) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim pending As New Queue(Of Reply)(replies)
+        Dim failure As Exception = Nothing
+        Dim timedOut As Boolean
+        Dim worker As New Thread(
+            Sub()
+                Dim handled As New List(Of Form)
+                Dim started As DateTime = DateTime.Now
+                Using timer As New System.Windows.Forms.Timer With {.Interval = 150}
+                    AddHandler timer.Tick,
+                        Sub()
+                            Dim open As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired).ToList
+                            If (DateTime.Now - started).TotalSeconds > 45 Then
+                                timedOut = True
+                                For Each f As Form In open
+                                    f.DialogResult = DialogResult.Cancel
+                                Next
+                                Return
+                            End If
+                            Dim window As Form = open.LastOrDefault(Function(f) Not handled.Contains(f))
+                            If window Is Nothing Then Return
+                            Dim text As String = WindowText(window)
+                            If pending.Count > 0 AndAlso pending.Peek.Match(window, text) Then
+                                If Not pending.Peek.Act(window) Then Return
+                                pending.Dequeue()
+                            Else
+                                window.DialogResult = DialogResult.Cancel
+                            End If
+                            handled.Add(window)
+                            seen.Add(window.GetType.Name & ": " & text)
+                        End Sub
+                    timer.Start()
+                    Try
+                        job()
+                    Catch ex As Exception
+                        failure = ex
+                    End Try
+                End Using
+            End Sub)
+        worker.SetApartmentState(ApartmentState.STA)
+        worker.Start()
+        Assert.True(worker.Join(90000), "The job did not end.")
+        If failure IsNot Nothing Then Throw New Exception("The job threw: " & failure.ToString, failure)
+        Assert.False(timedOut, "A window stayed open: " & String.Join(" | ", seen))
+        Assert.True(pending.Count = 0, "Expected window(s) never came. Seen: " & String.Join(" | ", seen))
+        Return seen
+    End Function
+
+    ''' <summary>The message of a message box, else the window title.</summary>
+    Private Shared Function WindowText(ByVal window As Form) As String
+        Dim field As FieldInfo = window.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        If field IsNot Nothing Then Return CStr(field.GetValue(window))
+        Return window.Text
+    End Function
+
+    ''' <summary>Answers the message box whose message contains part.</summary>
+    Protected Shared Function Answer(ByVal part As String, ByVal result As DialogResult) As Reply
+        Return New Reply With {
+            .Match = Function(f, text) f.GetType.Name = "MessageBoxForm" AndAlso text.Contains(part),
+            .Act = Function(f)
+                       f.DialogResult = result
+                       Return True
+                   End Function}
+    End Function
+
+    ''' <summary>Types path into a file dialog and presses its Open/Save button.</summary>
+    Protected Shared Function PickFile(ByVal path As String) As Reply
+        Return New Reply With {
+            .Match = Function(f, text) f.GetType.Name = "DialogForm",
+            .Act = Function(f)
+                       f.Controls.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                       Dim button As Button = f.Controls.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open")
+                       f.BeginInvoke(New MethodInvoker(AddressOf button.PerformClick))
+                       Return True
+                   End Function}
+    End Function
+
+    ''' <summary>Works a window of type T; act returns False to be called again later.</summary>
+    Protected Shared Function Use(Of T As Form)(ByVal act As Func(Of T, Boolean)) As Reply
+        Return New Reply With {
+            .Match = Function(f, text) TypeOf f Is T,
+            .Act = Function(f) act(CType(f, T))}
+    End Function
+
+    ''' <summary>Clicks a button once the current tick has returned.</summary>
+    Protected Shared Function Click(ByVal button As Button) As Boolean
+        button.BeginInvoke(New MethodInvoker(AddressOf button.PerformClick))
+        Return True
+    End Function
+
+    ''' <summary>Clicks a button that keeps its window open (answering what it opens), then closes the window.</summary>
+    Protected Shared Function ClickThenClose(ByVal button As Button, ByVal window As Form) As Boolean
+        window.BeginInvoke(New MethodInvoker(Sub()
+                                                 button.PerformClick()
+                                                 window.Close()
+                                             End Sub))
+        Return True
+    End Function
+
+    ''' <summary>Calls a private member of the program (the method a handler calls).</summary>
+    Protected Shared Function CallPrivate(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return target.GetType.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    Protected Shared Function TempFile(ByVal extension As String) As String
+        Return Path.Combine(Path.GetTempPath(), "t2-" & Guid.NewGuid.ToString("N") & extension)
+    End Function
+
+    ''' <summary>Grid cell texts, row by row, without the new-row placeholder.</summary>
+    Protected Shared Function GridText(ByVal grid As DataGridView) As String
+        Return String.Join(";", grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(
+            Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))))
+    End Function
+
+    ''' <summary>Shows form, runs steps, then closes it without the save prompt.</summary>
+    Protected Shared Sub WithForm(Of T As Form)(ByVal form As T, ByVal steps As Action(Of T))
+        Try
+            form.Show()
+            Application.DoEvents()
+            steps(form)
+        Finally
+            Dim changed As PropertyInfo = form.GetType.GetProperty("DocumentChanged")
+            If changed IsNot Nothing Then changed.SetValue(form, False)
+            Dim field As FieldInfo = form.GetType.GetField("m_DocumentChanged", BindingFlags.NonPublic Or BindingFlags.Instance)
+            If field IsNot Nothing Then field.SetValue(form, False)
+            form.Dispose()
+        End Try
+    End Sub
+
+End Class
+
+''' <summary>
+''' Jobs J32-J45: the word list, sentence and epigraph editors, clue dictionary, spell check,
+''' thesaurus, editor options and the text editor.
+''' </summary>
+<Collection("Editor and tool jobs")>
+Public Class EditorJobsTests
+    Inherits UiJobTestBase
+
+    Private Shared Sub AddWords(ByVal editor As FormWordlistEditor, ByVal ParamArray rows()() As String)
+        For Each row As String() In rows
+            editor.DataGridView1.Rows.Add(row.Cast(Of Object).ToArray)
+        Next
+    End Sub
+
+    ''' <summary>J32: Save (through Save As), New, Open of a word list.</summary>
+    <Fact>
+    Public Sub WordlistEditorSavesNewsAndOpensAList()
+        Dim file As String = TempFile(".vwl")
+        Dim afterNew As String = Nothing, afterOpen As String = Nothing, title As String = Nothing
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        AddWords(editor, {"cat", "1", "n", "a pet"}, {"dog", "2", "n", "a hound"})
+                        editor.ToolStripButtonSave.PerformClick()
+                        editor.ToolStripMenuItemNew.PerformClick()
+                        afterNew = GridText(editor.DataGridView1)
+                        editor.ToolStripMenuItemOpen.PerformClick()
+                        afterOpen = GridText(editor.DataGridView1)
+                        title = editor.Text
+                    End Sub), PickFile(file), PickFile(file))
+        Assert.Equal("", afterNew)
+        Assert.Equal("cat|1|n|a pet;dog|2|n|a hound", afterOpen)
+        Assert.Equal("Word Lists:  " & Path.GetFileName(file), title)
+    End Sub
+
+    ''' <summary>J33: Insert Row, Fill Down and Delete Selected Rows.</summary>
+    <Fact>
+    Public Sub WordlistEditorInsertsFillsDownAndDeletesRows()
+        Dim result As String = Nothing, changed As Boolean
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        Dim grid As DataGridView = editor.DataGridView1
+                        AddWords(editor, {"cat", "", "n", ""}, {"dog", "", "n", ""}, {"emu", "", "n", ""})
+                        grid.ClearSelection()
+                        grid.Rows(1).Selected = True
+                        editor.ToolStripButtonInsertRow.PerformClick()
+                        grid.Rows(1).Cells(0).Value = "cow"
+                        grid.CurrentCell = grid.Rows(0).Cells(1)
+                        grid.CurrentCell.Value = "3"
+                        editor.ToolStripButtonFillDown.PerformClick()
+                        grid.ClearSelection()
+                        grid.Rows(2).Selected = True
+                        editor.ToolStripButtonDeleteSelectedRows.PerformClick()
+                        result = GridText(grid)
+                        changed = editor.DocumentChanged
+                    End Sub))
+        Assert.Equal("cat|3|n|;cow|3||;emu|3|n|", result)
+        Assert.True(changed)
+    End Sub
+
+    ''' <summary>J34: Export List writes the delimited text that Import List reads back.</summary>
+    <Fact>
+    Public Sub WordlistEditorExportsAndImportsDelimitedText()
+        Dim exported As String = TempFile(".txt")
+        Dim saved As Char = MySettings.AppSettings.Delimiter
+        Dim imported As String = Nothing
+        MySettings.AppSettings.Delimiter = "|"c
+        Try
+            RunJob(Sub() WithForm(New FormWordlistEditor,
+                        Sub(editor)
+                            AddWords(editor, {"cat", "1", "n", "a pet"}, {"emu", "", "", "a bird"})
+                            editor.ToolStripMenuItemExportList.PerformClick()
+                            editor.ToolStripMenuItemImportList.PerformClick()
+                            imported = GridText(editor.DataGridView1)
+                        End Sub),
+                   PickFile(exported), Answer("", DialogResult.Yes), PickFile(exported))
+            Assert.Equal({"cat|1|n|a pet", "emu|||a bird"}, File.ReadAllLines(exported))
+            Assert.Equal("cat|1|n|a pet;emu|||a bird", imported)
+        Finally
+            MySettings.AppSettings.Delimiter = saved
+        End Try
+    End Sub
+
+    ''' <summary>Import rules: fields are placed by their count, blank lines skipped, an empty file refused.</summary>
+    <Fact>
+    Public Sub ImportPlacesFieldsByCountAndRefusesAnEmptyFile()
+        Dim source As String = TempFile(".txt"), empty As String = TempFile(".txt")
+        File.WriteAllLines(source, {"ant", "", "bee|a bug", "cow|n|a beast", "doe|1|n|a deer|extra"})
+        File.WriteAllText(empty, vbCrLf & vbCrLf)
+        Dim saved As Char = MySettings.AppSettings.Delimiter
+        Dim imported As String = Nothing
+        MySettings.AppSettings.Delimiter = "|"c
+        Try
+            Dim seen As List(Of String) = RunJob(
+                Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        editor.ToolStripMenuItemImportList.PerformClick()
+                        imported = GridText(editor.DataGridView1)
+                        editor.DocumentChanged = False
+                        editor.ToolStripMenuItemImportList.PerformClick()
+                    End Sub),
+                PickFile(source), Answer("", DialogResult.Yes), PickFile(empty), Answer("File has no readable data.", DialogResult.OK))
+            Assert.Equal("ant|||;bee|||a bug;cow||n|a beast;doe|1|n|a deer", imported)
+        Finally
+            MySettings.AppSettings.Delimiter = saved
+        End Try
+    End Sub
+
+    ''' <summary>J35: Magic Distiller lists each word once, lower-cased, in first-seen order.</summary>
+    <Fact>
+    Public Sub MagicDistillerListsEachLongEnoughWordOnce()
+        Dim source As String = TempFile(".txt")
+        File.WriteAllLines(source, {"The cat sat on a mat.", "THE CAT, (at last) sat!"})
+        Dim saved As Integer = MySettings.AppSettings.MagicDistillerMinChars
+        Dim words As String = Nothing, path As String = Nothing
+        MySettings.AppSettings.MagicDistillerMinChars = 3
+        Try
+            RunJob(Sub() WithForm(New FormWordlistEditor,
+                        Sub(editor)
+                            editor.ToolStripMenuItemMagicDistiller.PerformClick()
+                            words = String.Join(" ", editor.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+                            path = editor.CurrentFilePath
+                        End Sub), PickFile(source))
+            Assert.Equal("the cat sat mat last", words)
+            Assert.Equal("", path)
+        Finally
+            MySettings.AppSettings.MagicDistillerMinChars = saved
+        End Try
+    End Sub
+
+    ''' <summary>Magic Distiller: a text with no word of the minimum length gives an empty list.</summary>
+    <Fact>
+    Public Sub MagicDistillerGivesNoRowsWhenNoWordIsLongEnough()
+        Dim source As String = TempFile(".txt")
+        File.WriteAllText(source, "a b, c.")
+        Dim saved As Integer = MySettings.AppSettings.MagicDistillerMinChars
+        Dim rows As Integer = -1
+        MySettings.AppSettings.MagicDistillerMinChars = 3
+        Try
+            RunJob(Sub() WithForm(New FormWordlistEditor,
+                        Sub(editor)
+                            editor.ToolStripMenuItemMagicDistiller.PerformClick()
+                            rows = editor.DataGridView1.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow)
+                        End Sub), PickFile(source))
+            Assert.Equal(0, rows)
+        Finally
+            MySettings.AppSettings.MagicDistillerMinChars = saved
+        End Try
+    End Sub
+
+    ''' <summary>J36: Print Preview lays every row out over as many pages as needed.</summary>
+    <Fact>
+    Public Sub WordlistPreviewPrintsAllRowsOverSeveralPages()
+        Dim pages As Integer, lastHasMore As Boolean = True
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        For i As Integer = 1 To 120
+                            AddWords(editor, {"word" & i, "1", "n", "clue " & i})
+                        Next
+                        AddHandler editor.PrintDocument1.PrintPage, Sub(s, e)
+                                                                        pages += 1
+                                                                        lastHasMore = e.HasMorePages
+                                                                    End Sub
+                        editor.ToolStripMenuItemPrintPreview.PerformClick()
+                    End Sub),
+               Use(Of PrintPreviewDialog)(Function(preview)
+                                              If pages = 0 OrElse lastHasMore Then Return False
+                                              preview.BeginInvoke(New MethodInvoker(AddressOf preview.Close))
+                                              Return True
+                                          End Function))
+        Assert.True(pages > 1, "pages: " & pages)
+        Assert.False(lastHasMore)
+    End Sub
+
+    ''' <summary>Writes a word list file as the word list editor saves it.</summary>
+    Private Shared Sub WriteWordlist(ByVal file As String, ByVal ParamArray items()() As String)
+        Dim root As New XElement(XName.Get("Wordlist", "Schoolhouse Technologies"))
+        For Each item As String() In items
+            root.Add(New XElement(root.Name.Namespace + "Item",
+                New XElement(root.Name.Namespace + "Word", item(0)), New XElement(root.Name.Namespace + "Level", item(1)),
+                New XElement(root.Name.Namespace + "Classification", item(2)), New XElement(root.Name.Namespace + "Clue", item(3))))
+        Next
+        root.Save(file)
+    End Sub
+
+    ''' <summary>J37: Search finds matching words in the chosen lists and adds them sorted.</summary>
+    <Fact>
+    Public Sub WordlistSearchAddsMatchingWordsFromSelectedLists()
+        Dim folder As String = Directory.CreateDirectory(TempFile("")).FullName
+        WriteWordlist(Path.Combine(folder, "a.vwl"), {"cow", "1", "n", "moo"}, {"dog", "1", "n", "woof"})
+        WriteWordlist(Path.Combine(folder, "b.vwl"), {"cat", "2", "n", "purr"}, {"crow", "2", "v", "caw"})
+        Dim saved As String = MySettings.AppSettings.WordlistsFolder
+        Dim result As String = Nothing
+        MySettings.AppSettings.WordlistsFolder = folder
+        Try
+            RunJob(Sub() WithForm(New FormWordlistEditor,
+                        Sub(editor)
+                            AddWords(editor, {"ant", "", "", ""})
+                            editor.ToolStripMenuItemSearch.PerformClick()
+                            result = GridText(editor.DataGridView1)
+                        End Sub),
+                   Use(Of FormWordlistSearch)(Function(search)
+                                                  search.ListBoxFiles.SelectedIndices.Add(0)
+                                                  search.ListBoxFiles.SelectedIndices.Add(1)
+                                                  search.TextBoxWord.Text = "c*"
+                                                  search.TextBoxClassification.Text = "n"
+                                                  Return ClickThenClose(search.ButtonFind, search)
+                                              End Function),
+                   Answer("", DialogResult.Yes))
+            Assert.Equal("ant|||;cat|2|n|purr;cow|1|n|moo", result)
+        Finally
+            MySettings.AppSettings.WordlistsFolder = saved
+        End Try
+    End Sub
+
+    ''' <summary>Search: an invalid pattern is reported and leaves the list as it was.</summary>
+    <Fact>
+    Public Sub WordlistSearchReportsAnInvalidPattern()
+        Dim folder As String = Directory.CreateDirectory(TempFile("")).FullName
+        WriteWordlist(Path.Combine(folder, "a.vwl"), {"cow", "1", "n", "moo"})
+        Dim saved As String = MySettings.AppSettings.WordlistsFolder
+        Dim result As String = Nothing
+        MySettings.AppSettings.WordlistsFolder = folder
+        Try
+            RunJob(Sub() WithForm(New FormWordlistEditor,
+                        Sub(editor)
+                            AddWords(editor, {"ant", "", "", ""})
+                            editor.DocumentChanged = False
+                            editor.ToolStripMenuItemSearch.PerformClick()
+                            result = GridText(editor.DataGridView1)
+                        End Sub),
+                   Use(Of FormWordlistSearch)(Function(search)
+                                                  search.ListBoxFiles.SelectedIndex = 0
+                                                  search.TextBoxWord.Text = "c*w*x"
+                                                  Return ClickThenClose(search.ButtonFind, search)
+                                              End Function),
+                   Answer("", DialogResult.No),
+                   Answer(Res.MessageIsInvalid, DialogResult.OK))
+            Assert.Equal("ant|||", result)
+        Finally
+            MySettings.AppSettings.WordlistsFolder = saved
+        End Try
+    End Sub
+
+    ''' <summary>J38: entering the Clue column with Auto Dictionary looks the word up; OK inserts the definition.</summary>
+    <Fact>
+    Public Sub AutoDictionaryPutsTheChosenDefinitionInTheClue()
+        Dim clue As String = Nothing
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        Dim dictionary = CType(GetType(FormWordlistEditor).GetField("m_MasterDictionary", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(editor), String()())
+                        dictionary(0) = {"glacier", "a slow river of ice"}
+                        dictionary(1) = {"glade", "an open space in a wood"}
+                        AddWords(editor, {"glacier", "", "", ""})
+                        editor.ToolStripMenuItemAutoDictionary.Checked = True
+                        editor.DataGridView1.CurrentCell = editor.DataGridView1.Rows(0).Cells(3)
+                        clue = CStr(editor.DataGridView1.Rows(0).Cells(3).Value)
+                    End Sub),
+               Use(Of FormDictionaryClues)(Function(clues)
+                                               If clues.ListBoxWords.Items.Count <> 1 Then Return False
+                                               Return Click(clues.ButtonOk)
+                                           End Function))
+        Assert.Equal("a slow river of ice", clue)
+    End Sub
+
+    ''' <summary>J39: sentence collection Save As, New and Open.</summary>
+    <Fact>
+    Public Sub SentenceEditorSavesNewsAndOpensACollection()
+        Dim file As String = TempFile(".vsc")
+        Dim afterNew As String = Nothing, afterOpen As String = Nothing
+        RunJob(Sub() WithForm(New FormSentenceEditor,
+                    Sub(editor)
+                        editor.DataGridView1.Rows.Add("The cat sat.")
+                        editor.DataGridView1.Rows.Add("A dog ran.")
+                        editor.ToolStripMenuItemSaveAs.PerformClick()
+                        editor.ToolStripMenuItemNew.PerformClick()
+                        afterNew = GridText(editor.DataGridView1)
+                        editor.ToolStripMenuItemOpen.PerformClick()
+                        afterOpen = GridText(editor.DataGridView1)
+                    End Sub), PickFile(file), PickFile(file))
+        Assert.Equal("", afterNew)
+        Assert.Equal("The cat sat.;A dog ran.", afterOpen)
+    End Sub
+
+    ''' <summary>J40: quotation and riddle collection Save As, New and Open.</summary>
+    <Fact>
+    Public Sub EpigraphEditorSavesNewsAndOpensACollection()
+        Dim file As String = TempFile(".vqr")
+        Dim afterNew As String = Nothing, afterOpen As String = Nothing
+        RunJob(Sub() WithForm(New FormEditEpigraphs,
+                    Sub(editor)
+                        editor.DataGridView1.Rows.Clear()
+                        editor.DataGridView1.Rows.Add("What has keys but no locks? A piano.")
+                        editor.ToolStripMenuItemSaveAs.PerformClick()
+                        editor.ToolStripMenuItemNew.PerformClick()
+                        afterNew = GridText(editor.DataGridView1)
+                        editor.ToolStripMenuItemOpen.PerformClick()
+                        afterOpen = GridText(editor.DataGridView1)
+                    End Sub), PickFile(file), PickFile(file))
+        Assert.Equal("", afterNew)
+        Assert.Equal("What has keys but no locks? A piano.", afterOpen)
+    End Sub
+
+    ''' <summary>J41: Check Spelling walks the grid; Change puts the suggestion in the cell.</summary>
+    <Fact>
+    Public Sub GridSpellCheckChangesAMisspeltWord()
+        Dim result As String = Nothing
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        AddWords(editor, {"cat", "", "", "a pet"}, {"hosue", "", "", "a home"})
+                        editor.ToolStripButtonSpellchecker.PerformClick()
+                        result = GridText(editor.DataGridView1)
+                    End Sub),
+               Use(Of FormSpellCheck)(Function(check)
+                                          Dim index As Integer = check.ListBoxSuggestions.Items.IndexOf("house")
+                                          If index < 0 Then Return False
+                                          check.ListBoxSuggestions.SelectedIndex = index
+                                          Return Click(check.ButtonChange)
+                                      End Function),
+               Answer(Res.MessageSpellCheckIsFinished, DialogResult.OK))
+        Assert.Equal("cat|||a pet;house|||a home", result)
+    End Sub
+
+    ''' <summary>J42: the thesaurus lists meanings and synonyms and copies the chosen one.</summary>
+    <Fact>
+    Public Sub ThesaurusFindsSynonymsAndCopiesOne()
+        Dim meanings As Integer, picked As String = Nothing, copied As String = Nothing
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor) editor.ToolStripMenuItemThesaurus.PerformClick()),
+               Use(Of FormThesaurus)(Function(thesaurus)
+                                         thesaurus.TextBoxSearch.Text = "happy"
+                                         thesaurus.ButtonSearch.PerformClick()
+                                         meanings = thesaurus.ListBoxMeanings.Items.Count
+                                         If meanings = 0 Then Return Click(thesaurus.ButtonDone)
+                                         thesaurus.ListBoxMeanings.SelectedIndex = 0
+                                         thesaurus.ListBoxSynonyms.SelectedIndex = 0
+                                         picked = thesaurus.TextBoxSelection.Text
+                                         thesaurus.ButtonCopy.PerformClick()
+                                         copied = CStr(Clipboard.GetDataObject.GetData(DataFormats.Text))
+                                         Return Click(thesaurus.ButtonDone)
+                                     End Function))
+        Assert.True(meanings > 0)
+        Assert.False(String.IsNullOrEmpty(picked))
+        Assert.Equal(picked, copied)
+    End Sub
+
+    ''' <summary>J43: the word list editor options store delimiter and Magic Distiller minimum.</summary>
+    <Fact>
+    Public Sub EditorOptionsStoreDelimiterAndMinimumLength()
+        Dim delimiter As Char = MySettings.AppSettings.Delimiter
+        Dim minimum As Integer = MySettings.AppSettings.MagicDistillerMinChars
+        Dim storedDelimiter As Char, storedMinimum As Integer
+        MySettings.AppSettings.Delimiter = "|"c
+        Try
+            RunJob(Sub() WithForm(New FormWordlistEditor,
+                        Sub(editor)
+                            editor.ToolStripMenuItemOptions.PerformClick()
+                            storedDelimiter = MySettings.AppSettings.Delimiter
+                            storedMinimum = MySettings.AppSettings.MagicDistillerMinChars
+                        End Sub),
+                   Use(Of FormEditorOptions)(Function(options)
+                                                 options.ComboBoxDelimiter.SelectedIndex = 1
+                                                 options.ComboBoxMinChars.Text = "6"
+                                                 Return Click(options.ButtonOk)
+                                             End Function))
+            Assert.Equal(ControlChars.Tab, storedDelimiter)
+            Assert.Equal(6, storedMinimum)
+        Finally
+            MySettings.AppSettings.Delimiter = delimiter
+            MySettings.AppSettings.MagicDistillerMinChars = minimum
+        End Try
+    End Sub
+
+    ''' <summary>J44: the text editor saves as RTF, starts a new document, opens the file and previews it.</summary>
+    <Fact>
+    Public Sub TextEditorSavesOpensAndPreviewsText()
+        Dim file As String = TempFile(".rtf")
+        Dim afterNew As String = Nothing, afterOpen As String = Nothing, pages As Integer
+        RunJob(Sub() WithForm(New FormRichTextEditor,
+                    Sub(editor)
+                        editor.MySpellingRichTextBoxPrintControl.Text = "Slow and steady wins the race."
+                        editor.MenuItemSaveAs.PerformClick()
+                        editor.MenuItemNew.PerformClick()
+                        afterNew = editor.MySpellingRichTextBoxPrintControl.Text
+                        editor.MenuItemOpen.PerformClick()
+                        afterOpen = editor.MySpellingRichTextBoxPrintControl.Text
+                        AddHandler editor.PrintDocument1.PrintPage, Sub() pages += 1
+                        editor.MenuItemPreview.PerformClick()
+                    End Sub),
+               PickFile(file), PickFile(file),
+               Use(Of PrintPreviewDialog)(Function(preview)
+                                              If pages = 0 Then Return False
+                                              preview.BeginInvoke(New MethodInvoker(AddressOf preview.Close))
+                                              Return True
+                                          End Function))
+        Assert.Equal("", afterNew)
+        Assert.Equal("Slow and steady wins the race.", afterOpen.TrimEnd)
+        Assert.True(pages >= 1)
+    End Sub
+
+    ''' <summary>J45: Check Spelling in the text editor shows CustomGUIView; Change corrects the text.</summary>
+    <Fact>
+    Public Sub TextEditorSpellCheckCorrectsTheText()
+        Dim result As String = Nothing
+        RunJob(Sub() WithForm(New FormRichTextEditor,
+                    Sub(editor)
+                        editor.MySpellingRichTextBoxPrintControl.Text = "The hosue is red."
+                        editor.MenuItemCheckSpelling.PerformClick()
+                        ' The designer makes the spelling dialog modeless.
+                        Dim view As CustomGUIView = Application.OpenForms.OfType(Of CustomGUIView).Single
+                        Dim list As ListBox = CType(GetType(CustomGUIView).GetField("_suggestionsList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view), ListBox)
+                        list.SelectedIndex = list.Items.IndexOf("house")
+                        CType(GetType(CustomGUIView).GetField("_changeButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view), Button).PerformClick()
+                        result = editor.MySpellingRichTextBoxPrintControl.Text
+                    End Sub),
+               Answer("", DialogResult.OK))
+        Assert.Equal("The house is red.", result)
+    End Sub
+
+End Class
