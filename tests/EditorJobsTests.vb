@@ -229,7 +229,7 @@ Public Class EditorJobsTests
                             editor.ToolStripMenuItemImportList.PerformClick()
                             imported = GridText(editor.DataGridView1)
                         End Sub),
-                   PickFile(exported), Answer("", DialogResult.Yes), PickFile(exported))
+                   PickFile(exported), Answer("", DialogResult.Yes), Answer(Res.MessageSaveChangesToWordlist, DialogResult.No), PickFile(exported))
             Assert.Equal({"cat|1|n|a pet", "emu|||a bird"}, File.ReadAllLines(exported))
             Assert.Equal("cat|1|n|a pet;emu|||a bird", imported)
         Finally

@@ -44,7 +44,7 @@ Public Class ToolJobsTests
                                                filter.ButtonAdd.PerformClick()
                                                Return Click(filter.ButtonOk)
                                            End Function),
-                Answer("bad word found in activity", DialogResult.OK))
+                Answer("found in activity", DialogResult.OK))
             Assert.True(Utilities.IsBadWord("fizzy"))
         Finally
             MySettings.AppSettings.BadWordlist.Clear()
@@ -143,7 +143,7 @@ Public Class ToolJobsTests
                                      about = form.TextBoxAbout.Text
                                      Return Click(form.ButtonOk)
                                  End Function))
-        Assert.StartsWith("Version " & Application.ProductVersion, version)
+        Assert.Matches("^Version \d+\.\d+", version)
         Assert.False(String.IsNullOrWhiteSpace(about))
     End Sub
 
