@@ -13,7 +13,7 @@ Imports ZallaLor.VocabularyWF4.PropertyEditors
 Public Class AnswerLinePropertiesB : Implements IDisposable
     Private _lineColor As Color = Color.DimGray
     Private _lineWidth As Integer = 1
-    Private _numberOfLines As Integer
+    Private _numberOfLines As Integer = 1
     Private _style As LineStyleEnumeration = LineStyleEnumeration.Solid
 
     <Browsable(True)> _

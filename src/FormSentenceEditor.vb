@@ -691,7 +691,7 @@ Public Class FormSentenceEditor
         Else
             Dim data As Boolean
             For Each entry As DataGridViewRow In DataGridView1.Rows
-                If entry.Cells(0).ToString <> String.Empty Then
+                If CStr(entry.Cells(0).Value) <> String.Empty Then
                     data = True
                     Exit For
                 End If

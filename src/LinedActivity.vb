@@ -526,6 +526,7 @@ Public Class LinedActivity
             activityCell.Lines.Clear()
             For li As Integer = 0 To AnswerLines.NumberOfLines - 1
                 myLine = New XLine
+                myLine.Index = li
                 activityCell.Lines.Add(myLine)
             Next
 

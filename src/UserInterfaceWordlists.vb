@@ -70,6 +70,7 @@ Public Class UserInterfaceWordlists
 #Region "Panels"
     Private Sub UserInterfaceWordlistsLoad(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Me.ListWordlists.Font = FontUtilities.GetSafeFont("Verdana", 8.25!, System.Drawing.FontStyle.Regular)
+        Me.CheckedListBox.Font = FontUtilities.GetSafeFont("Verdana", 8.25!, System.Drawing.FontStyle.Regular)
         ' The grid is added here rather than in the designer; Dispose releases it explicitly.
         Me.PanelPropertyGrid.Controls.Add(Me.MyPropertyGrid)
         m_Loading = False

@@ -2,6 +2,10 @@ Imports System.Reflection
 Imports System.Threading
 Imports Res = ZallaLor.VocabularyWF4.My.Resources.Resources
 
+' Mono's Windows Forms does not bear windows on two test threads at once, so test classes run one
+' after another (this attribute may appear once per assembly).
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs a job of the program on its own STA thread, as the user would start it, and answers the
 ''' modal windows it opens (message boxes, file dialogs, the program's dialogs) in the order given.
@@ -43,6 +47,8 @@ Public MustInherit Class UiJobTestBase
                                 Next
                                 Return
                             End If
+                            ' A file dialog shown again comes back as the same window once it has closed.
+                            handled.RemoveAll(Function(f) Not open.Contains(f))
                             Dim window As Form = open.LastOrDefault(Function(f) Not handled.Contains(f))
                             If window Is Nothing Then Return
                             Dim text As String = WindowText(window)
@@ -187,6 +193,43 @@ Public Class EditorJobsTests
         Assert.Equal("", afterNew)
         Assert.Equal("cat|1|n|a pet;dog|2|n|a hound", afterOpen)
         Assert.Equal("Word Lists:  " & Path.GetFileName(file), title)
+    End Sub
+
+    ''' <summary>Save asks about rows without a word (No saves nothing); New asks about unsaved changes (Cancel keeps the list).</summary>
+    <Fact>
+    Public Sub WordlistSaveAndNewAskBeforeLosingWork()
+        Dim rows As String = Nothing
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        AddWords(editor, {"cat", "", "", ""}, {"", "1", "", "no word"})
+                        editor.ToolStripMenuItemSaveAs.PerformClick()
+                        editor.DocumentChanged = True
+                        editor.ToolStripMenuItemNew.PerformClick()
+                        rows = GridText(editor.DataGridView1)
+                    End Sub),
+               Answer("At least one row has no entry for word", DialogResult.No),
+               Answer(Res.MessageSaveChangesToWordlist, DialogResult.Cancel))
+        Assert.Equal("cat|||;|1||no word", rows)
+    End Sub
+
+    ''' <summary>Open can append a file to the current list; the combined list then has no file, so Save asks for a name.</summary>
+    <Fact>
+    Public Sub WordlistOpenAppendsAndForgetsThePath()
+        Dim file As String = TempFile(".vwl")
+        WriteWordlist(file, {"dog", "2", "n", "a hound"})
+        Dim rows As String = Nothing, path As String = Nothing, title As String = Nothing
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        AddWords(editor, {"cat", "1", "n", "a pet"})
+                        editor.ToolStripMenuItemOpen.PerformClick()
+                        rows = GridText(editor.DataGridView1)
+                        path = editor.CurrentFilePath
+                        title = editor.Text
+                    End Sub),
+               Answer(Res.MessageCloseTheCurrentWordlist1, DialogResult.No), PickFile(file))
+        Assert.Equal("cat|1|n|a pet;dog|2|n|a hound", rows)
+        Assert.Equal("", path)
+        Assert.Equal("Word Lists", title)
     End Sub
 
     ''' <summary>J33: Insert Row, Fill Down and Delete Selected Rows.</summary>
@@ -369,11 +412,11 @@ Public Class EditorJobsTests
         End Try
     End Sub
 
-    ''' <summary>Search: an invalid pattern is reported and leaves the list as it was.</summary>
+    ''' <summary>Search: a quote in the pattern is matched as typed; an invalid pattern is reported and leaves the list as it was.</summary>
     <Fact>
-    Public Sub WordlistSearchReportsAnInvalidPattern()
+    Public Sub WordlistSearchMatchesQuotesAndReportsAnInvalidPattern()
         Dim folder As String = Directory.CreateDirectory(TempFile("")).FullName
-        WriteWordlist(Path.Combine(folder, "a.vwl"), {"cow", "1", "n", "moo"})
+        WriteWordlist(Path.Combine(folder, "a.vwl"), {"cow", "1", "n", "moo"}, {"it's", "1", "c", "it is"})
         Dim saved As String = MySettings.AppSettings.WordlistsFolder
         Dim result As String = Nothing
         MySettings.AppSettings.WordlistsFolder = folder
@@ -387,12 +430,20 @@ Public Class EditorJobsTests
                         End Sub),
                    Use(Of FormWordlistSearch)(Function(search)
                                                   search.ListBoxFiles.SelectedIndex = 0
-                                                  search.TextBoxWord.Text = "c*w*x"
-                                                  Return ClickThenClose(search.ButtonFind, search)
+                                                  search.BeginInvoke(New MethodInvoker(
+                                                      Sub()
+                                                          search.TextBoxWord.Text = "it's"
+                                                          search.ButtonFind.PerformClick()
+                                                          search.TextBoxWord.Text = "c*w*x"
+                                                          search.ButtonFind.PerformClick()
+                                                          search.Close()
+                                                      End Sub))
+                                                  Return True
                                               End Function),
+                   Answer("", DialogResult.Yes),
                    Answer("", DialogResult.No),
                    Answer(Res.MessageIsInvalid, DialogResult.OK))
-            Assert.Equal("ant|||", result)
+            Assert.Equal("ant|||;it's|1|c|it is", result)
         Finally
             MySettings.AppSettings.WordlistsFolder = saved
         End Try
@@ -438,6 +489,19 @@ Public Class EditorJobsTests
         Assert.Equal("The cat sat.;A dog ran.", afterOpen)
     End Sub
 
+    ''' <summary>Sentence editor: a collection with no sentence is not saved.</summary>
+    <Fact>
+    Public Sub SentenceEditorRefusesToSaveAnEmptyCollection()
+        Dim seen As List(Of String) = RunJob(
+            Sub() WithForm(New FormSentenceEditor,
+                Sub(editor)
+                    editor.DataGridView1.Rows.Add("")
+                    editor.ToolStripMenuItemSaveAs.PerformClick()
+                End Sub),
+            Answer(Res.MessageNoItemsToSave, DialogResult.OK))
+        Assert.DoesNotContain(seen, Function(window) window.StartsWith("DialogForm"))
+    End Sub
+
     ''' <summary>J40: quotation and riddle collection Save As, New and Open.</summary>
     <Fact>
     Public Sub EpigraphEditorSavesNewsAndOpensACollection()
@@ -475,6 +539,30 @@ Public Class EditorJobsTests
                                       End Function),
                Answer(Res.MessageSpellCheckIsFinished, DialogResult.OK))
         Assert.Equal("cat|||a pet;house|||a home", result)
+    End Sub
+
+    ''' <summary>Spell check: Change All and Ignore All also act on later cells without asking again.</summary>
+    <Fact>
+    Public Sub GridSpellCheckChangeAllAndIgnoreAllReachLaterCells()
+        Dim result As String = Nothing
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        AddWords(editor, {"hosue zorbex", "", "", ""}, {"zorbex hosue", "", "", ""})
+                        editor.ToolStripButtonSpellchecker.PerformClick()
+                        result = GridText(editor.DataGridView1)
+                    End Sub),
+               Use(Of FormSpellCheck)(Function(check)
+                                          If check.ListBoxSuggestions.Items.IndexOf("house") < 0 Then Return False
+                                          check.BeginInvoke(New MethodInvoker(
+                                              Sub()
+                                                  check.ListBoxSuggestions.SelectedIndex = check.ListBoxSuggestions.Items.IndexOf("house")
+                                                  check.ButtonChangeAll.PerformClick()
+                                                  check.ButtonIgnoreAll.PerformClick()
+                                              End Sub))
+                                          Return True
+                                      End Function),
+               Answer(Res.MessageSpellCheckIsFinished, DialogResult.OK))
+        Assert.Equal("house zorbex|||;zorbex house|||", result)
     End Sub
 
     ''' <summary>J42: the thesaurus lists meanings and synonyms and copies the chosen one.</summary>
@@ -554,10 +642,24 @@ Public Class EditorJobsTests
         Assert.True(pages >= 1)
     End Sub
 
-    ''' <summary>J45: Check Spelling in the text editor shows CustomGUIView; Change corrects the text.</summary>
+    ''' <summary>Text editor: saving as plain text asks first; No offers Save As again, Yes writes the text without formatting.</summary>
     <Fact>
-    Public Sub TextEditorSpellCheckCorrectsTheText()
-        Dim result As String = Nothing
+    Public Sub TextEditorAsksBeforeSavingAsPlainText()
+        Dim first As String = TempFile(".txt"), second As String = TempFile(".txt")
+        RunJob(Sub() WithForm(New FormRichTextEditor,
+                    Sub(editor)
+                        editor.MySpellingRichTextBoxPrintControl.Text = "Plain words."
+                        editor.MenuItemSaveAs.PerformClick()
+                    End Sub),
+               PickFile(first), Answer("Text-Only", DialogResult.No), PickFile(second), Answer("Text-Only", DialogResult.Yes))
+        Assert.False(File.Exists(first))
+        Assert.Equal("Plain words.", File.ReadAllText(second).TrimEnd)
+    End Sub
+
+    ''' <summary>J45: Check Spelling shows CustomGUIView and Change corrects the text; a context-menu synonym replaces a word.</summary>
+    <Fact>
+    Public Sub TextEditorSpellCheckAndSynonymsChangeTheText()
+        Dim result As String = Nothing, synonym As String = Nothing, withSynonym As String = Nothing
         RunJob(Sub() WithForm(New FormRichTextEditor,
                     Sub(editor)
                         editor.MySpellingRichTextBoxPrintControl.Text = "The hosue is red."
@@ -568,9 +670,18 @@ Public Class EditorJobsTests
                         list.SelectedIndex = list.Items.IndexOf("house")
                         CType(GetType(CustomGUIView).GetField("_changeButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view), Button).PerformClick()
                         result = editor.MySpellingRichTextBoxPrintControl.Text
+                        ' Synonyms: the context menu offers the thesaurus words for the word at the caret.
+                        editor.MySpellingRichTextBoxPrintControl.Select(result.IndexOf("red"), 0)
+                        editor.ContextMenuStrip1.Show(editor.MySpellingRichTextBoxPrintControl, New Point(5, 5))
+                        synonym = editor.ContextMenuStripSynonyms.DropDownItems(0).Text
+                        editor.ContextMenuStripSynonyms.DropDownItems(0).PerformClick()
+                        editor.ContextMenuStrip1.Close()
+                        withSynonym = editor.MySpellingRichTextBoxPrintControl.Text
                     End Sub),
                Answer("", DialogResult.OK))
         Assert.Equal("The house is red.", result)
+        Assert.NotEqual("No suggestions", synonym)
+        Assert.Equal("The house is " & synonym & ".", withSynonym)
     End Sub
 
 End Class

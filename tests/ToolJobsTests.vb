@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports ZallaLor.VocabularyWF4.Classes.VocabModel
 
 ''' <summary>
 ''' Jobs J46-J55 started from the main window's Tools and Help menus, the hidden test dialog and the
@@ -177,12 +176,12 @@ Public Class ToolJobsTests
         End Try
     End Sub
 
-    ''' <summary>J55: an unexpected error opens the report; Send records it through the FogBugz client.</summary>
+    ''' <summary>J55: an unexpected error (with its inner error) opens the report; Send records it through the FogBugz client.</summary>
     <Fact>
     Public Sub ErrorReportSendsTheReport()
         Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "FogBugz", "BugReports")
         Dim started As DateTime = DateTime.Now.AddSeconds(-1)
-        RunJob(Sub() Exceptions.Handle(New InvalidOperationException("t2 test failure 4711")),
+        RunJob(Sub() Exceptions.Handle(New InvalidOperationException("t2 test failure 4711", New IOException("inner cause 4712"))),
                Use(Of FormExceptions)(Function(report)
                                           report.TextBoxEmail.Text = "teacher@school.example"
                                           Return Click(report.ButtonSend)
@@ -190,6 +189,7 @@ Public Class ToolJobsTests
         Dim sent As String = Directory.GetFiles(folder).Where(Function(f) File.GetLastWriteTime(f) >= started).Select(Function(f) File.ReadAllText(f)).Single(Function(t) t.Contains("t2 test failure 4711"))
         Assert.Contains("Email: teacher@school.example", sent)
         Assert.Contains("InvalidOperationException", sent)
+        Assert.Contains("inner cause 4712", sent)
     End Sub
 
 End Class

@@ -1,0 +1,233 @@
+Imports System.Reflection
+Imports System.Xml
+Imports System.Xml.XPath
+
+''' <summary>
+''' The rules the activities rest on: puzzles generated from the sample data hold together, the
+''' labels show answers only on the key, and the tables keep their numbering and survive a save.
+''' Needs a display (xvfb-run -a) and MONO_IOMAP=all.
+''' </summary>
+Public Class ActivityRulesTests
+
+    ''' <summary>Generates the activity from a sample data file; no message may appear.</summary>
+    Private Shared Function Generated(ByVal activityName As String, ByVal folder As String, ByVal fileName As String) As Activity
+        Dim activity As Activity = Nothing
+        Assert.Empty(ActivityTests.RunWithMessageBoxes(Sub() activity = ActivityTests.Generate(activityName, folder, fileName)))
+        Return activity
+    End Function
+
+    <Fact>
+    Public Sub WordSearchWordsReadAlongTheirCapsules()
+        Dim activity As WordSearchActivity = CType(Generated("Word Search", "Word Lists", "Weather.vwl"), WordSearchActivity)
+        Dim cells As CellCollection = activity.ActivityDataTable.Cells
+        Dim found As New List(Of String)
+        For Each capsule As Capsule In activity.ActivityDataTable.Capsules
+            Dim first As Cell = cells(capsule.CellStart), last As Cell = cells(capsule.CellEnd)
+            Dim columnStep As Integer = Math.Sign(last.ColNumber - first.ColNumber), rowStep As Integer = Math.Sign(last.RowNumber - first.RowNumber)
+            Dim length As Integer = Math.Max(Math.Abs(last.ColNumber - first.ColNumber), Math.Abs(last.RowNumber - first.RowNumber)) + 1
+            ' Across, down or diagonal: both distances are 0 or equal.
+            Assert.True(columnStep = 0 OrElse rowStep = 0 OrElse Math.Abs(last.ColNumber - first.ColNumber) = Math.Abs(last.RowNumber - first.RowNumber))
+            Dim word As String = String.Empty
+            For position As Integer = 0 To length - 1
+                Dim column As Integer = first.ColNumber + position * columnStep, row As Integer = first.RowNumber + position * rowStep
+                word &= cells.Single(Function(c) c.ColNumber = column AndAlso c.RowNumber = row).Labels(0).Text
+            Next
+            found.Add(word.ToLowerInvariant)
+        Next
+        Assert.NotEmpty(found)
+        Assert.Equal(activity.PlacedWordlist.Cast(Of WordItem).Select(Function(w) w.Word.ToLowerInvariant).OrderBy(Function(w) w), found.OrderBy(Function(w) w))
+    End Sub
+
+    <Fact>
+    Public Sub CrosswordCrossingsShareOneLetter()
+        Dim activity As CrosswordActivity = CType(Generated("Crossword", "Word Lists", "Weather.vwl"), CrosswordActivity)
+        Dim squares As New Dictionary(Of Point, List(Of Tuple(Of String, String)))
+        For Each word As Crossword In activity.MyCrosswords
+            For Each letter As Character In word.Characters
+                Dim across As Boolean = word.Orientation = "across"
+                Dim first As Character = word.Characters(0)
+                ' Each letter is the next square across or down from the word's first letter.
+                Assert.Equal(If(across, New Point(first.Column + letter.Index, first.Row), New Point(first.Column, first.Row + letter.Index)), New Point(letter.Column, letter.Row))
+                Dim square As New Point(letter.Column, letter.Row)
+                If Not squares.ContainsKey(square) Then squares(square) = New List(Of Tuple(Of String, String))
+                squares(square).Add(Tuple.Create(word.Orientation, letter.ab))
+            Next
+        Next
+        Dim crossings = squares.Values.Where(Function(s) s.Count > 1).ToList
+        Assert.NotEmpty(crossings)
+        ' A square is shared only by one across and one down word, with the same letter.
+        Assert.All(crossings, Sub(s) Assert.Equal({"across", "down"}, s.Select(Function(w) w.Item1).OrderBy(Function(o) o)))
+        Assert.All(crossings, Sub(s) Assert.Equal(s(0).Item2, s(1).Item2))
+        ' The worksheet table is cut to the letters, so it holds each letter at its square less the corner.
+        Dim left As Integer = squares.Keys.Min(Function(p) p.X), top As Integer = squares.Keys.Min(Function(p) p.Y)
+        For Each square In squares
+            Dim cell As Cell = activity.ActivityDataTable.Cells.Single(Function(c) c.ColNumber = square.Key.X - left AndAlso c.RowNumber = square.Key.Y - top)
+            Assert.Equal(square.Value(0).Item2, cell.Labels(1).Text, ignoreCase:=True)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub JumbledWordsKeepTheirLetters()
+        Dim activity As Activity = Generated("Word Jumbles", "Word Lists", "Weather.vwl")
+        Dim pairs = activity.ActivityDataTable.Cells.Cast(Of Cell).Select(Function(c) Tuple.Create(c.Labels("question").OriginalTextCase, c.Labels("answer").OriginalTextCase)).ToList
+        Assert.Equal(10, pairs.Count)
+        Assert.All(pairs, Sub(p) Assert.Equal(p.Item2.OrderBy(Function(c) c), p.Item1.OrderBy(Function(c) c)))
+        Assert.Contains(pairs, Function(p) p.Item1 <> p.Item2)
+    End Sub
+
+    <Fact>
+    Public Sub CryptogramCodesEveryLetterByItsKey()
+        Dim activity As CryptogramActivity = CType(Generated("Cryptogram", "Text Files", "The Hare and the Tortoise.rtf"), CryptogramActivity)
+        Dim codes As String() = activity.Decoder.DecoderKey.Split(","c), letters As String() = activity.Decoder.DecoderScript.Split(","c)
+        ' The key is a one-to-one pairing of the alphabet with itself.
+        Assert.Equal(26, codes.Distinct.Count)
+        Assert.Equal(26, letters.Distinct.Count)
+        Dim code As New Dictionary(Of Char, Char)
+        For index As Integer = 0 To codes.Length - 1
+            code(Char.ToUpperInvariant(letters(index)(0))) = codes(index)(0)
+        Next
+        Dim worksheetBlock As RichTextBlock = CType(GetType(CryptogramActivity).GetField("m_WorksheetTextBlock", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(activity), RichTextBlock)
+        Using plain As New RichTextBox With {.Rtf = activity.RichTextBlock.RtfText}, coded As New RichTextBox With {.Rtf = worksheetBlock.RtfText}
+            Dim expected As String = New String(plain.Text.Select(Function(c) If(code.ContainsKey(Char.ToUpperInvariant(c)), code(Char.ToUpperInvariant(c)), c)).ToArray)
+            ' The RichTextBox may end the re-written text with one more paragraph mark.
+            Assert.Equal(expected.TrimEnd(ControlChars.Lf), coded.Text.TrimEnd(ControlChars.Lf))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SecretTrailRunsThroughNeighbouringSquares()
+        Dim trail As New SecretTrail
+        trail.AddTrail("thunderstorm", TextCaseExtendedEnumeration.Lowercase)
+        Dim squares As Integer() = trail.Trail.Split(","c).Select(Function(s) CInt(s)).ToArray
+        Assert.Equal(12, squares.Distinct.Count)
+        Assert.Equal("thunderstorm", String.Concat(squares.Select(Function(s) trail.Letters(s))))
+        For index As Integer = 1 To squares.Length - 1
+            Dim a As Integer = squares(index - 1), b As Integer = squares(index)
+            ' Up, down or sideways by one square, never across a row end or diagonally.
+            Assert.Equal(1, Math.Abs(a \ trail.GridSize - b \ trail.GridSize) + Math.Abs(a Mod trail.GridSize - b Mod trail.GridSize))
+        Next
+        trail.Format(SystemFonts.DefaultFont, Color.Black, Color.Red, Color.Gray, 30, 1)
+        Dim answers = trail.Rows.Cast(Of Row).SelectMany(Function(r) r.Labels.Cast(Of XLabel)).Select(Function(l, i) If(l.Answer, i, -1)).Where(Function(i) i >= 0)
+        Assert.Equal(squares.OrderBy(Function(s) s), answers)
+    End Sub
+
+    <Fact>
+    Public Sub LabelsShowAnswersOnlyOnTheKey()
+        Dim plain As New XLabel With {.Text = "word"}
+        Dim answer As New XLabel With {.Text = "word", .Answer = True}
+        Dim hint As New XLabel With {.Text = "word", .Answer = True, .Hint = True, .AnswerFontColor = Color.Red}
+        Dim blank As New XLabel With {.Text = "word", .Blank = True}
+        Dim hidden As New XLabel With {.Text = "word", .Tag1 = "hide"}
+        ' (label, on the worksheet, on the key)
+        For Each expected In {Tuple.Create(plain, True, True), Tuple.Create(answer, False, True), Tuple.Create(hint, True, True),
+                              Tuple.Create(blank, False, True), Tuple.Create(hidden, True, False)}
+            Assert.Equal(expected.Item2, Inked(expected.Item1, False).Any)
+            Assert.Equal(expected.Item3, Inked(expected.Item1, True).Any)
+        Next
+        ' A hint is drawn in its text colour on the worksheet and in the key colour on the key.
+        Assert.DoesNotContain(Inked(hint, False), Function(c) c.R > 200 AndAlso c.G < 80)
+        Assert.Contains(Inked(hint, True), Function(c) c.R > 200 AndAlso c.G < 80)
+    End Sub
+
+    ''' <summary>The coloured pixels the label draws.</summary>
+    Private Shared Function Inked(ByVal label As XLabel, ByVal drawKey As Boolean) As List(Of Color)
+        label.Width = 100 : label.Height = 30
+        Using image As New Bitmap(100, 30)
+            Using graphics As Graphics = Graphics.FromImage(image)
+                graphics.Clear(Color.White)
+                label.Draw(graphics, 0, 0, 1.0F, drawKey, StringFormat.GenericDefault)
+            End Using
+            Dim pixels As New List(Of Color)
+            For x As Integer = 0 To 99
+                For y As Integer = 0 To 29
+                    Dim pixel As Color = image.GetPixel(x, y)
+                    If pixel.ToArgb <> Color.White.ToArgb Then pixels.Add(pixel)
+                Next
+            Next
+            Return pixels
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub CollectionsNumberItemsByPosition()
+        Dim labels As New LabelCollection, rows As New RowCollection, columns As New ColumnCollection, letters As New CharacterCollection
+        For index As Integer = 0 To 2
+            labels.Add(New XLabel(CStr(index))) : rows.Add(New Row) : columns.Add(New Column) : letters.Add(New Character)
+        Next
+        ' An insertion renumbers the items after it.
+        labels.Insert(0, New XLabel("first")) : rows.Insert(0, New Row) : columns.Insert(0, New Column)
+        Assert.Equal({0, 1, 2, 3}, labels.Select(Function(l) l.Index))
+        Assert.Equal(3, labels("2").Index)
+        Assert.Equal({0, 1, 2, 3}, rows.Select(Function(r) r.Index))
+        Assert.Equal({0, 1, 2, 3}, columns.Select(Function(c) c.Index))
+        Assert.Equal({0, 1, 2}, letters.Select(Function(c) c.Index))
+    End Sub
+
+    <Fact>
+    Public Sub TableReadsBackWhatItWrote()
+        Dim table As New Table With {.Left = 10, .Top = 20, .Width = 300, .Height = 200}
+        For index As Integer = 0 To 1
+            table.Columns.Add(New Column) : table.Rows.Add(New Row)
+        Next
+        For Each row As Row In table.Rows
+            For Each column As Column In table.Columns
+                Dim cell As New Cell(column.Index, row.Index) With {.Key = "grid", .Blank = (row.Index = 1)}
+                cell.Labels.Add(New XLabel("letter") With {.Text = ChrW(AscW("a"c) + table.Cells.Count), .Answer = True, .Tag1 = "hide"})
+                table.Cells.Add(cell)
+            Next
+        Next
+        table.Capsules.Add(New Capsule With {.CellStart = 0, .CellEnd = 3, .Direction = 7})
+
+        Dim text As New StringWriter
+        Using writer As New XmlTextWriter(text)
+            writer.WriteStartElement("Document", "ValriTec")
+            table.WriteProperties(writer, "ActivityData")
+            writer.WriteEndElement()
+        End Using
+        Dim copy As New Table
+        copy.ReadProperties(New XPathDocument(New StringReader(text.ToString)).CreateNavigator, "ActivityData")
+
+        Assert.Equal(2, copy.Columns.Count)
+        Assert.Equal(2, copy.Rows.Count)
+        Assert.Equal(table.Cells.Select(Function(c) Tuple.Create(c.ColNumber, c.RowNumber, c.Key, c.Blank, c.Labels("letter").Text, c.Labels("letter").Answer, c.Labels("letter").Tag1)),
+                     copy.Cells.Select(Function(c) Tuple.Create(c.ColNumber, c.RowNumber, c.Key, c.Blank, c.Labels("letter").Text, c.Labels("letter").Answer, c.Labels("letter").Tag1)))
+        Assert.Equal({0, 3, 7}, {copy.Capsules(0).CellStart, copy.Capsules(0).CellEnd, copy.Capsules(0).Direction})
+    End Sub
+
+    <Fact>
+    Public Sub GridSectionCentresAHoleOfHalfItsSize()
+        For size As Integer = 2 To 12
+            For Each first As Integer In {0, 1, 7}
+                Dim section As New GridSection With {.NumberOfCols = size, .NumberOfRows = size + 1, .FirstCol = first, .FirstRow = first}
+                section.CalculateHole()
+                ' The hole is half the quarter, inside it, with margins differing by at most one.
+                Assert.Equal(size \ 2, section.LastBlankCol - section.FirstBlankCol)
+                Assert.Equal((size + 1) \ 2, section.LastBlankRow - section.FirstBlankRow)
+                Dim leftMargin As Integer = section.FirstBlankCol - first, rightMargin As Integer = first + size - section.LastBlankCol
+                Dim topMargin As Integer = section.FirstBlankRow - first, bottomMargin As Integer = first + size + 1 - section.LastBlankRow
+                Assert.True(leftMargin >= 0 AndAlso rightMargin >= 1 AndAlso Math.Abs(leftMargin - rightMargin) <= 1, $"{size} columns at {first}: margins {leftMargin}, {rightMargin}")
+                Assert.True(topMargin >= 0 AndAlso bottomMargin >= 1 AndAlso Math.Abs(topMargin - bottomMargin) <= 1, $"{size + 1} rows at {first}: margins {topMargin}, {bottomMargin}")
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LinedGivesEachWordItsOwnAnswerLines()
+        Dim activity As LinedActivity = CType(Generated("Lined", "Word Lists", "Weather.vwl"), LinedActivity)
+        Dim words As List(Of XLabel) = activity.ActivityDataTable.Cells.Cast(Of Cell).Select(Function(c) c.Labels("question")).ToList
+        ' No two words share a place on the page.
+        For Each word As XLabel In words
+            Assert.DoesNotContain(words, Function(other) other IsNot word AndAlso
+                New RectangleF(other.Left, other.Top, other.Width, other.Height).IntersectsWith(New RectangleF(word.Left, word.Top, word.Width, word.Height)))
+        Next
+        Assert.All(activity.ActivityDataTable.Cells.Cast(Of Cell), Sub(c) Assert.NotEmpty(c.Lines))
+        ' With two lines, the first starts after the word and the second under it.
+        activity.AnswerLines.NumberOfLines = 2
+        activity.Refresh(1)
+        For Each cell As Cell In activity.ActivityDataTable.Cells
+            Assert.True(cell.Lines(0).X1 > cell.Labels("question").Left + cell.Labels("question").Width)
+            Assert.Equal(cell.Labels("question").Left, cell.Lines(1).X1)
+        Next
+    End Sub
+
+End Class
