@@ -530,7 +530,7 @@ Public Module XmlUtilities
         Dim iterator As XPath.XPathNodeIterator
         ' navigator must not be Nothing. Only the first ApplicationInfo element in this
         ' namespace is searched.
-        iterator = navigator.SelectDescendants("ApplicationInfo", "Schoolhouse Technologies", True)
+        iterator = navigator.SelectDescendants("ApplicationInfo", "ValriTec", True)
         iterator.MoveNext()
         ' Got next section
         iterator = iterator.Current.SelectChildren(XPath.XPathNodeType.Element)
@@ -564,7 +564,7 @@ Public Module XmlUtilities
 
         ' Go to the application info section
         Dim iterator As XPath.XPathNodeIterator
-        iterator = navigator.SelectDescendants("ApplicationInfo", "Schoolhouse Technologies", True)
+        iterator = navigator.SelectDescendants("ApplicationInfo", "ValriTec", True)
         iterator.MoveNext()
         ' Got next section
         iterator = iterator.Current.SelectChildren(XPath.XPathNodeType.Element)

@@ -165,7 +165,6 @@ End Class
 ''' Jobs J32-J45: the word list, sentence and epigraph editors, clue dictionary, spell check,
 ''' thesaurus, editor options and the text editor.
 ''' </summary>
-<Collection("Editor and tool jobs")>
 Public Class EditorJobsTests
     Inherits UiJobTestBase
 

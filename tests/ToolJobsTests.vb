@@ -4,7 +4,6 @@ Imports System.Reflection
 ''' Jobs J46-J55 started from the main window's Tools and Help menus, the hidden test dialog and the
 ''' error report. J49 (Mono's Help.ShowHelp does nothing) and J50 (opens a browser) are not tested.
 ''' </summary>
-<Collection("Editor and tool jobs")>
 Public Class ToolJobsTests
     Inherits UiJobTestBase
 
@@ -186,7 +185,9 @@ Public Class ToolJobsTests
                                           report.TextBoxEmail.Text = "teacher@school.example"
                                           Return Click(report.ButtonSend)
                                       End Function))
-        Dim sent As String = Directory.GetFiles(folder).Where(Function(f) File.GetLastWriteTime(f) >= started).Select(Function(f) File.ReadAllText(f)).Single(Function(t) t.Contains("t2 test failure 4711"))
+        Dim reportFile As String = Directory.GetFiles(folder).Single(Function(f) File.GetLastWriteTime(f) >= started AndAlso File.ReadAllText(f).Contains("t2 test failure 4711"))
+        Dim sent As String = File.ReadAllText(reportFile)
+        File.Delete(reportFile)
         Assert.Contains("Email: teacher@school.example", sent)
         Assert.Contains("InvalidOperationException", sent)
         Assert.Contains("inner cause 4712", sent)
