@@ -47,9 +47,10 @@ Public Class CapsuleCollection
             Dim Capsule As Capsule
 
             ' Only the first matching element below the navigator is read; the navigator's own
-            ' node is skipped because matchSelf is False.
+            ' node is skipped because matchSelf is False. WriteProperties writes no element for
+            ' an empty collection, so none found means no capsules.
             nodes = navigator.SelectDescendants(prefix & ".CapsuleCollection", "Example Software", False)
-            nodes.MoveNext()
+            If Not nodes.MoveNext() Then Exit Sub
             node = nodes.Current
 
             XmlUtilities.ReadProperties(node, Me, "Properties")

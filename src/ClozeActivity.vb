@@ -717,7 +717,7 @@ Public Class ClozeActivity
         writer = Me.MyProperties.WriteProperties(writer)
         writer = Me.WordBankList.WriteProperties(writer, "WordBankList")
 
-        writer.WriteStartElement("TextBlock")
+        writer.WriteStartElement("TextBlock", "Schoolhouse Technologies")
         writer.WriteElementString("Text", Me.RichTextBlock.RtfText)
         writer.WriteEndElement()
 

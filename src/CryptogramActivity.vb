@@ -1274,7 +1274,7 @@ Public Class CryptogramActivity
         ' save leaves it out along with the text.
         writer = Me.m_DecoderData.WriteProperties(writer, "DecoderData")
 
-        writer.WriteStartElement("TextBlock")
+        writer.WriteStartElement("TextBlock", "Schoolhouse Technologies")
         writer.WriteElementString("Text", Me.RichTextBlock.RtfText)
         writer.WriteEndElement()
 

@@ -788,7 +788,7 @@ Public Class DictationActivity
         If loadSettingsOnly = True Then
             Return True
         End If
-        WorkingWordlist.ReadProperties(navigator, "WorkingWordList")
+        WorkingWordlist.ReadProperties(navigator, "WorkingWordlist")
         WordBankList.ReadProperties(navigator, "WordBankList")
 
         Dim descendantIterator As XPathNodeIterator = navigator.SelectDescendants("TextBlock", _
@@ -830,7 +830,7 @@ Public Class DictationActivity
 
         ' The source RTF is saved beside the generated worksheet and key, so the activity can be
         ' regenerated after loading.
-        writer.WriteStartElement("TextBlock")
+        writer.WriteStartElement("TextBlock", "Schoolhouse Technologies")
 
         writer.WriteElementString("Text", Me.RichTextBlock.RtfText)
 

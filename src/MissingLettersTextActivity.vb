@@ -999,7 +999,7 @@ Public Class MissingLettersTextActivity : Inherits TextActivity
         If (saveSettingsOnly) Then Return writer
 
         ' write the manual text block formatting
-        writer.WriteStartElement("TextBlock")
+        writer.WriteStartElement("TextBlock", "Schoolhouse Technologies")
         writer.WriteElementString("Text", RichTextBlock.RtfText)
         writer.WriteEndElement()
 

@@ -844,7 +844,7 @@ Public Class PunctuationActivity
         '============================================================================
 
         ' Write out the rtfText from the RichTextBlock Object
-        writer.WriteStartElement("TextBlock")
+        writer.WriteStartElement("TextBlock", "Schoolhouse Technologies")
         ' The text is written only for full saves. A settings copy stops before it, matching the
         ' settings-only branch of ReadDocumentProperties.
         writer.WriteElementString("Text", Me.RichTextBlock.RtfText)

@@ -829,7 +829,7 @@ Public Class ScrambledTextActivity
         If saveSettingsOnly Then Return writer
 
         'Save the text block data
-        writer.WriteStartElement("TextBlock")
+        writer.WriteStartElement("TextBlock", "Schoolhouse Technologies")
         writer.WriteElementString("Text", Me.RichTextBlock.RtfText)
         writer.WriteEndElement()
 

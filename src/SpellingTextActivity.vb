@@ -975,7 +975,7 @@ Public Class SpellingTextActivity
         writer = m_AnswerKeyLines.WriteProperties(writer, "AnswerKey")
         writer = m_WordBankList.WriteProperties(writer, "WordBankList")
 
-        writer.WriteStartElement("TextBlock")
+        writer.WriteStartElement("TextBlock", "Schoolhouse Technologies")
         writer.WriteElementString("Text", Me.RichTextBlock.RtfText)
         writer.WriteEndElement()
 

@@ -498,7 +498,7 @@ Public Class WordCountsActivity
         ' Settings-only saves write no TextBlock, matching the early return in
         ' ReadDocumentProperties.
         If saveSettingsOnly = True Then Return writer
-        writer.WriteStartElement("TextBlock")
+        writer.WriteStartElement("TextBlock", "Schoolhouse Technologies")
         writer.WriteElementString("Text", RichTextBlock.RtfText)
         writer.WriteEndElement()
         Return writer

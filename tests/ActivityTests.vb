@@ -63,7 +63,8 @@ Public Class ActivityTests
                 cloze.DialogResult = DialogResult.OK
                 Return True
             End Function)
-        Assert.Empty(messages)
+        ' Random letters may spell a listed bad word, which the program then reports.
+        Assert.Empty(messages.Where(Function(m) Not m.Contains("bad word")))
         Assert.False(blank.SequenceEqual(worksheet), "The data file drew nothing on the worksheet.")
         ' These ask for the pupil's own words, so the key has nothing to add.
         Dim noAnswers As Boolean = {"Lined", "Short Answer", "Study Sheet"}.Contains(activityName)
