@@ -1950,7 +1950,8 @@ Public MustInherit Class Activity
                     Dim paperName As String
                     Dim paperKind As Integer
                     paperKind = pageSetupDialog.PrinterSettings.DefaultPageSettings.PaperSize.RawKind
-                    paperName = pageSetupDialog.PrinterSettings.DefaultPageSettings.PaperSize.Kind.ToString
+                    ' The paper's name, not its Kind: Mono gives named CUPS papers (A4...) Kind Custom.
+                    paperName = pageSetupDialog.PrinterSettings.DefaultPageSettings.PaperSize.PaperName
 
                     'avoid cache error problems at these error conditions
                     If paperKind = 256 Or _

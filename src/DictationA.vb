@@ -602,7 +602,8 @@ Public Class DictationActivity
 
 
             workingRtf.Select(k, 1)
-            test = workingRtf.SelectedText
+            ' Taken from Text: Mono selects nothing at the end of an empty paragraph.
+            test = workingRtf.Text.Substring(k, 1)
 
             ' A run of spaces, line feeds or tabs counts once. found stays True until a
             ' non-whitespace character arrives.

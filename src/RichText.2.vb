@@ -854,7 +854,7 @@ Public Class RichTextSentence : Implements IDisposable
       Catch nullEx As NullReferenceException
       End Try
     Next
-    Return myRichTextBox.Rtf
+    Return RichTextUtilities.ConvertMonoRtf(myRichTextBox.Rtf, myRichTextBox.Text)
   End Function
 
   Public Sub ConvertRtfToCharacters(ByVal rtf As String)
@@ -866,7 +866,8 @@ Public Class RichTextSentence : Implements IDisposable
     ' The characters read from the RTF replace the current ones; SentenceString is left
     ' unchanged.
     Me.Characters.Clear()
-    For myCharacterIndex As Integer = 0 To myRichTextBox.Text.Length - 1
+    ' A sentence holds no line break; Mono reads the closing \par as one.
+    For myCharacterIndex As Integer = 0 To myRichTextBox.Text.TrimEnd(ChrW(10)).Length - 1
       Try
         myRichTextBox.Select(myCharacterIndex, 1)
         Dim myCharacter As New RichTextCharacter

@@ -104,7 +104,7 @@ Public Class RichText
 
         Next
 
-        Return temp.Rtf
+        Return RichTextUtilities.ConvertMonoRtf(temp.Rtf, temp.Text)
 
     End Function
 

@@ -193,6 +193,45 @@ Public Module RichTextUtilities
   End Function
 
   ''' <summary>
+  ''' Makes the RTF that Mono's RichTextBox writes for text read back as written (other RTF is
+  ''' returned as it is). Mono writes a character above 255 as \' and its hex code (\'2022 for a
+  ''' bullet), which it reads back as other characters: each such character of text is written as
+  ''' \uN? instead. Mono reads the \par it writes at the end as one more line break: it is left out
+  ''' when the text ends with a line break. Mono writes a run for every character formatted on its
+  ''' own, and reads a run of one character, when more text follows on the line, in the format of
+  ''' the run before it: the character formatting words that change nothing are left out, so
+  ''' characters formatted alike form one run.
+  ''' </summary>
+  Public Function ConvertMonoRtf(ByVal rtf As String, ByVal text As String) As String
+    Const generator As String = "{\*\generator Mono RichTextBox;}"
+    Dim bodyStart As Integer = rtf.IndexOf(generator, StringComparison.Ordinal) + generator.Length
+    If bodyStart < generator.Length Then Return rtf
+    For Each myCharacter As Char In text.Distinct
+      If AscW(myCharacter) > 255 Then
+        rtf = rtf.Replace("\'" & Hex(AscW(myCharacter)), "\u" & Convert.ToInt16(Hex(AscW(myCharacter)), 16) & "?")
+      End If
+    Next
+    If text.EndsWith(vbLf, StringComparison.Ordinal) Then rtf = Regex.Replace(rtf, "\\par\s*\}\s*$", "}")
+    Dim body As String = rtf.Substring(bodyStart)
+    Dim current As New Dictionary(Of String, String)
+    Return rtf.Substring(0, bodyStart) & Regex.Replace(body, "(\\(f|fs|b|i|ulnone|ul|strike|cf|up|dn|protect)(?![a-z])(-?\d+)? ?)+", _
+      Function(words As Match)
+        Dim changed As New Dictionary(Of String, String)
+        For Each word As Capture In words.Groups(1).Captures
+          changed(Regex.Match(word.Value, "^\\(ul|[a-z]+)").Groups(1).Value) = word.Value.TrimEnd
+        Next
+        Dim result As New StringBuilder
+        For Each family As String In changed.Keys
+          If Not current.ContainsKey(family) OrElse current(family) <> changed(family) Then result.Append(changed(family))
+          current(family) = changed(family)
+        Next
+        ' A control word just before the words still needs its delimiter.
+        If result.Length = 0 AndAlso Not Regex.IsMatch(body.Substring(Math.Max(0, words.Index - 40), Math.Min(40, words.Index)), "\\[a-z]+-?\d*\z") Then Return String.Empty
+        Return result.Append(" ").ToString
+      End Function)
+  End Function
+
+  ''' <summary>
   ''' Recolours the answer key: the colour table entry of previousColor is changed to newColor, so
   ''' all text drawn in the old key colour takes the new one.
   ''' </summary>

@@ -698,17 +698,43 @@ Module Utilities
 			Try
 				' The stream has to be rewound first, because serialising leaves its position at
 				' the end. Exceptions of the listed types are swallowed in both steps. A failed
-				' deserialisation leaves the result Nothing, so callers must check for Nothing
-				' before casting back to the original type.
+				' deserialisation of an object that is not ICloneable leaves the result Nothing,
+				' so callers must check for Nothing before casting back to the original type.
 				outputObject = formatter.Deserialize(memoryStream)
 			Catch ex As ArgumentNullException
 			Catch ex As Runtime.Serialization.SerializationException
 			Catch ex As SecurityException
 			Catch ex As Runtime.InteropServices.ExternalException
 			End Try
+			' Mono cannot serialize PrinterSettings and PageSettings; they are copied through their
+			' public properties instead.
+			If outputObject Is Nothing AndAlso TypeOf value Is ICloneable Then
+				outputObject = CType(value, ICloneable).Clone()
+				CopyProperties(value, outputObject)
+			End If
 		End Using
 		Return outputObject
 	End Function
+
+	''' <summary>
+	''' Copies the writable public properties of source onto target, cloning values that can be
+	''' cloned; a printer's default page settings are copied the same way. References back to
+	''' printer settings are left as the target has them.
+	''' </summary>
+	Private Sub CopyProperties(ByVal source As Object, ByVal target As Object)
+		For Each member As Reflection.PropertyInfo In source.GetType.GetProperties()
+			If member.GetIndexParameters.Length > 0 OrElse member.PropertyType Is GetType(System.Drawing.Printing.PrinterSettings) Then Continue For
+			Try
+				Dim memberValue As Object = member.GetValue(source, Nothing)
+				If member.CanWrite Then
+					member.SetValue(target, If(TypeOf memberValue Is ICloneable, CType(memberValue, ICloneable).Clone(), memberValue), Nothing)
+				ElseIf TypeOf memberValue Is System.Drawing.Printing.PageSettings Then
+					CopyProperties(memberValue, member.GetValue(target, Nothing))
+				End If
+			Catch ex As Reflection.TargetInvocationException
+			End Try
+		Next
+	End Sub
 
 	''' <summary>
 	''' converts a measurement in hundredths of an inch to typographic points

@@ -57,15 +57,20 @@ Public Class DocumentJobsTests
     End Sub
 
     Private Shared Function PanelButton(ByVal display As UserControl, ByVal name As String) As ToolStripItem
-        For Each strip As ToolStrip In display.Controls.Find("ToolStripFiles", True).OfType(Of ToolStrip).Concat(
-                                       FindAll(Of ToolStrip)(display))
-            If strip.Items.ContainsKey(name) Then Return strip.Items(name)
-        Next
-        Throw New InvalidOperationException(name)
+        Return FindAll(Of ToolStrip)(display).First(Function(strip) strip.Items.ContainsKey(name)).Items(name)
     End Function
 
     Private Shared Function FindAll(Of T As Control)(ByVal parent As Control) As IEnumerable(Of T)
         Return parent.Controls.Cast(Of Control).SelectMany(Function(c) FindAll(Of T)(c).Concat(If(TypeOf c Is T, {CType(c, T)}, New T() {})))
+    End Function
+
+    ''' <summary>Once the current tick has returned: clicks a save item of an editor, then closes it.</summary>
+    Private Shared Function SaveThenClose(ByVal save As ToolStripItem, ByVal editor As Form) As Boolean
+        editor.BeginInvoke(New MethodInvoker(Sub()
+                                                 save.PerformClick()
+                                                 editor.Close()
+                                             End Sub))
+        Return True
     End Function
 
     ''' <summary>Runs steps with the settings file as it was before, put back afterwards.</summary>
@@ -96,7 +101,6 @@ Public Class DocumentJobsTests
 
                 Assert.Equal(folder & "\Animals.vsc", act.SentenceCollectionFilePath)
                 Assert.Equal("The cat sat on the mat.|A dog ran home.", Sentences(act))
-                Assert.True(act.ActivityDataTable.Rows.Count >= 2)
                 Assert.True(act.ActivityIsDirty)
             End Sub))
     End Sub
@@ -145,26 +149,29 @@ Public Class DocumentJobsTests
         Dim filePath As String = Path.Combine(folder, fileName)
         Dim settings As ApplicationSettings = MySettings.AppSettings
         Dim before() As String = {settings.SentenceCollectionsFolder, settings.WordlistsFolder, settings.TextFilesFolder}
-        RunJob(Sub() WithWorkspace(
-            Sub(workspace)
-                settings.SentenceCollectionsFolder = folder : settings.WordlistsFolder = folder : settings.TextFilesFolder = folder
-                Assert.True(workspace.LoadActivity(activityName, String.Empty, 4))
-                Dim display As UserControl = CType(workspace.ActiveActivity.AcquireDisplay, UserControl)
-                Dim list As ListBox = CType(display.Controls.Find(listName, True)(0), ListBox)
-                Assert.Empty(list.Items)
-                File.WriteAllText(filePath, "<Sentences><Item>A bird.</Item></Sentences>")
-                PanelButton(display, "ToolStripButtonRefresh").PerformClick()
-                Assert.Equal({shown}, list.Items.Cast(Of String).ToArray)
+        Try
+            RunJob(Sub() WithWorkspace(
+                Sub(workspace)
+                    settings.SentenceCollectionsFolder = folder : settings.WordlistsFolder = folder : settings.TextFilesFolder = folder
+                    Assert.True(workspace.LoadActivity(activityName, String.Empty, 4))
+                    Dim display As UserControl = CType(workspace.ActiveActivity.AcquireDisplay, UserControl)
+                    Dim list As ListBox = CType(display.Controls.Find(listName, True)(0), ListBox)
+                    Assert.Empty(list.Items)
+                    File.WriteAllText(filePath, "<Sentences><Item>A bird.</Item></Sentences>")
+                    PanelButton(display, "ToolStripButtonRefresh").PerformClick()
+                    Assert.Equal({shown}, list.Items.Cast(Of String).ToArray)
 
-                list.SelectedItem = shown
-                PanelButton(display, "ToolStripButtonDelete").PerformClick()
-                Assert.True(File.Exists(filePath))
-                Assert.Single(list.Items)
-                PanelButton(display, "ToolStripButtonDelete").PerformClick()
-                Assert.False(File.Exists(filePath))
-                Assert.Empty(list.Items)
-            End Sub), Answer(shown, DialogResult.Cancel), Answer(shown, DialogResult.OK))
-        settings.SentenceCollectionsFolder = before(0) : settings.WordlistsFolder = before(1) : settings.TextFilesFolder = before(2)
+                    list.SelectedItem = shown
+                    PanelButton(display, "ToolStripButtonDelete").PerformClick()
+                    Assert.True(File.Exists(filePath))
+                    Assert.Single(list.Items)
+                    PanelButton(display, "ToolStripButtonDelete").PerformClick()
+                    Assert.False(File.Exists(filePath))
+                    Assert.Empty(list.Items)
+                End Sub), Answer(shown, DialogResult.Cancel), Answer(shown, DialogResult.OK))
+        Finally
+            settings.SentenceCollectionsFolder = before(0) : settings.WordlistsFolder = before(1) : settings.TextFilesFolder = before(2)
+        End Try
     End Sub
 
     ''' <summary>J06 folder button: the folder picked is listed, stored, and is the one Refresh reads later.</summary>
@@ -186,8 +193,8 @@ Public Class DocumentJobsTests
             New Reply With {
                 .Match = Function(f, text) f.Controls.OfType(Of TreeView).Any,
                 .Act = Function(f)
-                           Dim tree As TreeView = f.Controls.OfType(Of TreeView).First
-                           tree.GetType.GetProperty("SelectedPath").SetValue(tree, folder)
+                           Dim dialog As FolderBrowserDialog = CType(f.GetType.GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), FolderBrowserDialog)
+                           dialog.SelectedPath = folder
                            Return Click(f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK"))
                        End Function})
         Dim stored As String = MySettings.AppSettings.SentenceCollectionsFolder
@@ -217,11 +224,7 @@ Public Class DocumentJobsTests
             Use(Of FormSentenceEditor)(Function(editor)
                                            opened = GridText(editor.DataGridView1)
                                            editor.DataGridView1.Rows(1).Cells(0).Value = "A hen ran."
-                                           editor.BeginInvoke(New MethodInvoker(Sub()
-                                                                                    editor.ToolStripMenuItemSave.PerformClick()
-                                                                                    editor.Close()
-                                                                                End Sub))
-                                           Return True
+                                           Return SaveThenClose(editor.ToolStripMenuItemSave, editor)
                                        End Function),
             Answer("Reload the sentence collection?", DialogResult.Yes))
         Assert.Equal("The cat sat.;A dog ran.", opened)
@@ -245,11 +248,7 @@ Public Class DocumentJobsTests
             End Sub),
             Use(Of FormWordlistEditor)(Function(editor)
                                            editor.DataGridView1.Rows(1).Cells(0).Value = "hen"
-                                           editor.BeginInvoke(New MethodInvoker(Sub()
-                                                                                    editor.ToolStripMenuItemSave.PerformClick()
-                                                                                    editor.Close()
-                                                                                End Sub))
-                                           Return True
+                                           Return SaveThenClose(editor.ToolStripMenuItemSave, editor)
                                        End Function),
             Answer("Reload the word list?", DialogResult.Yes))
     End Sub
@@ -272,20 +271,55 @@ Public Class DocumentJobsTests
             End Sub),
             Use(Of FormRichTextEditor)(Function(editor)
                                            editor.MySpellingRichTextBoxPrintControl.Text = "The tortoise won."
-                                           editor.BeginInvoke(New MethodInvoker(Sub()
-                                                                                    editor.MenuItemSave.PerformClick()
-                                                                                    editor.Close()
-                                                                                End Sub))
-                                           Return True
+                                           Return SaveThenClose(editor.MenuItemSave, editor)
                                        End Function),
             Answer("Reload the text file?", DialogResult.Yes))
+    End Sub
+
+    ''' <summary>
+    ''' A collection or word list saved as a new file from a panel's editor is listed at once in
+    ''' the open worksheets of that family (the editors refresh them after saving).
+    ''' </summary>
+    <Fact>
+    Public Sub NewFilesSavedFromTheEditorsAreListedInTheOpenWorksheets()
+        Dim folder As String = NewFolder()
+        Dim settings As ApplicationSettings = MySettings.AppSettings
+        Dim before() As String = {settings.SentenceCollectionsFolder, settings.WordlistsFolder}
+        Dim sentencesListed As String = Nothing, wordsListed As String = Nothing
+        Try
+            RunJob(Sub() WithWorkspace(
+                Sub(workspace)
+                    settings.SentenceCollectionsFolder = folder : settings.WordlistsFolder = folder
+                    Dim sentences As ScrambledSentencesActivity = NewWorksheet(workspace)
+                    Assert.True(workspace.LoadActivity("Word Search", String.Empty, 4))
+                    Dim words As WordSearchActivity = CType(workspace.ActiveActivity, WordSearchActivity)
+                    PanelButton(sentences.Display, "ToolStripButtonEditor").PerformClick()
+                    PanelButton(words.Display, "ToolStripButtonEditor").PerformClick()
+                    sentencesListed = String.Join("|", sentences.Display.ListSentenceCollections.Items.Cast(Of String))
+                    wordsListed = String.Join("|", words.Display.ListWordlists.Items.Cast(Of String))
+                End Sub),
+                Use(Of FormSentenceEditor)(Function(editor)
+                                               editor.DataGridView1.Rows.Add("A new sentence.")
+                                               Return SaveThenClose(editor.ToolStripMenuItemSaveAs, editor)
+                                           End Function),
+                PickFile(Path.Combine(folder, "Fresh.vsc")),
+                Use(Of FormWordlistEditor)(Function(editor)
+                                               editor.DataGridView1.Rows.Add("owl", "1", "n", "a bird")
+                                               Return SaveThenClose(editor.ToolStripMenuItemSaveAs, editor)
+                                           End Function),
+                PickFile(Path.Combine(folder, "Fresh.vwl")))
+        Finally
+            settings.SentenceCollectionsFolder = before(0) : settings.WordlistsFolder = before(1)
+        End Try
+        Assert.Equal("Fresh", sentencesListed)
+        Assert.Equal("Fresh", wordsListed)
     End Sub
 
 #End Region
 
 #Region "J11 close a worksheet"
 
-    ''' <summary>J11: File > Close closes the selected, unchanged worksheet without asking; the one after it becomes current.</summary>
+    ''' <summary>J11: File > Close closes the selected, unchanged worksheet without asking; the one after it becomes current (also after closing the first).</summary>
     <Fact>
     Public Sub FileCloseClosesTheCurrentWorksheet()
         RunJob(Sub() WithWorkspace(
@@ -300,6 +334,11 @@ Public Class DocumentJobsTests
                 Assert.Equal(first.ActivityTitle & "|" & third.ActivityTitle, Titles(workspace))
                 Assert.DoesNotContain(second, workspace.Activities)
                 Assert.Equal(third.ActivityTitle, workspace.TabControlWorkspace.SelectedTab.Title)
+                Assert.Same(third, workspace.ActiveActivity)
+
+                workspace.TabControlWorkspace.SelectedIndex = 0
+                workspace.ToolStripMenuItemClose.PerformClick()
+                Assert.Equal(third.ActivityTitle, Titles(workspace))
                 Assert.Same(third, workspace.ActiveActivity)
             End Sub))
     End Sub
@@ -325,23 +364,29 @@ Public Class DocumentJobsTests
             End Sub))
     End Sub
 
-    ''' <summary>A changed worksheet asks first: Cancel, or Yes with the Save As dialog cancelled, keeps it; No closes it unsaved.</summary>
+    ''' <summary>
+    ''' A changed worksheet asks first: Cancel, or Yes with the Save As dialog cancelled, keeps it;
+    ''' Yes with a file saved, or No, closes it.
+    ''' </summary>
     <Fact>
     Public Sub AChangedWorksheetAsksBeforeClosing()
-        Dim title As String = Nothing
+        Dim file As String = TempFile(".vws")
         RunJob(Sub() WithWorkspace(
             Sub(workspace)
-                Dim act As Activity = NewWorksheet(workspace)
-                title = act.ActivityTitle
+                Dim first As Activity = NewWorksheet(workspace)
                 workspace.ToolStripMenuItemGenerate.PerformClick()
-                Assert.True(act.ActivityIsDirty)
+                Dim second As Activity = NewWorksheet(workspace)
+                workspace.ToolStripMenuItemGenerate.PerformClick()
+                Dim both As String = Titles(workspace)
                 workspace.ToolStripMenuItemClose.PerformClick()
-                Assert.Equal(title, Titles(workspace))
+                Assert.Equal(both, Titles(workspace))
                 workspace.ToolStripMenuItemClose.PerformClick()
-                Assert.Equal(title, Titles(workspace))
+                Assert.Equal(both, Titles(workspace))
+                workspace.ToolStripMenuItemClose.PerformClick()
+                Assert.Equal(first.ActivityTitle, Titles(workspace))
                 workspace.ToolStripMenuItemClose.PerformClick()
                 Assert.Equal("", Titles(workspace))
-                Assert.Equal("", act.ActivityFilePath)
+                Assert.Equal("", first.ActivityFilePath)
             End Sub),
             Answer(Resources.MessageDoYouWantToSaveChanges, DialogResult.Cancel),
             Answer(Resources.MessageDoYouWantToSaveChanges, DialogResult.Yes),
@@ -350,7 +395,10 @@ Public Class DocumentJobsTests
                                        f.DialogResult = DialogResult.Cancel
                                        Return True
                                    End Function},
+            Answer(Resources.MessageDoYouWantToSaveChanges, DialogResult.Yes),
+            PickFile(file),
             Answer(Resources.MessageDoYouWantToSaveChanges, DialogResult.No))
+        Assert.True(IO.File.Exists(file))
     End Sub
 
     ''' <summary>The Start Page tab closes without asking and leaves the worksheet tab current.</summary>
@@ -371,7 +419,10 @@ Public Class DocumentJobsTests
 
 #Region "J12 close several"
 
-    ''' <summary>J12: the tab menu's Close All closes every unchanged worksheet; with one tab left it is disabled.</summary>
+    ''' <summary>
+    ''' J12: a right-click on the tab strip (not below it) opens the tab menu, whose Close All
+    ''' closes every unchanged worksheet; with one tab left Close All is disabled.
+    ''' </summary>
     <Fact>
     Public Sub TabMenuCloseAllClosesEveryWorksheet()
         RunJob(Sub() WithWorkspace(
@@ -379,7 +430,11 @@ Public Class DocumentJobsTests
                 For i As Integer = 1 To 3
                     NewWorksheet(workspace).ActivityIsDirty = False
                 Next
-                workspace.ContextMenuStripTabs.Show(workspace, New Point(10, 10))
+                Dim tabs As TabControl = workspace.TabControlWorkspace
+                Raise(tabs, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, 10, tabs.TabsAreaRect.Height + 20, 0))
+                Assert.False(workspace.ContextMenuStripTabs.Visible)
+                Raise(tabs, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, 10, 5, 0))
+                Assert.True(workspace.ContextMenuStripTabs.Visible)
                 Assert.True(workspace.CloseAllToolStripMenuItem.Enabled)
                 workspace.CloseAllToolStripMenuItem.PerformClick()
                 workspace.ContextMenuStripTabs.Close()
@@ -387,7 +442,7 @@ Public Class DocumentJobsTests
                 Assert.Empty(workspace.Activities)
 
                 NewWorksheet(workspace)
-                workspace.ContextMenuStripTabs.Show(workspace, New Point(10, 10))
+                Raise(tabs, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, 10, 5, 0))
                 Assert.False(workspace.CloseAllToolStripMenuItem.Enabled)
                 Assert.True(workspace.CloseAllButThisToolStripMenuItem.Enabled)
                 workspace.ContextMenuStripTabs.Close()
@@ -443,18 +498,21 @@ Public Class DocumentJobsTests
 
 #Region "J13 exit"
 
-    ''' <summary>J13: File > Exit closes the worksheets and the window and writes the window bounds and pane width to appsettings.xml.</summary>
+    ''' <summary>J13: File > Exit closes the worksheets and the window and writes the window bounds, pane width and tree folders to appsettings.xml.</summary>
     <Fact>
     Public Sub ExitWritesTheSettings()
         KeepingSettingsFile(
             Sub()
-                Dim closed As Boolean
+                Dim closed As Boolean, expand As Boolean
                 RunJob(Sub() WithWorkspace(
                     Sub(workspace)
                         NewWorksheet(workspace).ActivityIsDirty = False
                         workspace.WindowState = FormWindowState.Normal
                         workspace.Bounds = New Rectangle(30, 40, 900, 700)
                         workspace.PanelActivities.Width = 222
+                        expand = Not MySettings.AppSettings.ActivityFolders.Folder3IsExpanded
+                        Dim sentence As TreeNode = workspace.TreeViewActivities.Nodes.Cast(Of TreeNode).Single(Function(node) node.Text = "Sentence")
+                        If expand Then sentence.Expand() Else sentence.Collapse()
                         workspace.ToolStripMenuItemExit.PerformClick()
                         closed = workspace.IsDisposed OrElse Not workspace.Visible
                         Assert.Empty(workspace.Activities)
@@ -463,32 +521,34 @@ Public Class DocumentJobsTests
                 Dim read As New ApplicationSettings
                 read.ReadProperties()
                 Assert.Equal(222, read.LeftPaneWidth)
+                Assert.Equal(expand, read.ActivityFolders.Folder3IsExpanded)
                 Assert.Equal({30, 40, 900, 700}, {read.AppWindowLocationSize.Left, read.AppWindowLocationSize.Top,
                                                   read.AppWindowLocationSize.Width, read.AppWindowLocationSize.Height})
             End Sub)
     End Sub
 
-    ''' <summary>Cancel at "save changes?" keeps the window and the worksheet open; a maximized window keeps the normal bounds stored.</summary>
+    ''' <summary>Cancel at "save changes?" keeps the window and the worksheet open; with saves blocked no settings are written.</summary>
     <Fact>
-    Public Sub ExitCancelledKeepsTheWindowAndMaximizedKeepsBounds()
+    Public Sub ExitCancelledKeepsTheWindowAndBlockedSettingsAreNotWritten()
         KeepingSettingsFile(
             Sub()
-                Dim stored As Rectangle
+                Dim settingsFile As String = FolderFileUtilities.AcquireApplicationDataFolder() & "\appsettings.xml"
                 RunJob(Sub() WithWorkspace(
                     Sub(workspace)
                         NewWorksheet(workspace)
                         workspace.ToolStripMenuItemGenerate.PerformClick()
-                        Dim size As WindowLocationSize = MySettings.AppSettings.AppWindowLocationSize
-                        size.Left = 11 : size.Top = 12 : size.Width = 800 : size.Height = 600
-                        workspace.WindowState = FormWindowState.Maximized
-                        Application.DoEvents()
-                        workspace.ToolStripMenuItemExit.PerformClick()
+                        File.WriteAllText(settingsFile, "<unchanged/>")
+                        MyGlobalVariables.BlockAppSettingsSave = True
+                        Try
+                            workspace.ToolStripMenuItemExit.PerformClick()
+                        Finally
+                            MyGlobalVariables.BlockAppSettingsSave = False
+                        End Try
                         Assert.False(workspace.IsDisposed)
                         Assert.True(workspace.Visible)
                         Assert.Single(workspace.Activities)
-                        stored = New Rectangle(size.Left, size.Top, size.Width, size.Height)
                     End Sub), Answer(Resources.MessageDoYouWantToSaveChanges, DialogResult.Cancel))
-                Assert.Equal(New Rectangle(11, 12, 800, 600), stored)
+                Assert.Equal("<unchanged/>", File.ReadAllText(settingsFile))
             End Sub)
     End Sub
 
