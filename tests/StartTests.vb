@@ -13,6 +13,21 @@ End Class
 ''' </summary>
 <Collection("Start")>
 Public Class StartTests
+    Implements IDisposable
+
+    ' A new user's settings, folders and command line end with each test, so that later tests start as they would.
+    Private ReadOnly m_Settings As ApplicationSettings = MySettings.AppSettings
+    Private ReadOnly m_ConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+
+    Public Sub New()
+        MySettings.AppSettings = New ApplicationSettings
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        MyGlobalVariables.OpenWithFilePath = String.Empty
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_ConfigHome)
+        MySettings.AppSettings = m_Settings
+    End Sub
 
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
 
@@ -231,6 +246,7 @@ Public Class StartTests
 
     <Theory>
     <InlineData("Word List", "Word Search", "typed")>
+    <InlineData("Sentence", "Scrambled Sentences", "existing")>
     <InlineData("Text", "Missing Letters in Text", "existing")>
     <InlineData("Text", "Missing Letters in Text", "typed")>
     Public Sub J04_TheWizardMakesAGeneratedWorksheet(ByVal category As String, ByVal activity As String, ByVal data As String)
@@ -273,8 +289,15 @@ Public Class StartTests
                 Case "Sentence existing"
                     Assert.EndsWith("Sentences 1.vsc", CType(made, SentenceActivity).SentenceCollectionFilePath)
                     Assert.True(CType(made, SentenceActivity).WorkingSentences.Count > 0)
+                    ' The chosen collection is selected and in view in the Sentence Collections panel.
+                    Dim list As ListBox = CType(made.AcquireDisplay, UserInterfaceSentences).ListSentenceCollections
+                    Assert.Equal("Sentences 1", list.SelectedItem)
+                    Assert.InRange(list.SelectedIndex, list.TopIndex, list.Items.Count - 1)
                 Case "Text existing"
                     Assert.EndsWith("The Fox and the Grapes.rtf", CType(made, TextActivity).TextCollectionFilePath)
+                    Dim list As ListBox = CType(made.AcquireDisplay, UserInterfaceText).ListTextFiles
+                    Assert.Equal("The Fox and the Grapes.rtf", list.SelectedItem)
+                    Assert.InRange(list.SelectedIndex, list.TopIndex, list.Items.Count - 1)
                 Case "Text typed"
                     Assert.Equal(root & "\Text Files\Fable.rtf", CType(made, TextActivity).TextCollectionFilePath)
                     Assert.Contains("pebble", File.ReadAllText(root & "\Text Files\Fable.rtf"))
