@@ -526,9 +526,12 @@ Partial Public Class FormWorkspace
                     newTabPage.ToolTip = newActivity.ActivityTitle
                 End If
 
-                Me.TabControlWorkspace.TabPages.Add(newTabPage)
-
+                ' Shown before the page is added, so the page and the lists on it have their size
+                ' when their handles are made (Mono scrolls a list box shorter than one row past
+                ' its selected item).
                 If Me.TabControlWorkspace.Visible = False Then Me.TabControlWorkspace.Visible = True
+
+                Me.TabControlWorkspace.TabPages.Add(newTabPage)
 
                 Me.TabControlWorkspace.SelectedTab = newTabPage
 
@@ -579,9 +582,9 @@ Partial Public Class FormWorkspace
                     newTabPage.ToolTip = newActivity.ActivityTitle
                 End If
 
-                Me.TabControlWorkspace.TabPages.Add(newTabPage)
-
                 If Not Me.TabControlWorkspace.Visible Then Me.TabControlWorkspace.Visible = True
+
+                Me.TabControlWorkspace.TabPages.Add(newTabPage)
 
                 Me.TabControlWorkspace.SelectedTab = newTabPage
 

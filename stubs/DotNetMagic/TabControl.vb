@@ -178,6 +178,8 @@ Namespace Global.Crownwood.DotNetMagic.Controls
         Friend Sub PageInserted(ByVal page As TabPage, ByVal index As Integer)
             page.Dock = DockStyle.Fill
             page.Visible = False
+            ' A hidden page is left out of docking, so it takes the page area here.
+            page.Bounds = DisplayRectangle
             Controls.Add(page)
             If index <= _selected Then _selected += 1
             PerformLayout()
