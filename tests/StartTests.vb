@@ -15,18 +15,22 @@ End Class
 Public Class StartTests
     Implements IDisposable
 
-    ' A new user's settings, folders and command line end with each test, so that later tests start as they would.
+    ' A new user's settings, printer settings, folders and command line end with each test, so that later tests start as they would.
     Private ReadOnly m_Settings As ApplicationSettings = MySettings.AppSettings
     Private ReadOnly m_ConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
 
+    Private ReadOnly m_PrinterSettings As Printing.PrinterSettings = MySettings.AppPrinterSettings
+
     Public Sub New()
         MySettings.AppSettings = New ApplicationSettings
+        MySettings.AppPrinterSettings = CType(Utilities.DeepClone(m_PrinterSettings), Printing.PrinterSettings)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         MyGlobalVariables.OpenWithFilePath = String.Empty
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_ConfigHome)
         MySettings.AppSettings = m_Settings
+        MySettings.AppPrinterSettings = m_PrinterSettings
     End Sub
 
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
