@@ -1697,7 +1697,8 @@ Public MustInherit Class Activity
                 For Each papersize As System.Drawing.Printing.PaperSize In MyPrintDocument.PrinterSettings.PaperSizes
                     ' The match is on the PaperKind name because SaveDocumentPageSettings
                     ' stores Kind.ToString. Both sides must keep using the same form, or no
-                    ' saved paper is ever found.
+                    ' saved paper is ever found. A Custom kind's stored paper name finds none
+                    ' and is rebuilt below from the saved name and size.
                     If papersize.Kind.ToString = DocumentPageSettings.PaperName.Trim Then
 
                         ' found a valid name for the PaperSize object
@@ -1816,7 +1817,8 @@ Public MustInherit Class Activity
         Try
             ' A failure reading the paper size keeps the old paper values, but orientation and
             ' margins below are still copied.
-            DocumentPageSettings.PaperName = MyPrintDocument.DefaultPageSettings.PaperSize.Kind.ToString
+            ' Mono gives named CUPS papers (A4...) Kind Custom: for those the paper's own name is kept.
+            DocumentPageSettings.PaperName = If(MyPrintDocument.DefaultPageSettings.PaperSize.Kind = Printing.PaperKind.Custom, MyPrintDocument.DefaultPageSettings.PaperSize.PaperName, MyPrintDocument.DefaultPageSettings.PaperSize.Kind.ToString)
             DocumentPageSettings.PaperWidth = MyPrintDocument.DefaultPageSettings.PaperSize.Width
             DocumentPageSettings.PaperHeight = MyPrintDocument.DefaultPageSettings.PaperSize.Height
         Catch ipe As Printing.InvalidPrinterException
@@ -1933,8 +1935,11 @@ Public MustInherit Class Activity
         Using pageSetupDialog As New System.Windows.Forms.PageSetupDialog
             'show page setup
             pageSetupDialog.Document = MyPrintDocument
+            ' Mono's dialog converts the margins to and from whole millimetres itself.
+            Dim monoDialog As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+            Dim shownMargins As Printing.Margins = CType(pageSetupDialog.PageSettings.Margins.Clone, Printing.Margins)
             'convert margins for metric regional systems
-            If System.Globalization.RegionInfo.CurrentRegion.IsMetric = True Then
+            If System.Globalization.RegionInfo.CurrentRegion.IsMetric = True AndAlso Not monoDialog Then
                 ' Converting between these units scales by 2.54, so a margin of 100 is shown
                 ' as 254. The Cancel branch converts back, 254 to 100, which leaves the
                 ' margins as they were. After OK, the dialog's own values are kept and nothing
@@ -1947,6 +1952,16 @@ Public MustInherit Class Activity
             End If
             Try
                 If pageSetupDialog.ShowDialog(FormWorkspace) = DialogResult.OK Then
+                    ' A margin whose whole millimetres were left alone in Mono's dialog keeps its
+                    ' value (1 inch would come back as 0.98 inch).
+                    If monoDialog Then
+                        With pageSetupDialog.PageSettings.Margins
+                            If Math.Round(.Left * 0.254) = Math.Round(shownMargins.Left * 0.254) Then .Left = shownMargins.Left
+                            If Math.Round(.Top * 0.254) = Math.Round(shownMargins.Top * 0.254) Then .Top = shownMargins.Top
+                            If Math.Round(.Right * 0.254) = Math.Round(shownMargins.Right * 0.254) Then .Right = shownMargins.Right
+                            If Math.Round(.Bottom * 0.254) = Math.Round(shownMargins.Bottom * 0.254) Then .Bottom = shownMargins.Bottom
+                        End With
+                    End If
                     Dim paperName As String
                     Dim paperKind As Integer
                     paperKind = pageSetupDialog.PrinterSettings.DefaultPageSettings.PaperSize.RawKind
@@ -1979,7 +1994,7 @@ Public MustInherit Class Activity
                     success = True
                 Else
                     'convert margins for metric regional systems
-                    If System.Globalization.RegionInfo.CurrentRegion.IsMetric = True Then
+                    If System.Globalization.RegionInfo.CurrentRegion.IsMetric = True AndAlso Not monoDialog Then
                         pageSetupDialog.PageSettings.Margins = Printing.PrinterUnitConvert.Convert( _
                             pageSetupDialog.PageSettings.Margins, _
                             Printing.PrinterUnit.HundredthsOfAMillimeter, _
@@ -2680,6 +2695,8 @@ Public MustInherit Class Activity
             .Compress = False
         End With
 
+        ' The worksheet's paper and orientation, as a save stores them.
+        SaveDocumentPageSettings()
         Dim pageSize As dbAutoTrack.PDFWriter.PageSize = GetPdfPageSize(DocumentPageSettings.PaperName)
         Dim pageOrientation As dbAutoTrack.PDFWriter.PageOrientation = GetPdfPageOrientation(DocumentPageSettings.Landscape)
 

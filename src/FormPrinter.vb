@@ -137,10 +137,15 @@ Public Class FormPrinter
             Utilities.ShowWarningMessage(My.Resources.MessagePrinterPropertiesNotAccessed)
 
             Exit Sub
+        Catch ex As NotImplementedException
+            ' Mono has no printer driver window: GetHdevmode is not implemented there.
+            Utilities.ShowWarningMessage(My.Resources.MessagePrinterPropertiesNotAccessed)
+
+            Exit Sub
         Finally
-            ' The handle from GetHdevmode belongs to this method and is freed on every path,
-            ' including the warning exits.
-            NativeMethods.GlobalFree(hDevMode)
+            ' The handle from GetHdevmode belongs to this method and is freed on every path
+            ' where it was obtained, including the warning exits.
+            If hDevMode <> IntPtr.Zero Then NativeMethods.GlobalFree(hDevMode)
             Me.Refresh()
         End Try
     End Sub

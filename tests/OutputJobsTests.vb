@@ -18,15 +18,20 @@ Partial Public Class WorksheetJobsTests
                  Dim a = Open(w, "Word Search", "Glaciation.vwl")
                  Try
                      Assert.True(a.BoundsWidth < a.BoundsHeight)
+                     Dim margins = CType(a.MyPrintDocument.DefaultPageSettings.Margins.Clone, Margins)
                      Handlers.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) f.Text = "Page Setup",
                          Sub(f)
                              Named(Of RadioButton)(f, "radio_landscape").Checked = True
+                             Named(Of Control)(f, "textbox_left").Text = "30"
                              Named(Of Button)(f, "button_ok").PerformClick()
                          End Sub))
                      Press(w.ToolStripButtonPageSetup)
                      Assert.True(a.BoundsWidth > a.BoundsHeight)
                      Assert.True(Display(a).Display.PictureBoxPage.Width > Display(a).Display.PictureBoxPage.Height)
                      Assert.True(MySettings.AppPrinterSettings.DefaultPageSettings.Landscape)
+                     ' Margins left alone stay as they were; the one typed (in millimetres) comes back.
+                     Dim after = a.MyPrintDocument.DefaultPageSettings.Margins
+                     Assert.Equal({margins.Top, margins.Right, margins.Bottom, 30}, {after.Top, after.Right, after.Bottom, CInt(Math.Round(after.Left * 0.254))})
                  Finally
                      MySettings.AppPrinterSettings.DefaultPageSettings.Landscape = False
                  End Try
@@ -111,6 +116,20 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
+    ''' <summary>Without a Windows printer driver window, Printer Properties ends in the program's warning.</summary>
+    <Fact>
+    Public Sub PrinterPropertiesWarnsWithoutADriverWindow()
+        OnUi(Sub(w)
+                 Open(w, "Word Search", "Glaciation.vwl")
+                 WhenShown(Of FormPrinter)(Sub(d)
+                                               d.ButtonPrinterProperties.PerformClick()
+                                               d.ButtonCancel.PerformClick()
+                                           End Sub)
+                 Press(w.ToolStripMenuItemPrinter)
+                 Assert.Contains(Global.ZallaLor.VocabularyWF4.My.Resources.Resources.MessagePrinterPropertiesNotAccessed, Messages)
+             End Sub)
+    End Sub
+
     ' ---- J30 ----
     <Fact>
     Public Sub ExportPdfWritesWorksheetAndKey()
@@ -118,6 +137,9 @@ Partial Public Class WorksheetJobsTests
                  Dim a = Open(w, "Word Search", "Glaciation.vwl")
                  Dim filePath As String = Path.Combine(Path.GetTempPath(), "t1-" & Guid.NewGuid.ToString("N") & ".pdf")
                  Dim keyPath As String = filePath.Replace(".pdf", "_key.pdf")
+                 ' A4 landscape, as Page Setup leaves it (Mono lists A4 with Kind Custom).
+                 a.MyPrintDocument.DefaultPageSettings.PaperSize = a.MyPrintDocument.PrinterSettings.PaperSizes.Cast(Of PaperSize).First(Function(p) p.PaperName = "A4")
+                 a.MyPrintDocument.DefaultPageSettings.Landscape = True
                  Try
                      WhenShown(Of FormExportPdf)(Sub(d)
                                                      d.CheckBoxWorksheet.Checked = True
@@ -128,9 +150,11 @@ Partial Public Class WorksheetJobsTests
                      Press(w.ToolStripMenuItemPdf)
                      Assert.Contains("Export was successful.", Messages)
                      For Each file As String In {filePath, keyPath}
-                         Dim text As String = PdfText(file).ToLowerInvariant
+                         Dim text As String = Poppler("pdftotext", """" & file & """ -").ToLowerInvariant
                          Assert.Contains("ice and snow", text)
                          Assert.Contains("glacier", text)
+                         ' The worksheet's paper and orientation.
+                         Assert.Contains("842 x 595 pts (A4)", Poppler("pdfinfo", """" & file & """"))
                      Next
                  Finally
                      File.Delete(filePath)
@@ -139,8 +163,8 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    Private Shared Function PdfText(ByVal filePath As String) As String
-        Dim start As New ProcessStartInfo("pdftotext", """" & filePath & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+    Private Shared Function Poppler(ByVal tool As String, ByVal arguments As String) As String
+        Dim start As New ProcessStartInfo(tool, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using p As Process = Process.Start(start)
             Dim text As String = p.StandardOutput.ReadToEnd
             p.WaitForExit()
