@@ -105,12 +105,14 @@ Public Class ActivityTests
 
     ''' <summary>
     ''' Runs job on its own thread; each modal window that answer does not take is closed and its
-    ''' text returned. The epigraph file is the sample one, so Initiate finds a quotation.
+    ''' text returned. The epigraph file is the sample one, so Initiate finds a quotation. The program's
+    ''' error window fails the job.
     ''' </summary>
     Friend Shared Function RunWithMessageBoxes(ByVal job As Action, Optional ByVal answer As Func(Of Form, Boolean) = Nothing) As List(Of String)
         MySettings.AppSettings.EpigraphsFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Epigraph Collections", "riddles.vqr")
         Dim messages As New List(Of String)
         Dim failure As Exception = Nothing
+        Dim unexpected As String = Nothing
         Dim worker As New Thread(
             Sub()
                 Using timer As New System.Windows.Forms.Timer With {.Interval = 100}
@@ -118,6 +120,7 @@ Public Class ActivityTests
                         Sub()
                             For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired).ToList
                                 If answer IsNot Nothing AndAlso answer(box) Then Continue For
+                                If TypeOf box Is FormExceptions Then unexpected = "FormExceptions: " & box.Text & vbLf & CType(box, FormExceptions).ErrorReport
                                 Dim field As FieldInfo = box.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                 messages.Add(If(field Is Nothing, box.Text, CStr(field.GetValue(box))))
                                 box.DialogResult = DialogResult.OK
@@ -134,6 +137,7 @@ Public Class ActivityTests
         worker.SetApartmentState(ApartmentState.STA)
         worker.Start()
         Assert.True(worker.Join(60000), "The job did not end.")
+        Assert.True(unexpected Is Nothing, "A window the test does not expect: " & unexpected)
         If failure IsNot Nothing Then Throw New Exception(failure.ToString, failure)
         Return messages
     End Function

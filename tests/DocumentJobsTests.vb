@@ -13,18 +13,23 @@ Public Class DocumentJobsTests
     ''' <summary>
     ''' Shows the program's main window (its default instance on the job's thread, the one the
     ''' activities and editors reach), closes a Start Page tab, runs steps and disposes the window.
+    ''' New worksheets take their quotation from the sample epigraph file, whether or not the user's
+    ''' folder holds it yet (the program places it there on a first start, not in a test run).
     ''' </summary>
     Private Shared Sub WithWorkspace(ByVal steps As Action(Of FormWorkspace))
         Dim workspace As FormWorkspace = Global.ZallaLor.VocabularyWF4.My.MyProject.Forms.FormWorkspace
+        Dim epigraphs As String = MySettings.AppSettings.EpigraphsFile
         Try
             workspace.Show()
             Application.DoEvents()
+            MySettings.AppSettings.EpigraphsFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Epigraph Collections", "riddles.vqr")
             For Each page As TabPage In workspace.TabControlWorkspace.TabPages.Cast(Of TabPage).Where(Function(p) p.Title = "Start Page").ToList
                 workspace.TabControlWorkspace.TabPages.Remove(page)
             Next
             steps(workspace)
         Finally
             workspace.Dispose()
+            MySettings.AppSettings.EpigraphsFile = epigraphs
         End Try
     End Sub
 
@@ -469,10 +474,11 @@ Public Class DocumentJobsTests
                 Assert.Equal("", Titles(workspace))
                 Assert.Empty(workspace.Activities)
             End Sub),
-            New Reply With {.Match = Function(f, text) text.Contains(middle), .Act = Function(f)
-                                                                                       f.DialogResult = DialogResult.Cancel
-                                                                                       Return True
-                                                                                   End Function})
+            New Reply With {.Match = Function(f, text) middle IsNot Nothing AndAlso text.Contains(middle),
+                            .Act = Function(f)
+                                       f.DialogResult = DialogResult.Cancel
+                                       Return True
+                                   End Function})
     End Sub
 
     ''' <summary>Close All But This keeps only the selected worksheet, and it stays current.</summary>

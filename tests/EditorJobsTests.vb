@@ -24,7 +24,8 @@ Public MustInherit Class UiJobTestBase
 
     ''' <summary>
     ''' Runs job; each modal window it opens goes to the next reply if that reply matches, else it is
-    ''' cancelled and noted. Fails if a reply is left unused, the job throws, or it runs over 45 s.
+    ''' cancelled and noted. Fails if a reply is left unused, the job throws, or it runs over 45 s;
+    ''' fails at once (every window then cancelled) on the program's error window or a reply that throws.
     ''' Returns "type: text" of every modal window seen.
     ''' </summary>
     Protected Shared Function RunJob(ByVal job As Action, ByVal ParamArray replies() As Reply) As List(Of String)
@@ -32,6 +33,7 @@ Public MustInherit Class UiJobTestBase
         Dim pending As New Queue(Of Reply)(replies)
         Dim failure As Exception = Nothing
         Dim timedOut As Boolean
+        Dim unexpected As String = Nothing
         Dim worker As New Thread(
             Sub()
                 Dim handled As New List(Of Form)
@@ -40,8 +42,8 @@ Public MustInherit Class UiJobTestBase
                     AddHandler timer.Tick,
                         Sub()
                             Dim open As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired).ToList
-                            If (DateTime.Now - started).TotalSeconds > 45 Then
-                                timedOut = True
+                            If (DateTime.Now - started).TotalSeconds > 45 Then timedOut = True
+                            If timedOut OrElse unexpected IsNot Nothing Then
                                 For Each f As Form In open
                                     f.DialogResult = DialogResult.Cancel
                                 Next
@@ -52,12 +54,18 @@ Public MustInherit Class UiJobTestBase
                             Dim window As Form = open.LastOrDefault(Function(f) Not handled.Contains(f))
                             If window Is Nothing Then Return
                             Dim text As String = WindowText(window)
-                            If pending.Count > 0 AndAlso pending.Peek.Match(window, text) Then
-                                If Not pending.Peek.Act(window) Then Return
-                                pending.Dequeue()
-                            Else
-                                window.DialogResult = DialogResult.Cancel
-                            End If
+                            ' An exception out of a tick would stop the timer under Mono and leave later windows open.
+                            Try
+                                If pending.Count > 0 AndAlso pending.Peek.Match(window, text) Then
+                                    If Not pending.Peek.Act(window) Then Return
+                                    pending.Dequeue()
+                                Else
+                                    If TypeOf window Is FormExceptions Then unexpected = "FormExceptions: " & text & vbLf & CType(window, FormExceptions).ErrorReport
+                                    window.DialogResult = DialogResult.Cancel
+                                End If
+                            Catch ex As Exception
+                                unexpected = window.GetType.Name & ": " & text & vbLf & "The reply threw: " & ex.ToString
+                            End Try
                             handled.Add(window)
                             seen.Add(window.GetType.Name & ": " & text)
                         End Sub
@@ -72,6 +80,7 @@ Public MustInherit Class UiJobTestBase
         worker.SetApartmentState(ApartmentState.STA)
         worker.Start()
         Assert.True(worker.Join(90000), "The job did not end.")
+        Assert.True(unexpected Is Nothing, "A window the test does not expect: " & unexpected)
         If failure IsNot Nothing Then Throw New Exception("The job threw: " & failure.ToString, failure)
         Assert.False(timedOut, "A window stayed open: " & String.Join(" | ", seen))
         Assert.True(pending.Count = 0, "Expected window(s) never came. Seen: " & String.Join(" | ", seen))
