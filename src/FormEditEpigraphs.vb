@@ -118,6 +118,8 @@ Public Class FormEditEpigraphs
             printDlg.Document = Me.PrintDocument1
             If Not (printDlg.ShowDialog = DialogResult.OK) Then Return
 
+            ' Mono's PrintDialog wraps the document's controller, which a preview may have left there.
+            Me.PrintDocument1.PrintController = New StandardPrintController
             Me.PrintDocument1.Print()
             Return
         End Using
@@ -126,6 +128,9 @@ Public Class FormEditEpigraphs
     Private Sub ToolStripMenuItemPrintPreviewClick(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItemPrintPreview.Click
         Using printDlg As New PrintPreviewDialog
             printDlg.Document = Me.PrintDocument1
+            ' Mono's preview draws through a controller of its own only if the document holds no
+            ' controller that a print dialog or an earlier preview left.
+            Me.PrintDocument1.PrintController = New StandardPrintController
             printDlg.ShowDialog()
         End Using
         Exit Sub
@@ -493,6 +498,7 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
         'Try to open items
         Dim fs As FileStream = Nothing
         Dim i As Integer
+        Dim blocked As Boolean = m_BlockGridEvents
         Try
             fs = FolderFileUtilities.OpenFileStreamReadOnly(filePath, False)
             If fs Is Nothing Then Exit Sub
@@ -565,9 +571,10 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
                 fs.Dispose()
             End If
             Cursor.Current = Cursors.Default
-            ' Cleared in Finally so every exit path, including the XML error exit, leaves grid
-            ' events enabled.
-            m_BlockGridEvents = False
+            ' Put back in Finally on every exit path, including the XML error exit. Opened from the
+            ' constructor, grid events stay blocked for Load to clear, because Mono raises
+            ' RowsRemoved when the grid's handle is created.
+            m_BlockGridEvents = blocked
         End Try
     End Sub
 
@@ -876,7 +883,8 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
         If DataGridView1.Rows.Count = 0 Then Me.EnableGeneralMenu(False)
     End Sub
 
-    Private Sub DataGridView1RowsAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles DataGridView1.RowsAdded
+    ' Mono raises UserAddedRow, not RowsAdded, for a row typed into the new row.
+    Private Sub DataGridView1RowsAdded(ByVal sender As Object, ByVal e As EventArgs) Handles DataGridView1.RowsAdded, DataGridView1.UserAddedRow
         If m_BlockGridEvents Then Exit Sub
 
         Me.EnableGeneralMenu(True)
@@ -936,6 +944,7 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
     Private Sub PrintDocument1PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) _
         Handles PrintDocument1.PrintPage
 
+        PrintUtilities.SetPrinterPageUnit(e.Graphics)
         ' declarations 
         Static colLefts As ArrayList = New ArrayList
         ' Static locals keep their values between PrintPage calls, so later pages reuse the column

@@ -103,6 +103,8 @@ Public Class FormSentenceEditor
         Using printDialog As New PrintDialog()
             printDialog.Document = PrintDocument1
             If printDialog.ShowDialog() = DialogResult.OK Then
+                ' Mono's PrintDialog wraps the document's controller, which a preview may have left there.
+                PrintDocument1.PrintController = New StandardPrintController
                 PrintDocument1.Print()
             End If
         End Using
@@ -111,6 +113,9 @@ Public Class FormSentenceEditor
     Private Sub ToolStripMenuItemPrintPreviewClick(sender As Object, e As EventArgs) Handles ToolStripMenuItemPrintPreview.Click
         Using printPreview As New PrintPreviewDialog()
             printPreview.Document = PrintDocument1
+            ' Mono's preview draws through a controller of its own only if the document holds no
+            ' controller that a print dialog or an earlier preview left.
+            PrintDocument1.PrintController = New StandardPrintController
             printPreview.ShowDialog()
         End Using
     End Sub
@@ -446,6 +451,7 @@ Public Class FormSentenceEditor
         If Not File.Exists(filePath) Then Exit Sub
 
         Dim fs As FileStream = Nothing
+        Dim blocked As Boolean = m_BlockGridEvents
         Try
             fs = OpenFileStreamReadOnly(filePath, False)
             If fs Is Nothing Then Exit Sub
@@ -511,7 +517,9 @@ Public Class FormSentenceEditor
                 fs.Dispose()
             End If
             Cursor.Current = Cursors.Default
-            m_BlockGridEvents = False
+            ' A collection opened before the form is shown leaves grid events blocked for Load to
+            ' clear, because Mono raises RowsRemoved when the grid's handle is created.
+            m_BlockGridEvents = blocked
         End Try
     End Sub
 
@@ -803,7 +811,8 @@ Public Class FormSentenceEditor
         End If
     End Sub
 
-    Private Sub DataGridView1RowsAdded(sender As Object, e As DataGridViewRowsAddedEventArgs) Handles DataGridView1.RowsAdded
+    ' Mono raises UserAddedRow, not RowsAdded, for a row typed into the new row.
+    Private Sub DataGridView1RowsAdded(sender As Object, e As EventArgs) Handles DataGridView1.RowsAdded, DataGridView1.UserAddedRow
         If m_BlockGridEvents Then Exit Sub
         EnableGeneralMenu(True)
     End Sub
@@ -884,6 +893,7 @@ Public Class FormSentenceEditor
     ''' the footer and asks for another page. The column layout is worked out on page 1.
     ''' </summary>
     Private Sub PrintDocument1PrintPage(sender As Object, e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
+        SetPrinterPageUnit(e.Graphics)
 
         Static rowHeight As Integer
 

@@ -115,6 +115,8 @@ Public Class FormWordlistEditor
         Using printer As PrintDialog = New PrintDialog()        'Print a wordlist 
             printer.Document = PrintDocument1
             If printer.ShowDialog() = DialogResult.OK Then
+                ' Mono's PrintDialog wraps the document's controller, which a preview may have left there.
+                PrintDocument1.PrintController = New Printing.StandardPrintController
                 ' A Win32Exception from the printer ends the print without a message.
                 Try
                     PrintDocument1.Print()
@@ -129,6 +131,9 @@ Public Class FormWordlistEditor
             previewer.Document = PrintDocument1
             ' Preview uses the same PrintDocument. BeginPrint resets its state, so a later print
             ' still starts from the first row.
+            ' Mono's preview draws through a controller of its own only if the document holds no
+            ' controller that a print dialog or an earlier preview left.
+            PrintDocument1.PrintController = New Printing.StandardPrintController
             previewer.ShowDialog()
         End Using
     End Sub
@@ -699,6 +704,9 @@ Public Class FormWordlistEditor
         End If
         Dim row As DataGridViewRow
         ' Blocks grid events so that adding the loaded rows does not flag the document as changed.
+        ' A list opened before the form is shown leaves them blocked for Load to clear, because Mono
+        ' raises RowsRemoved when the grid's handle is created.
+        Dim blocked As Boolean = m_BlockGridEvents
         m_BlockGridEvents = True                                    'Stop any grid events
 
         If Not combineCollections Then DataGridView1.Rows.Clear()
@@ -728,7 +736,7 @@ Public Class FormWordlistEditor
             Me.Text = "Word Lists"
         End If
         EnableGeneralMenu(True)
-        m_BlockGridEvents = False                                  'Allow grid events
+        m_BlockGridEvents = blocked                                'Grid events as before
     End Sub
 
 #End Region
@@ -1323,6 +1331,7 @@ Public Class FormWordlistEditor
     End Sub
 
     Private Sub PrintDocument1PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
+        PrintUtilities.SetPrinterPageUnit(e.Graphics)
         Static x As Int32
         Static width As Int16
         Static headerBounds As ArrayList

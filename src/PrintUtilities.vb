@@ -115,6 +115,18 @@ Friend Module PrintUtilities
         MySettings.AppSettings.CurrentPageSettings.MarginBottom = MySettings.AppPrinterSettings.DefaultPageSettings.Margins.Bottom
 
     End Sub
+    ''' <summary>
+    ''' Mono's printer Graphics has an empty clip in its Display unit, so text drawn into a
+    ''' rectangle is cut away, and its text comes out 100/72 too large. In points scaled by 0.72 a
+    ''' unit is still a hundredth of an inch, and the page prints as the preview shows it. A Graphics
+    ''' with a clip (a preview) is left as it is.
+    ''' </summary>
+    Public Sub SetPrinterPageUnit(ByVal g As Graphics)
+        If Not g.VisibleClipBounds.IsEmpty Then Return
+        g.PageUnit = GraphicsUnit.Point
+        g.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
+    End Sub
+
     Public Function PrinterInstalled() As Boolean
         Try
             ' If the installed printers cannot be listed, that is treated as no printer.

@@ -379,6 +379,47 @@ Public Class EditorJobsTests
         Assert.False(lastHasMore)
     End Sub
 
+    ''' <summary>Preview, Print, Preview, Preview: the printed page holds the rows, and every preview has a page.</summary>
+    <Fact>
+    Public Sub WordlistPrintAndPreviewShowTheRowsEveryTime()
+        Dim file As String = TempFile(".ps")
+        ' Mono's PrintPreviewControl keeps its pages in page_infos.
+        Dim closePreview As Reply = Use(Of PrintPreviewDialog)(
+            Function(preview)
+                Dim pages = CType(GetType(PrintPreviewControl).GetField("page_infos", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(preview.PrintPreviewControl), Array)
+                If pages Is Nothing OrElse pages.Length = 0 Then Return False
+                preview.BeginInvoke(New MethodInvoker(AddressOf preview.Close))
+                Return True
+            End Function)
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        AddWords(editor, {"glacier", "1", "n", "a river of ice"})
+                        editor.PrintDocument1.PrinterSettings.PrintFileName = file
+                        editor.ToolStripMenuItemPrintPreview.PerformClick()
+                        editor.ToolStripMenuItemPrint.PerformClick()
+                        ' Mono's preview would ask for a file name too.
+                        editor.PrintDocument1.PrinterSettings.PrintToFile = False
+                        editor.ToolStripMenuItemPrintPreview.PerformClick()
+                        editor.ToolStripMenuItemPrintPreview.PerformClick()
+                    End Sub),
+               closePreview,
+               New Reply With {
+                   .Match = Function(f, text) f.GetType.Name = "DialogForm",
+                   .Act = Function(f)
+                              ' Mono's PrintDialog: Print to file writes the printer's PostScript to PrintFileName.
+                              f.Controls.OfType(Of GroupBox).SelectMany(Function(g) g.Controls.OfType(Of CheckBox)).First(Function(c) c.Text = "Print to fil&e").Checked = True
+                              Return Click(f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK"))
+                          End Function},
+               closePreview, closePreview)
+        Dim start As New ProcessStartInfo("ps2ascii", """" & file & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Process = Process.Start(start)
+            Dim text As String = p.StandardOutput.ReadToEnd
+            p.WaitForExit()
+            Assert.Contains("glacier", text)
+            Assert.Contains("river", text)
+        End Using
+    End Sub
+
     ''' <summary>Writes a word list file as the word list editor saves it.</summary>
     Private Shared Sub WriteWordlist(ByVal file As String, ByVal ParamArray items()() As String)
         Dim root As New XElement(XName.Get("Wordlist", "Schoolhouse Technologies"))
@@ -388,6 +429,25 @@ Public Class EditorJobsTests
                 New XElement(root.Name.Namespace + "Classification", item(2)), New XElement(root.Name.Namespace + "Clue", item(3))))
         Next
         root.Save(file)
+    End Sub
+
+    ''' <summary>Editors opened on a file and left untouched close without asking to save.</summary>
+    <Fact>
+    Public Sub EditorsOpenedOnAFileCloseWithoutAsking()
+        Dim list As String = TempFile(".vwl"), sentences As String = TempFile(".vsc")
+        WriteWordlist(list, {"cat", "1", "n", "a pet"})
+        File.WriteAllText(sentences, "<Sentences><Item>The cat sat.</Item></Sentences>")
+        Dim seen As List(Of String) = RunJob(
+            Sub()
+                Dim wordlistEditor As New FormWordlistEditor, sentenceEditor As New FormSentenceEditor
+                wordlistEditor.OpenWordlist(list, False)
+                sentenceEditor.OpenCollection(sentences, False)
+                ' The quotation and riddle editor opens its collection as it is made.
+                For Each editor As Form In {wordlistEditor, sentenceEditor, New FormEditEpigraphs}
+                    WithForm(editor, Sub(f) f.Close())
+                Next
+            End Sub)
+        Assert.DoesNotContain(seen, Function(window) window.Contains("Do you want to save"))
     End Sub
 
     ''' <summary>J37: Search finds matching words in the chosen lists and adds them sorted.</summary>
@@ -527,6 +587,26 @@ Public Class EditorJobsTests
                     End Sub), PickFile(file), PickFile(file))
         Assert.Equal("", afterNew)
         Assert.Equal("What has keys but no locks? A piano.", afterOpen)
+    End Sub
+
+    ''' <summary>Rows typed into a new collection enable Check Spelling (Mono raises UserAddedRow for them, not RowsAdded).</summary>
+    <Fact>
+    Public Sub RowsTypedAfterNewEnableCheckSpelling()
+        Dim enabled As New List(Of Boolean)
+        Dim typeAfterNew As Action(Of DataGridView, ToolStripMenuItem, ToolStripMenuItem) =
+            Sub(grid, newItem, checkSpelling)
+                newItem.PerformClick()
+                grid.CurrentCell = grid.Rows(grid.NewRowIndex).Cells(0)
+                grid.BeginEdit(True)
+                grid.EditingControl.Text = "A riddle"
+                grid.EndEdit()
+                enabled.Add(checkSpelling.Enabled)
+            End Sub
+        RunJob(Sub()
+                   WithForm(New FormEditEpigraphs, Sub(editor) typeAfterNew(editor.DataGridView1, editor.ToolStripMenuItemNew, editor.ToolStripMenuItemCheckSpelling))
+                   WithForm(New FormSentenceEditor, Sub(editor) typeAfterNew(editor.DataGridView1, editor.ToolStripMenuItemNew, editor.ToolStripMenuItemCheckSpelling))
+               End Sub)
+        Assert.Equal({True, True}, enabled)
     End Sub
 
     ''' <summary>J41: Check Spelling walks the grid; Change puts the suggestion in the cell.</summary>
