@@ -2286,6 +2286,8 @@ Public MustInherit Class Activity
         myLeft = e.PageSettings.Margins.Left
         myTop = e.PageSettings.Margins.Top
 
+        PrintUtilities.SetPrinterPageUnit(e.Graphics, myLeft, myTop)
+
         Try
             PageDraw(Pages(m_PrintPageCount), _
                 e.Graphics, myLeft, myTop, 1, m_PrintKey, True)

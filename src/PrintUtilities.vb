@@ -117,14 +117,16 @@ Friend Module PrintUtilities
     End Sub
     ''' <summary>
     ''' Mono's printer Graphics has an empty clip in its Display unit, so text drawn into a
-    ''' rectangle is cut away, and its text comes out 100/72 too large. In points scaled by 0.72 a
-    ''' unit is still a hundredth of an inch, and the page prints as the preview shows it. A Graphics
-    ''' with a clip (a preview) is left as it is.
+    ''' rectangle is cut away; it draws text in points whatever the unit (100/72 too large) and
+    ''' ignores OriginAtMargins. In points scaled by 0.72 a unit is still a hundredth of an inch,
+    ''' and moved by left and top the page prints as the preview shows it. The transform is set,
+    ''' not added to, as Mono keeps one Graphics for all pages. A Graphics with a clip (a preview,
+    ''' Windows' printer) is left as it is.
     ''' </summary>
-    Public Sub SetPrinterPageUnit(ByVal g As Graphics)
+    Public Sub SetPrinterPageUnit(ByVal g As Graphics, Optional ByVal left As Single = 0, Optional ByVal top As Single = 0)
         If Not g.VisibleClipBounds.IsEmpty Then Return
         g.PageUnit = GraphicsUnit.Point
-        g.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
+        g.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, left * 0.72F, top * 0.72F)
     End Sub
 
     Public Function PrinterInstalled() As Boolean

@@ -96,6 +96,32 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
+    ''' <summary>The printed page holds the whole page: under Mono's printer Graphics its text came
+    ''' out 100/72 too large and the footer fell off the paper. The CUPS PDF printer writes the job
+    ''' to ~/PDF a moment later.</summary>
+    <Fact>
+    Public Sub PrintedPageKeepsTheFooter()
+        OnUi(Sub(w)
+                 Dim a = Open(w, "Word Search", "Glaciation.vwl")
+                 Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+                 Dim jobs As Func(Of String()) = Function() If(Directory.Exists(folder), Directory.GetFiles(folder), New String() {})
+                 Dim before As String() = jobs()
+                 PrintedPages(w, a, Sub(d)
+                                        d.UpDownWorksheets.Value = 1
+                                        d.UpDownAnswerKeys.Value = 0
+                                        d.ButtonPrint.PerformClick()
+                                    End Sub)
+                 Dim text As String = String.Empty
+                 Dim watch As Stopwatch = Stopwatch.StartNew
+                 Do Until text.Contains("ice and snow") OrElse watch.Elapsed.TotalSeconds > 20
+                     Threading.Thread.Sleep(250)
+                     text = String.Join(" ", jobs().Except(before).Select(Function(f) Poppler("pdftotext", """" & f & """ -").ToLowerInvariant))
+                 Loop
+                 Assert.Contains("ice and snow", text)
+                 Assert.Contains("vocabulary worksheet factory", text)
+             End Sub)
+    End Sub
+
     ' ---- J29 ----
     <Fact>
     Public Sub PrinterDialogShowsTheWorksheetsPrinter()
