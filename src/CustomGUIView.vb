@@ -148,8 +148,8 @@ Public Class CustomGUIView
 #Region "Highlighting Errors"
 
     ''' <summary>
-    ''' The highlight colour and style are read only when the word is highlighted or the selection
-    ''' changes. Changing them does not restyle text that is already shown.
+    ''' The highlight colour and style are read only when the word is highlighted (SetQuery).
+    ''' Changing them does not restyle text that is already shown.
     ''' </summary>
     Private _HighlightFontColor As System.Drawing.Color = Color.Red
 
@@ -189,10 +189,8 @@ Public Class CustomGUIView
         If queryWordPane.TextLength - (queryWordPane.SelectionStart + queryWordPane.SelectionLength) < editableEndFromEnd Then
             queryWordPane.SelectionLength = queryWordPane.TextLength - editableEndFromEnd - queryWordPane.SelectionStart
         End If
-        ' Re-applies the highlight to the current selection. With an empty selection this sets the
-        ' format for the next typed character, so new text in the word also appears highlighted.
-        queryWordPane.SelectionColor = HighlightFontColor
-        queryWordPane.SelectionFont = New Font(queryWordPane.SelectionFont, HighlightFontStyle)
+        ' The highlight is set in SetQuery only: restyling here re-enters this handler while Mono's
+        ' RichTextBox lays out the text, and its font table then fails ("Item has already been added").
     End Sub
 
     ''' <summary>

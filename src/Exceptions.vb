@@ -72,7 +72,8 @@ Friend Module Exceptions
                     End If
 
                     intColon = Stack.IndexOf(":", System.StringComparison.OrdinalIgnoreCase)
-                    If Not intColon = -1 Then
+                    ' Cut only after a path was found; a trace without backslashes (Mono) is kept whole.
+                    If Not intColon = -1 AndAlso Not intSlash = -1 Then
                         Stack = Stack.Substring(intColon, Stack.Length - intColon)
                     End If
 

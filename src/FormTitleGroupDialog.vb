@@ -109,7 +109,7 @@ Public Class FormTitleGroupDialog
         Dim g As Graphics
         Dim sf As New StringFormat()
 
-        Me.PictureBox.Image = New Bitmap(Me.PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Me.PictureBox.Image = New Bitmap(Me.PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         g = Graphics.FromImage(Me.PictureBox.Image)
         g.Clear(Color.White)
 

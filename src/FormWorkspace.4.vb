@@ -703,7 +703,7 @@ Partial Public Class FormWorkspace
         ' Accepts 25 to 300 inclusive, the same limits UpdateZoomButtons uses. Out-of-range input
         ' leaves the zoom and the combo text unchanged.
         If y < 25 Or y > 300 Then
-            ShowInfoMessage(My.Resources.MessageEnterANumberBetween & " 25 " & My.Resources.TextAnd & "300.")
+            ShowInfoMessage(My.Resources.MessageEnterANumberBetween & " 25 " & My.Resources.TextAnd & " 300.")
             Exit Sub
         End If
         Dim zoom As Decimal = y * 0.01D

@@ -15,9 +15,19 @@ Public Class OpenPictureDialog
 
     End Sub
 
-    Protected Overrides Sub InitializeDialog(ByVal openFileDialog As System.Windows.Forms.OpenFileDialog)
+    ''' <summary>
+    ''' Mono's FileNameEditor implements neither EditValue nor InitializeDialog, so the dialog is
+    ''' shown here; Cancel keeps the old value.
+    ''' </summary>
+    Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
+        Using dialog As New System.Windows.Forms.OpenFileDialog
+            InitializeDialog(dialog)
+            If dialog.ShowDialog() = DialogResult.OK Then Return dialog.FileName
+        End Using
+        Return value
+    End Function
 
-        MyBase.InitializeDialog(openFileDialog)
+    Protected Overrides Sub InitializeDialog(ByVal openFileDialog As System.Windows.Forms.OpenFileDialog)
 
         With openFileDialog
             .ValidateNames = True

@@ -772,4 +772,35 @@ Public Class EditorJobsTests
         Assert.Equal("The house is " & synonym & ".", withSynonym)
     End Sub
 
+    ''' <summary>Check Spelling after another dialog and bold text: both words are found, Change and Ignore take them, the check ends.</summary>
+    <Fact>
+    Public Sub TextEditorSpellCheckWorksAfterBoldText()
+        Dim seen As New List(Of String), result As String = Nothing
+        RunJob(Sub()
+                   ' Help > About first, as a user may: its text fills Mono's shared font table.
+                   Using about As New FormAbout
+                       about.Show()
+                       Application.DoEvents()
+                   End Using
+                   WithForm(New FormRichTextEditor,
+                    Sub(editor)
+                        editor.MySpellingRichTextBoxPrintControl.Text = "The quick fox jumpd over the bok."
+                        editor.MySpellingRichTextBoxPrintControl.Select(4, 5)
+                        editor.MenuItemBold.PerformClick()
+                        editor.MenuItemCheckSpelling.PerformClick()
+                        Dim view As CustomGUIView = Application.OpenForms.OfType(Of CustomGUIView).Single
+                        Dim list As ListBox = CType(GetType(CustomGUIView).GetField("_suggestionsList", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view), ListBox)
+                        seen.Add(view.GetQueryCorrection)
+                        list.SelectedIndex = list.Items.IndexOf("jumped")
+                        CType(GetType(CustomGUIView).GetField("_changeButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view), Button).PerformClick()
+                        seen.Add(view.GetQueryCorrection & If(list.Items.Contains("book"), " (book)", ""))
+                        CType(GetType(CustomGUIView).GetField("_ignoreButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view), Button).PerformClick()
+                        result = editor.MySpellingRichTextBoxPrintControl.Text
+                    End Sub)
+               End Sub,
+               Answer("The spelling check is", DialogResult.OK))
+        Assert.Equal({"jumpd", "bok (book)"}, seen)
+        Assert.Equal("The quick fox jumped over the bok.", result)
+    End Sub
+
 End Class

@@ -142,6 +142,7 @@ Public Class ToolJobsTests
                                      Return Click(form.ButtonOk)
                                  End Function))
         Assert.Matches("^Version \d+\.\d+", version)
+        Assert.DoesNotContain("+", version)
         Assert.False(String.IsNullOrWhiteSpace(about))
     End Sub
 
@@ -175,12 +176,18 @@ Public Class ToolJobsTests
         End Try
     End Sub
 
-    ''' <summary>J55: an unexpected error (with its inner error) opens the report; Send records it through the FogBugz client.</summary>
+    ''' <summary>J55: an unexpected error (with its inner error) opens the report, its stack from the frame that threw; Send records it through the FogBugz client.</summary>
     <Fact>
     Public Sub ErrorReportSendsTheReport()
         Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "FogBugz", "BugReports")
         Dim started As DateTime = DateTime.Now.AddSeconds(-1)
-        RunJob(Sub() Exceptions.Handle(New InvalidOperationException("t2 test failure 4711", New IOException("inner cause 4712"))),
+        RunJob(Sub()
+                   Try
+                       Throw New InvalidOperationException("t2 test failure 4711", New IOException("inner cause 4712"))
+                   Catch ex As InvalidOperationException
+                       Exceptions.Handle(ex)
+                   End Try
+               End Sub,
                Use(Of FormExceptions)(Function(report)
                                           report.TextBoxEmail.Text = "teacher@school.example"
                                           Return Click(report.ButtonSend)
@@ -191,6 +198,7 @@ Public Class ToolJobsTests
         Assert.Contains("Email: teacher@school.example", sent)
         Assert.Contains("InvalidOperationException", sent)
         Assert.Contains("inner cause 4712", sent)
+        Assert.Matches("STACK: +at ZallaLor\.VocabularyWF4\.Tests\.ToolJobsTests", sent)
     End Sub
 
 End Class

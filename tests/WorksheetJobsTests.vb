@@ -170,6 +170,10 @@ Partial Public Class WorksheetJobsTests
     End Function
 
     Private Shared Function GridRow(ByVal a As Activity, ByVal rowName As String) As VisualHint.SmartPropertyGrid.Property
+        Return GridRow(Display(a).Display.MyPropertyGrid, rowName)
+    End Function
+
+    Private Shared Function GridRow(ByVal grid As VisualHint.SmartPropertyGrid.PropertyGrid, ByVal rowName As String) As VisualHint.SmartPropertyGrid.Property
         Dim found As VisualHint.SmartPropertyGrid.Property = Nothing
         Dim walk As Action(Of VisualHint.SmartPropertyGrid.PropertyEnumerator) = Nothing
         walk = Sub(e)
@@ -180,7 +184,7 @@ Partial Public Class WorksheetJobsTests
                        x.MoveNext()
                    End While
                End Sub
-        walk(Display(a).Display.MyPropertyGrid.FirstProperty)
+        walk(grid.FirstProperty)
         Assert.NotNull(found)
         Return found
     End Function
@@ -293,7 +297,7 @@ Partial Public Class WorksheetJobsTests
                  Dim a = Open(w, "Word Search", "Glaciation.vwl")
                  w.ComboBoxZoom.Text = "400"
                  Invoke(w.ComboBoxZoom, "OnKeyUp", New KeyEventArgs(Keys.Enter))
-                 Assert.Contains(Messages, Function(m) m.Contains("300"))
+                 Assert.Contains(Messages, Function(m) m.Contains(" and 300."))
                  Assert.NotEqual(4D, a.Zoom)
                  w.ComboBoxZoom.Text = "300"
                  Invoke(w.ComboBoxZoom, "OnKeyUp", New KeyEventArgs(Keys.Enter))
@@ -336,6 +340,21 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
+    ''' <summary>A colour row's "...": Cancel keeps the colour, though another was picked.</summary>
+    <Fact>
+    Public Sub ColourCancelKeepsTheColour()
+        OnUi(Sub(w)
+                 Dim ws = CType(Open(w, "Word Search", "Glaciation.vwl"), WordSearchActivity)
+                 Handlers.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) f.GetType.Name = "DialogForm",
+                     Sub(f)
+                         CType(f.GetType.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), ColorDialog).Color = Color.Green
+                         f.DialogResult = DialogResult.Cancel
+                     End Sub))
+                 Invoke(Display(ws).Display.MyPropertyGrid, "ButtonClicked", GridRow(ws, "Key Color"))
+                 Assert.Equal(Color.Red, ws.KeyColor)
+             End Sub)
+    End Sub
+
     ''' <summary>A Refresh1 row redraws the same puzzle; a long title is cut to 200 characters;
     ''' the "More Options..." button opens the title group dialog.</summary>
     <Fact>
@@ -372,6 +391,29 @@ Partial Public Class WorksheetJobsTests
                  Assert.Equal("Unit Seven", a.TitleText)
                  Assert.NotEqual(before, Shown(a))
              End Sub)
+    End Sub
+
+    ''' <summary>The title group dialog's "..." for Picture File opens a file dialog and sets the picture chosen.</summary>
+    <Fact>
+    Public Sub TitleGroupDialogPicksAPictureFile()
+        Dim clipart As String = MySettings.AppSettings.ClipartFolder
+        Try
+            OnUi(Sub(w)
+                     Open(w, "Word Search", "Glaciation.vwl")
+                     Dim picture As String = APicture()
+                     Dim chosen As String = Nothing
+                     WhenShown(Of FormTitleGroupDialog)(Sub(d)
+                                                            WhenFileDialog(picture, 1)
+                                                            Invoke(d.MyPropertyGrid, "ButtonClicked", GridRow(d.MyPropertyGrid, "Picture File"))
+                                                            chosen = d.MyTitleGroupProperties.Picture.ImagePath
+                                                            d.ButtonCancel.PerformClick()
+                                                        End Sub)
+                     Press(w.ToolStripButtonTitleGroup)
+                     Assert.Equal(picture, chosen)
+                 End Sub)
+        Finally
+            MySettings.AppSettings.ClipartFolder = clipart
+        End Try
     End Sub
 
     ' ---- J21 ----

@@ -37,10 +37,9 @@ Public Class EditorColor
         Dim oColor As Drawing.Color = value
         editor.Color = oColor
 
-        ' The dialog result is not checked, so Color and CustomColors are read back whether the
-        ' user pressed OK or Cancel.
-        editor.ShowDialog()
-        oColor = editor.Color
+        ' Color is read back only after OK (Mono's dialog keeps the colour picked after Cancel);
+        ' CustomColors are read back either way.
+        If editor.ShowDialog() = DialogResult.OK Then oColor = editor.Color
         MySettings.AppSettings.CustomColors = editor.CustomColors
         ' Disposing and clearing the field after each edit means a fresh dialog is created next
         ' time. Dispose(disposing) only finds a dialog while an edit is open.
