@@ -91,6 +91,12 @@ Public Class StartTests
         Dim shown As Boolean
         Using timer As New Timer With {.Interval = 200}
             AddHandler timer.Tick, Sub()
+                                       ' The program's error window fails the test at once.
+                                       Dim report As FormExceptions = Application.OpenForms.OfType(Of FormExceptions)().FirstOrDefault()
+                                       If report IsNot Nothing Then
+                                           failure = New InvalidOperationException("A window the test does not expect: FormExceptions: " & report.Text & vbLf & report.ErrorReport)
+                                           report.Close()
+                                       End If
                                        Dim dialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
                                        If dialog Is Nothing OrElse Not dialog.Visible Then Return
                                        timer.Stop()

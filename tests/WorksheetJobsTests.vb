@@ -96,6 +96,12 @@ Partial Public Class WorksheetJobsTests
                     Exit Sub
                 End If
             Next
+            ' The program's error window that no handler takes fails the test at once.
+            If TypeOf f Is FormExceptions AndAlso f.Visible Then
+                Crashes.Add(New InvalidOperationException("A window the test does not expect: FormExceptions: " & f.Text & vbLf & CType(f, FormExceptions).ErrorReport))
+                f.Close()
+                Exit Sub
+            End If
         Next
     End Sub
 
