@@ -120,7 +120,7 @@ Public Class ActivityTests
                         Sub()
                             For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible AndAlso Not f.InvokeRequired).ToList
                                 If answer IsNot Nothing AndAlso answer(box) Then Continue For
-                                If TypeOf box Is FormExceptions Then unexpected = "FormExceptions: " & box.Text & vbLf & CType(box, FormExceptions).ErrorReport
+                                If TypeOf box Is FormExceptions Then unexpected = UiJobTestBase.ErrorWindowText(CType(box, FormExceptions))
                                 Dim field As FieldInfo = box.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                 messages.Add(If(field Is Nothing, box.Text, CStr(field.GetValue(box))))
                                 box.DialogResult = DialogResult.OK
@@ -137,7 +137,7 @@ Public Class ActivityTests
         worker.SetApartmentState(ApartmentState.STA)
         worker.Start()
         Assert.True(worker.Join(60000), "The job did not end.")
-        Assert.True(unexpected Is Nothing, "A window the test does not expect: " & unexpected)
+        Assert.True(unexpected Is Nothing, unexpected)
         If failure IsNot Nothing Then Throw New Exception(failure.ToString, failure)
         Return messages
     End Function

@@ -60,11 +60,11 @@ Public MustInherit Class UiJobTestBase
                                     If Not pending.Peek.Act(window) Then Return
                                     pending.Dequeue()
                                 Else
-                                    If TypeOf window Is FormExceptions Then unexpected = "FormExceptions: " & text & vbLf & CType(window, FormExceptions).ErrorReport
+                                    If TypeOf window Is FormExceptions Then unexpected = ErrorWindowText(CType(window, FormExceptions))
                                     window.DialogResult = DialogResult.Cancel
                                 End If
                             Catch ex As Exception
-                                unexpected = window.GetType.Name & ": " & text & vbLf & "The reply threw: " & ex.ToString
+                                unexpected = "A window the test does not expect: " & window.GetType.Name & ": " & text & vbLf & "The reply threw: " & ex.ToString
                             End Try
                             handled.Add(window)
                             seen.Add(window.GetType.Name & ": " & text)
@@ -80,7 +80,7 @@ Public MustInherit Class UiJobTestBase
         worker.SetApartmentState(ApartmentState.STA)
         worker.Start()
         Assert.True(worker.Join(90000), "The job did not end.")
-        Assert.True(unexpected Is Nothing, "A window the test does not expect: " & unexpected)
+        Assert.True(unexpected Is Nothing, unexpected)
         If failure IsNot Nothing Then Throw New Exception("The job threw: " & failure.ToString, failure)
         Assert.False(timedOut, "A window stayed open: " & String.Join(" | ", seen))
         Assert.True(pending.Count = 0, "Expected window(s) never came. Seen: " & String.Join(" | ", seen))
@@ -88,6 +88,11 @@ Public MustInherit Class UiJobTestBase
     End Function
 
     ''' <summary>The message of a message box, else the window title.</summary>
+    ''' <summary>The program's error window, as a test that did not expect it names it: title and report.</summary>
+    Friend Shared Function ErrorWindowText(ByVal report As FormExceptions) As String
+        Return "A window the test does not expect: FormExceptions: " & report.Text & vbLf & report.ErrorReport
+    End Function
+
     Private Shared Function WindowText(ByVal window As Form) As String
         Dim field As FieldInfo = window.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         If field IsNot Nothing Then Return CStr(field.GetValue(window))
@@ -411,13 +416,9 @@ Public Class EditorJobsTests
                               Return Click(f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK"))
                           End Function},
                closePreview, closePreview)
-        Dim start As New ProcessStartInfo("ps2ascii", """" & file & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using p As Process = Process.Start(start)
-            Dim text As String = p.StandardOutput.ReadToEnd
-            p.WaitForExit()
-            Assert.Contains("glacier", text)
-            Assert.Contains("river", text)
-        End Using
+        Dim printed As String = WorksheetJobsTests.ToolOutput("ps2ascii", """" & file & """")
+        Assert.Contains("glacier", printed)
+        Assert.Contains("river", printed)
     End Sub
 
     ''' <summary>Writes a word list file as the word list editor saves it.</summary>

@@ -115,7 +115,7 @@ Partial Public Class WorksheetJobsTests
                  Dim watch As Stopwatch = Stopwatch.StartNew
                  Do Until text.Contains("ice and snow") OrElse watch.Elapsed.TotalSeconds > 20
                      Threading.Thread.Sleep(250)
-                     text = String.Join(" ", jobs().Except(before).Select(Function(f) Poppler("pdftotext", """" & f & """ -").ToLowerInvariant))
+                     text = String.Join(" ", jobs().Except(before).Select(Function(f) ToolOutput("pdftotext", """" & f & """ -").ToLowerInvariant))
                  Loop
                  Assert.Contains("ice and snow", text)
                  Assert.Contains("vocabulary worksheet factory", text)
@@ -176,11 +176,11 @@ Partial Public Class WorksheetJobsTests
                      Press(w.ToolStripMenuItemPdf)
                      Assert.Contains("Export was successful.", Messages)
                      For Each file As String In {filePath, keyPath}
-                         Dim text As String = Poppler("pdftotext", """" & file & """ -").ToLowerInvariant
+                         Dim text As String = ToolOutput("pdftotext", """" & file & """ -").ToLowerInvariant
                          Assert.Contains("ice and snow", text)
                          Assert.Contains("glacier", text)
                          ' The worksheet's paper and orientation.
-                         Assert.Contains("842 x 595 pts (A4)", Poppler("pdfinfo", """" & file & """"))
+                         Assert.Contains("842 x 595 pts (A4)", ToolOutput("pdfinfo", """" & file & """"))
                      Next
                  Finally
                      File.Delete(filePath)
@@ -189,7 +189,8 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    Private Shared Function Poppler(ByVal tool As String, ByVal arguments As String) As String
+    ''' <summary>The standard output of a command-line tool (pdftotext, pdfinfo, ps2ascii).</summary>
+    Friend Shared Function ToolOutput(ByVal tool As String, ByVal arguments As String) As String
         Dim start As New ProcessStartInfo(tool, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using p As Process = Process.Start(start)
             Dim text As String = p.StandardOutput.ReadToEnd

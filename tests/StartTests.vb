@@ -94,7 +94,7 @@ Public Class StartTests
                                        ' The program's error window fails the test at once.
                                        Dim report As FormExceptions = Application.OpenForms.OfType(Of FormExceptions)().FirstOrDefault()
                                        If report IsNot Nothing Then
-                                           failure = New InvalidOperationException("A window the test does not expect: FormExceptions: " & report.Text & vbLf & report.ErrorReport)
+                                           failure = New InvalidOperationException(UiJobTestBase.ErrorWindowText(report))
                                            report.Close()
                                        End If
                                        Dim dialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()

@@ -98,7 +98,7 @@ Partial Public Class WorksheetJobsTests
             Next
             ' The program's error window that no handler takes fails the test at once.
             If TypeOf f Is FormExceptions AndAlso f.Visible Then
-                Crashes.Add(New InvalidOperationException("A window the test does not expect: FormExceptions: " & f.Text & vbLf & CType(f, FormExceptions).ErrorReport))
+                Crashes.Add(New InvalidOperationException(UiJobTestBase.ErrorWindowText(CType(f, FormExceptions))))
                 f.Close()
                 Exit Sub
             End If
