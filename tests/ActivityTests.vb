@@ -104,12 +104,19 @@ Public Class ActivityTests
     End Function
 
     ''' <summary>
+    ''' The sample quotation and riddle file beside the tests. Worksheets made without the program's
+    ''' start take it, whether or not the user's folder holds the samples yet (the program places
+    ''' them there on its first start); with no file, Initiate waits on a message box.
+    ''' </summary>
+    Friend Shared ReadOnly SampleEpigraphsFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Epigraph Collections", "riddles.vqr")
+
+    ''' <summary>
     ''' Runs job on its own thread; each modal window that answer does not take is closed and its
     ''' text returned. The epigraph file is the sample one, so Initiate finds a quotation. The program's
     ''' error window fails the job.
     ''' </summary>
     Friend Shared Function RunWithMessageBoxes(ByVal job As Action, Optional ByVal answer As Func(Of Form, Boolean) = Nothing) As List(Of String)
-        MySettings.AppSettings.EpigraphsFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Epigraph Collections", "riddles.vqr")
+        MySettings.AppSettings.EpigraphsFile = SampleEpigraphsFile
         Dim messages As New List(Of String)
         Dim failure As Exception = Nothing
         Dim unexpected As String = Nothing

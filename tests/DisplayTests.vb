@@ -6,6 +6,10 @@ Imports System.Text
 ''' </summary>
 Public Class DisplayTests
 
+    Public Sub New()
+        MySettings.AppSettings.EpigraphsFile = ActivityTests.SampleEpigraphsFile
+    End Sub
+
     Private Shared Function MakeFolder() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "uitest" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(folder)

@@ -22,7 +22,7 @@ Public Class DocumentJobsTests
         Try
             workspace.Show()
             Application.DoEvents()
-            MySettings.AppSettings.EpigraphsFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Epigraph Collections", "riddles.vqr")
+            MySettings.AppSettings.EpigraphsFile = ActivityTests.SampleEpigraphsFile
             For Each page As TabPage In workspace.TabControlWorkspace.TabPages.Cast(Of TabPage).Where(Function(p) p.Title = "Start Page").ToList
                 workspace.TabControlWorkspace.TabPages.Remove(page)
             Next
