@@ -948,6 +948,7 @@ Public MustInherit Class Activity
                 writer.Flush()
             Catch ae As IO.IOException
                 Utilities.ShowErrorMessage("File could not be saved. Reason: " & ae.Message)
+                Return False
             End Try
 
             Return True
@@ -2372,7 +2373,7 @@ Public MustInherit Class Activity
         'in the redrawpage method. text point size and leading can still use scaling
 
         Dim documentPageNumber As Integer = objPage.PageNumber + 1
-        Dim stringFormat As New System.Drawing.StringFormat
+        Dim stringFormat As System.Drawing.StringFormat
 
         'smaller resolution is used for drawing on the screen and screen-dependent font measurements 
         'larger resolution is used for drawing on the printer and printer-dependent font measurements
@@ -2443,6 +2444,7 @@ Public MustInherit Class Activity
                 objPage.DrawEvaluationBanner(graphics, leftOffset, topOffset, zoom)
             End If
         End If
+        stringFormat.Dispose()
     End Sub
 
     ''' <summary>Exports the current page as an image.</summary>
@@ -2564,11 +2566,13 @@ Public MustInherit Class Activity
         Dim exportPdfForm As New FormExportPdf
         Dim result As DialogResult = exportPdfForm.ShowDialog()
         If result <> DialogResult.OK Then
+            exportPdfForm.Dispose()
             Return
         End If
 
         Dim makeWorksheet As Boolean = exportPdfForm.CheckBoxWorksheet.Checked
         Dim makeKey As Boolean = exportPdfForm.CheckBoxKey.Checked
+        exportPdfForm.Dispose()
         If (makeWorksheet = False) And (makeKey = False) Then
             Return
         End If
@@ -2596,6 +2600,7 @@ Public MustInherit Class Activity
         If saveDialog.ShowDialog() = DialogResult.OK Then
             filePath = saveDialog.FileName
             If filePath = String.Empty Then
+                saveDialog.Dispose()
                 Return
             End If
             ' The ".pdf" ending must be in place here, because the key file name below is made
@@ -2608,6 +2613,7 @@ Public MustInherit Class Activity
             End If
             saveDialog.Dispose()
         Else
+            saveDialog.Dispose()
             Return
         End If
 
@@ -2750,12 +2756,14 @@ Public MustInherit Class Activity
         If fileStream.CanWrite = False Then
             Return False
         End If
+        Dim generateFailed As Boolean
         Try
             progressBar.Increment(1)
             progressBar.Refresh()
             pdfDocument.Generate(fileStream)
         Catch ex As Exception
-            Return False
+            Utilities.ShowErrorMessage("File could not be saved. Reason: " & ex.Message)
+            generateFailed = True
         Finally
             progressBar.Increment(1)
             progressBar.Refresh()
@@ -2763,6 +2771,10 @@ Public MustInherit Class Activity
             fileStream.Close()
             fileStream.Dispose()
         End Try
+        If generateFailed Then
+            File.Delete(filePath)
+            Return False
+        End If
         Return True
     End Function
 
