@@ -613,7 +613,7 @@ Public Class AlphabetSoupActivity
             ' search below matches the run of letters placed in the question.
             answer = theCell.Labels("answer").Text.Trim
             'removes weird characters in the answer
-            While answer.IndexOfAny(answerCharacters) > 0
+            While answer.IndexOfAny(answerCharacters) >= 0
                 answer = answer.Remove(answer.IndexOfAny(answerCharacters), 1)
             End While
 
@@ -860,7 +860,7 @@ Public Class AlphabetSoupActivity
             ' ActivityLayout strips the same set from the answer so that it can find the word
             ' inside the question.
             Dim theWord As String = ActiveWordlist(spot).Word
-            While theWord.IndexOfAny(takeOutCharacters) > 0
+            While theWord.IndexOfAny(takeOutCharacters) >= 0
                 theWord = theWord.Remove(theWord.IndexOfAny(takeOutCharacters), 1)
             End While
             ActiveWordlist(spot).ModifiedWord = theWord
