@@ -1094,6 +1094,7 @@ Public Class AlphabeticalActivity
         ' The ListBox is used only as a sorter. With Sorted set, its items come back in
         ' alphabetical order.
         Dim answerListBox As New ListBox
+        Dim usedWords(WorkingWordlist.Count - 1) As Boolean
 
         'Generate ActivityData Datatable
 
@@ -1114,8 +1115,10 @@ Public Class AlphabeticalActivity
                 'Add the words in their correct order
                 For loopCount2 = 0 To WorkingWordlist.Count - 1
                     'Alphabeticalize something here (add the next word to the list) and include it's active state
-                    If CType(answerListBox.Items(loopCount), String) = WorkingWordlist(loopCount2).Word Then
+                    If Not usedWords(loopCount2) AndAlso CType(answerListBox.Items(loopCount), String) = WorkingWordlist(loopCount2).Word Then
                         ActiveWordlist.Add(WorkingWordlist(loopCount2))
+                        usedWords(loopCount2) = True
+                        Exit For
                     End If
                 Next
             Next
@@ -1125,8 +1128,10 @@ Public Class AlphabeticalActivity
                 'Add the words in their correct order
                 For loopCount2 = 0 To WorkingWordlist.Count - 1
                     'Alphabeticalize something here (add the next word to the list) and include it's active state
-                    If CType(answerListBox.Items(loopCount), String) = WorkingWordlist(loopCount2).Word Then
+                    If Not usedWords(loopCount2) AndAlso CType(answerListBox.Items(loopCount), String) = WorkingWordlist(loopCount2).Word Then
                         ActiveWordlist.Add(WorkingWordlist(loopCount2))
+                        usedWords(loopCount2) = True
+                        Exit For
                     End If
                 Next
             Next
