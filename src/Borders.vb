@@ -143,6 +143,7 @@ Public Class Borders
 
                 'Draw the line
                 graphics.DrawLine(p, x1, y1, x2, y2)
+                p.Dispose()
             End If
 
             'Draw a line at left
@@ -158,6 +159,7 @@ Public Class Borders
 
                 'Draw the line
                 graphics.DrawLine(p, x1, y1, x2, y2)
+                p.Dispose()
             End If
 
             'Draw a line at right
@@ -175,6 +177,7 @@ Public Class Borders
 
                 'Draw the line
                 graphics.DrawLine(p, x1, y1, x2, y2)
+                p.Dispose()
             End If
 
             'Draw a line at the bottom
@@ -190,6 +193,7 @@ Public Class Borders
 
                 'Draw the line
                 graphics.DrawLine(p, x1, y1, x2, y2)
+                p.Dispose()
             End If
         End If
     End Sub
