@@ -289,10 +289,9 @@ Public Class ClozeActivity
 
             height = richTextLine.Height + Me.VerticalSpacing
 
-            ' Lines are stacked by multiplying the current line's height by its index on the page.
-            ' With a line height of 20 and VerticalSpacing 15, height is 35, and the third line on
-            ' a page (subLineCount 2) sits at pageTop + 70.
-            textTop = pageTop + (height * subLineCount)
+            ' Each line is placed below the lines already on the page, at pageTop plus the page's
+            ' height so far, which sums each earlier line's height plus VerticalSpacing.
+            textTop = pageTop + m_ModifiedTextPages(pageNumber).Height
 
             richTextLine.Top = textTop
             richTextLine.Left = currentPage.Left
@@ -361,7 +360,7 @@ Public Class ClozeActivity
 
             height = richTextLine.Height + Me.VerticalSpacing
 
-            textTop = pageTop + (height * subLineCount)
+            textTop = pageTop + m_AnswerTextPages(pageNumber).Height
 
             richTextLine.Top = textTop
             richTextLine.Left = currentPage.Left
@@ -401,9 +400,9 @@ Public Class ClozeActivity
                 words.Items.Add(cutWords(index))
             Next
         End If
-        ' With no cut words the method returns before WordBankList.Clear, so the existing list is
-        ' left as it was.
+        ' With no cut words the list is cleared and the method returns.
         If words.Items.Count = 0 Then
+            Me.WordBankList.Clear()
             Return
         End If
 
