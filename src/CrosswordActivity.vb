@@ -791,7 +791,7 @@ Public Class CrosswordActivity
 
         rowHeight = cellSize
         For Each nextRow In ActivityDataTable.Rows
-            nextRow.Left = tempLeft
+            nextRow.Left = ActivityDataTable.Left
             nextRow.Width = tableWidth
             nextRow.Height = rowHeight
             nextRow.Top = tempTop
@@ -1174,7 +1174,7 @@ Public Class CrosswordActivity
                     tempString = WorkingWordlist(tempArray(iChar)).Word
                     If Concatenate = True Then
                         ' Remove all the spaces and dashes from the word in the string and concatenate
-                        While tempString.IndexOfAny(myCharacters) > 0
+                        While tempString.IndexOfAny(myCharacters) >= 0
                             tempString = tempString.Remove(tempString.IndexOfAny(myCharacters), 1)
                         End While
                     End If
