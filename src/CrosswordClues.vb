@@ -422,7 +422,8 @@ Public Class CrosswordClues
 
             ' Increment new line position 
             intCurrentTopX = objCell.Top + objCell.Height
-            ' ActualHeight is kept up to date only for the leading list's cells.
+            ' ActualHeight is kept up to date only for the leading list's cells, and for the
+            ' tables that only the following list fills.
             objCurrentTable.ActualHeight += objCell.Height
 
             ' Reduce current table's available height
@@ -449,14 +450,32 @@ Public Class CrosswordClues
         objCurrentTable = Tables(intColumnCount)
         intCurrentTopX = objCurrentTable.Top                                ' Top of shape to hold this cell
         intCurrentHeightX = objCurrentTable.Height                          ' height of current table, reducing as new cell added.
+        Dim intLeadingTableCount As Integer = Tables.Count
         ' The following list starts on table intFirstClueInColumnXTwo (0 or 1). Overflow here
-        ' only steps to the next table the leading list created. No page is added, and this
+        ' steps to the next table, adding a page only when the leading list created none. This
         ' heading gets no keep-with-first-clue check.
         For Each objCell In objCells
 
             ' Check if there is sufficient space to hold the cell
             If intCurrentHeightX < objCell.Height Then
                 ' There is not sufficient height to add cell so fill new page
+
+                If intColumnCount + 1 >= Tables.Count Then
+                    ' Increment page number
+                    intValu = intValu + 1
+
+                    ' Add new page 
+                    objParent.AddNewPage()
+                    objWorkArea = objParent.Pages(intValu).WorkArea
+
+                    ' Add new table                        
+                    objTable = New Table
+                    objTable.Width = objWorkArea.Width
+                    objTable.Left = objWorkArea.Left
+                    objTable.Top = objWorkArea.Top
+                    objTable.Height = objWorkArea.Height
+                    Tables.Add(objTable)
+                End If
 
                 ' Increment column number
                 intColumnCount = intColumnCount + 1
@@ -475,6 +494,7 @@ Public Class CrosswordClues
 
             ' Increment new line position 
             intCurrentTopX = objCell.Top + objCell.Height
+            If intColumnCount >= intLeadingTableCount Then objCurrentTable.ActualHeight += objCell.Height
 
             ' Reduce current table's available height
             intCurrentHeightX -= objCell.Height
