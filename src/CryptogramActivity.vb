@@ -521,7 +521,7 @@ Public Class CryptogramActivity
                 page.Top = tableDetails.Top
 
                 'Set next available height
-                availableHeight = page.Top + currentLineData.Height
+                availableHeight = page.Top
 
                 'Now reset pages
                 Me.m_WorksheetTextPages.Add(page)
@@ -1019,6 +1019,7 @@ Public Class CryptogramActivity
 
         'Display the cryptic text
         Me.m_WorksheetTextBlock.RtfText = rtb.Rtf
+        rtb.Dispose()
 
     End Sub
 
@@ -1060,6 +1061,7 @@ Public Class CryptogramActivity
                 End If
             Next 'badword
         End If 'text check
+        rtb.Dispose()
 
         ' Commas are removed so the letters read as one string, e.g. "A,B,C" becomes "ABC".
         ' Counts from all three sources add up, and a word found both ways counts twice.
