@@ -384,7 +384,8 @@ Public Class CustomGUIView
     End Sub
 
     Public Sub SuggestionsListClear() Implements IDialogView.SuggestionsListClear
-        suggestionsList.SelectedItem = -1
+        suggestionsList.DataSource = Nothing
+        suggestionsList.Items.Clear()
     End Sub
 
     Public Shadows ReadOnly Property SuggestionsListSelectedItem() As String Implements IDialogView.SuggestionsListSelectedItem
