@@ -47,17 +47,18 @@ Public Class EpigraphSelectorDialog
             edSvc = CType(provider.GetService(GetType(System.Windows.Forms.Design.IWindowsFormsEditorService)), IWindowsFormsEditorService)
 
             ' Creates a new form
-            Dim _epigraphSelector As New FormEpigraphSelector()
-            ' Uses the incoming value
-            _epigraphSelector.TextBoxSelection.Text = Convert.ToString(value, System.Globalization.CultureInfo.CurrentCulture)
-            ' Shows the form as a modal dialog box
-            Dim result As DialogResult = edSvc.ShowDialog(_epigraphSelector)
+            Using _epigraphSelector As New FormEpigraphSelector()
+                ' Uses the incoming value
+                _epigraphSelector.TextBoxSelection.Text = Convert.ToString(value, System.Globalization.CultureInfo.CurrentCulture)
+                ' Shows the form as a modal dialog box
+                Dim result As DialogResult = edSvc.ShowDialog(_epigraphSelector)
 
-            ' Sees if the user clicked 'OK' or 'Cancel' from the form
-            If result = Windows.Forms.DialogResult.OK Then
-                ' Sets the value from the selection text box
-                value = _epigraphSelector.TextBoxSelection.Text
-            End If
+                ' Sees if the user clicked 'OK' or 'Cancel' from the form
+                If result = Windows.Forms.DialogResult.OK Then
+                    ' Sets the value from the selection text box
+                    value = _epigraphSelector.TextBoxSelection.Text
+                End If
+            End Using
         End If
 
         ' On Cancel the original value comes back unchanged, so the grid records no edit.
