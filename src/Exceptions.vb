@@ -120,7 +120,11 @@ Friend Module Exceptions
             Try
                 err.ShowDialog()
             Catch excep As System.Runtime.InteropServices.SEHException
-                err.Show(FormWorkspace)
+                Dim errModeless As New FormExceptions
+                errModeless.ErrorApp = err.ErrorApp
+                errModeless.ErrorTitle = TitleBar
+                errModeless.ErrorReport = Full
+                errModeless.Show(FormWorkspace)
             End Try
         End Using
 
