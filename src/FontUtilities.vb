@@ -428,7 +428,7 @@ Friend Module FontUtilities
         End If
         ' Each case falls back through the styles the family does have. If the family is not
         ' installed, every flag is False and chosenStyle stays Regular.
-        Select Case fontStyleString.ToLower(System.Globalization.CultureInfo.CurrentCulture)
+        Select Case fontStyleString.ToLowerInvariant()
             Case "bold"
                 If hasBold Then
                     chosenStyle = FontStyle.Bold
