@@ -16,6 +16,7 @@ Public Class Footer
     Private _startPage As Integer
 
     Private _field1 As String, _field2 As String, _field3 As String
+    Private _fieldText() As String
 
     Public Property Height() As Integer
         Get
@@ -84,6 +85,7 @@ Public Class Footer
         Field1 = myProperties.Fields.Field1
         Field2 = myProperties.Fields.Field2
         Field3 = myProperties.Fields.Field3
+        _fieldText = New String() {Field1, Field2, Field3}
 
         _labels.Clear()
 
@@ -145,6 +147,12 @@ Public Class Footer
             tmpLabel.Text = Regex.Replace(tmpLabel.Text, pattern, dateString, RegexOptions.None)
         Next
 
+        i = 0
+        For Each tmpLabel In _labels
+            _fieldText(i) = tmpLabel.Text
+            i += 1
+        Next
+
 
         Dim hasText As Boolean
 
@@ -204,15 +212,15 @@ Public Class Footer
             Select Case i
                 Case 0
                     If Field1.Contains(pattern) Then
-                        tmpLabel.Text = Regex.Replace(Field1, pattern, replacement, RegexOptions.IgnoreCase)
+                        tmpLabel.Text = Regex.Replace(_fieldText(0), pattern, replacement, RegexOptions.IgnoreCase)
                     End If
                 Case 1
                     If Field2.Contains(pattern) Then
-                        tmpLabel.Text = Regex.Replace(Field2, pattern, replacement, RegexOptions.IgnoreCase)
+                        tmpLabel.Text = Regex.Replace(_fieldText(1), pattern, replacement, RegexOptions.IgnoreCase)
                     End If
                 Case 2
                     If Field3.Contains(pattern) Then
-                        tmpLabel.Text = Regex.Replace(Field3, pattern, replacement, RegexOptions.IgnoreCase)
+                        tmpLabel.Text = Regex.Replace(_fieldText(2), pattern, replacement, RegexOptions.IgnoreCase)
                     End If
             End Select
             i += 1
