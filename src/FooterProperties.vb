@@ -74,7 +74,9 @@ Public Class FooterProperties
     ''' Nothing.
     ''' </summary>
     Public Sub ApplyFontChange(ByVal newFont As Font)
-        Me.Fields.MyFont = New Font(newFont.Name, Me.Fields.MyFont.Size, newFont.Style)
+        Dim oldFont As Font = Me.Fields.MyFont
+        Me.Fields.MyFont = New Font(newFont.Name, oldFont.Size, newFont.Style)
+        oldFont.Dispose()
     End Sub
 
     ''' <summary>
