@@ -101,13 +101,13 @@ Public Class FormFont
             ComboBoxStyle.Items.Add(FontStyle.Bold.ToString())
             bold = True
         End If
-        ' Bold italic is listed when bold and italic are each available.
-        If fontfam.IsStyleAvailable(FontStyle.Italic) _
-                And fontfam.IsStyleAvailable(FontStyle.Bold) Then
+        ' Bold italic is listed when the combined bold italic style is available.
+        If fontfam.IsStyleAvailable(FontStyle.Bold Or FontStyle.Italic) Then
             ' Same text that (FontStyle.Bold Or FontStyle.Italic).ToString() gives.
             ComboBoxStyle.Items.Add(FontStyle.Bold.ToString() & ", " & FontStyle.Italic.ToString())
             bolditalic = True
         End If
+        fontfam.Dispose()
         ' Now preserve the current style' if possible 
         For s = 0 To CInt(ComboBoxStyle.Items.Count - 1)
             ' If the old style is not in the new list, the first entry is selected instead. That
@@ -153,7 +153,7 @@ Public Class FormFont
     End Sub
 
     Private Sub ButtonOkClick(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonOk.Click
-        If Not NewFont Is Nothing Then AppSettings.DefaultFont = NewFont
+        If Not NewFont Is Nothing AndAlso m_IsFullStyleFont Then AppSettings.DefaultFont = NewFont
 
     End Sub
 End Class
