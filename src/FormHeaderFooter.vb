@@ -231,6 +231,7 @@ Public Class FormHeaderFooter
         For i = 0 To ffa.Length - 1
             ComboBoxFonts.Items.Add(ffa(i).Name)
         Next
+        ifc.Dispose()
     End Sub
 
     Private Sub GetFontStyles(ByVal fontName As String)
@@ -255,6 +256,7 @@ Public Class FormHeaderFooter
             ' GetFontStyleFromString parses this exact text.
             ComboBoxStyle.Items.Add(FontStyle.Bold.ToString + ", " + FontStyle.Italic.ToString)
         End If
+        ff.Dispose()
 
         'reselect the current style if it is available in the new font to help user out
         Dim i As Int32
@@ -366,6 +368,7 @@ Public Class FormHeaderFooter
     End Sub
 
     Private Sub ButtonOkClick(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonOk.Click
+        ShowSample()
         If Me.Text = "Header" Then
             UpdateHeaderProperties()
         Else
