@@ -46,7 +46,7 @@ Partial Class FormInstructionsTextEditor
         'ButtonCancel
         '
         resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
-        Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.ButtonCancel.Name = "ButtonCancel"
         '
         'ButtonHelp
