@@ -146,7 +146,7 @@ Public Class FormPrintDialog
                         toPage = minPage - 1
                     End If
                 End If
-                If fromPage < minPage Or fromPage > maxPage Or toPage < minPage Or toPage > maxPage Then
+                If fromPage < minPage Or fromPage > maxPage Or toPage < minPage Or toPage > maxPage Or fromPage > toPage Then
                     Utilities.ShowWarningMessage(My.Resources.MessageValueNotWithinPageRange & " " & minPage & " " & My.Resources.TextAnd & " " & maxPage & ".")
                     ' Overrides the button's OK result so the dialog stays open for correction.
                     Me.DialogResult = Windows.Forms.DialogResult.None
