@@ -141,7 +141,7 @@ Public Class FormRichTextEditor
     End Sub
 
     Private Sub MenuItemPasteNonFormattedClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemPasteUnformatted.Click
-        If Clipboard.ContainsData(System.Windows.Forms.DataFormats.Rtf) Then
+        If Clipboard.ContainsData(System.Windows.Forms.DataFormats.Text) Then
             MySpellingRichTextBoxPrintControl.SelectedText = CStr(Clipboard.GetData(System.Windows.Forms.DataFormats.Text))
         End If
     End Sub
@@ -569,7 +569,7 @@ Public Class FormRichTextEditor
                 selectedFontStyle = richTextBox.SelectionFont.Style
                 If richTextBox.SelectionCharOffset = 0 Then
                     selectedFontSize = (CSng(selectedFont.Size) / 3.0F) * 2.0F
-                    selectedOffset = -CInt(selectedFont.Size * 0.45)
+                    selectedOffset = -CInt(selectedFont.Size * 0.25)
                 Else
                     selectedFontSize = (CSng(selectedFont.Size) / 2.0F) * 3.0F
                     selectedOffset = 0
@@ -865,6 +865,9 @@ Public Class FormRichTextEditor
                 Else
                     Return SaveAs()
                 End If
+            Case Else
+                Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeSaved)
+                Return False
         End Select
 
         ' Path, folder, Modified flag and title are updated only after the write; every failure
