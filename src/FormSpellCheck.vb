@@ -94,7 +94,9 @@ Public Class FormSpellCheck
         m_BadWord = Spellchecker.NextBadWord
         If m_BadWord Is Nothing Then
             '---- No badword is found ----
-            m_CurrentCell.Value = CStr(TextBoxCheck.Text)
+            If TextBoxCheck.Text <> If(IsDBNull(m_CurrentCell.Value), String.Empty, CStr(m_CurrentCell.Value)) Then
+                m_CurrentCell.Value = CStr(TextBoxCheck.Text)
+            End If
             GetNextGridString()
             Exit Sub
         End If
@@ -108,7 +110,7 @@ Public Class FormSpellCheck
                 TextBoxCheck.SelectionLength = CType(m_BadWord, WordOccurrence).GetWord.Length()
                 TextBoxCheck.SelectionColor = Color.Black
                 TextBoxCheck.SelectedText = objChangeAll.NewWord
-                m_StartPosition = CType(Spellchecker.CurrentBadWord, WordOccurrence).StartPosition + m_NewWord.Length - 1
+                m_StartPosition = CType(Spellchecker.CurrentBadWord, WordOccurrence).StartPosition + objChangeAll.NewWord.Length - 1
                 CheckString()
                 Exit Sub
             End If
@@ -188,7 +190,7 @@ Public Class FormSpellCheck
         End If
         ' Checking resumes at the last character of the replacement. For example, a word at
         ' position 4 changed to "house" (5 characters) resumes at 4 + 5 - 1 = 8.
-        m_StartPosition = CType(Spellchecker.CurrentBadWord, WordOccurrence).StartPosition + m_NewWord.Length - 1
+        m_StartPosition = If(m_NewWord = String.Empty, CType(Spellchecker.CurrentBadWord, WordOccurrence).EndPosition, CType(Spellchecker.CurrentBadWord, WordOccurrence).StartPosition + m_NewWord.Length - 1)
         CheckString()
     End Sub
 
@@ -210,7 +212,7 @@ Public Class FormSpellCheck
             ' Add into change All collection
             m_ChangeAllList.Add(objChangeAllItem)
         End If
-        m_StartPosition = CType(Spellchecker.CurrentBadWord, WordOccurrence).StartPosition + m_NewWord.Length - 1
+        m_StartPosition = If(m_NewWord = String.Empty, CType(Spellchecker.CurrentBadWord, WordOccurrence).EndPosition, CType(Spellchecker.CurrentBadWord, WordOccurrence).StartPosition + m_NewWord.Length - 1)
         CheckString()
     End Sub
 
