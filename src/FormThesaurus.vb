@@ -33,6 +33,8 @@ Public Class FormThesaurus
 
                 If x < t.Value.Length Then
                     item = t.Value.Substring(x) + " (" + t.WordType.ToLower(CultureInfo.CurrentCulture) + ")"
+                Else
+                    item = " (" + t.WordType.ToLower(CultureInfo.CurrentCulture) + ")"
                 End If
 
             Else
