@@ -6,8 +6,8 @@ Partial Class FormTitleGroupDialog
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
-            If disposing AndAlso components IsNot Nothing Then
-                components.Dispose()
+            If disposing Then
+                If components IsNot Nothing Then components.Dispose()
 
                 _myTitleGroup.Dispose()
                 _myTitleGroupProperties.Dispose()
