@@ -6,6 +6,7 @@ Public Class FormWordlistSearch
     Private m_Directory As String
     Private m_SearchDataSet As New DataSet
     Private m_MyEditor As FormWordlistEditor
+    Private m_RowsChanged As Boolean
 
     Public Sub New(ByVal editor As FormWordlistEditor)
 
@@ -112,11 +113,14 @@ Public Class FormWordlistSearch
             Cursor.Current = Cursors.WaitCursor
             Utilities.PauseForEvents(100)
 
+            m_RowsChanged = False
             LoadDataSet()
             DataSetRetrieve()
-            m_MyEditor.DocumentChanged = True
-            m_MyEditor.EnableSaveMenu(True)
-            m_MyEditor.EnableGeneralMenu(True)
+            If m_RowsChanged Then
+                m_MyEditor.DocumentChanged = True
+                m_MyEditor.EnableSaveMenu(True)
+                m_MyEditor.EnableGeneralMenu(True)
+            End If
         Finally
             Cursor.Current = Cursors.Default
         End Try
@@ -203,20 +207,21 @@ Public Class FormWordlistSearch
         End If
 
         sortBy = "Word"
+        Dim patterns As String = (word & " " & level & " " & classification).Trim
 
         Try
             filteredSet = dt.Select(filter, sortBy)
         Catch ex As IndexOutOfRangeException
-            Utilities.ShowWarningMessage(My.Resources.MessageTheSearchPattern & " " & word & " " & My.Resources.MessageIsInvalid)
+            Utilities.ShowWarningMessage(My.Resources.MessageTheSearchPattern & " " & patterns & " " & My.Resources.MessageIsInvalid)
             Exit Sub
         Catch ex As SyntaxErrorException
-            Utilities.ShowWarningMessage(My.Resources.MessageTheSearchPattern & " " & word & " " & My.Resources.MessageIsInvalid)
+            Utilities.ShowWarningMessage(My.Resources.MessageTheSearchPattern & " " & patterns & " " & My.Resources.MessageIsInvalid)
             Exit Sub
         Catch ex As EvaluateException
-            Utilities.ShowWarningMessage(My.Resources.MessageTheSearchPattern & " " & word & " " & My.Resources.MessageIsInvalid)
+            Utilities.ShowWarningMessage(My.Resources.MessageTheSearchPattern & " " & patterns & " " & My.Resources.MessageIsInvalid)
             Exit Sub
         Catch ex As DataException
-            Utilities.ShowWarningMessage(My.Resources.MessageTheSearchPattern & " " & word & " " & My.Resources.MessageIsInvalid)
+            Utilities.ShowWarningMessage(My.Resources.MessageTheSearchPattern & " " & patterns & " " & My.Resources.MessageIsInvalid)
             Exit Sub
         End Try
 
@@ -227,6 +232,7 @@ Public Class FormWordlistSearch
                 Exit Sub
             End If
             m_MyEditor.DataGridView1.Rows.Clear()
+            m_RowsChanged = True
         End If
 
         ' The editor's first four grid columns are taken to be Word, Level, Classification and
@@ -241,6 +247,7 @@ Public Class FormWordlistSearch
             row.Cells(3).Value = dr("Clue")
 
             m_MyEditor.DataGridView1.Rows.Add(row)
+            m_RowsChanged = True
         Next
 
     End Sub
