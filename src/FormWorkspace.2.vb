@@ -341,6 +341,7 @@ Partial Public Class FormWorkspace
         Dim textBrush As New SolidBrush(PanelHideLeft.ForeColor)
         e.Graphics.DrawString("Activities", newFont, textBrush, 18, -17)
         textBrush.Dispose()
+        newFont.Dispose()
     End Sub
 
 #End Region
