@@ -271,9 +271,9 @@ Partial Public Class FormWorkspace
             If (sfd.ShowDialog(Me) = DialogResult.OK) Then
                 fpath = sfd.FileName
                 If (fpath = String.Empty) Then Return (False)
-                ' The check is ordinal and case-sensitive. For example, "Week1.VWS" becomes
-                ' "Week1.VWS.vws".
-                If Not fpath.EndsWith(".vws", StringComparison.Ordinal) Then fpath += ".vws"
+                ' The check ignores case. For example, "Week1.VWS" is kept as it is, and "Week1"
+                ' becomes "Week1.vws".
+                If Not fpath.EndsWith(".vws", StringComparison.OrdinalIgnoreCase) Then fpath += ".vws"
             Else
                 Return (False)
             End If
@@ -332,7 +332,7 @@ Partial Public Class FormWorkspace
 
             fname = String.Empty
             fname = Path.GetExtension(fpath)
-            Select Case fname
+            Select Case fname.ToLowerInvariant()
                 Case ".vws", ".cww", ".wsw"
                     '' do nothing
                 Case Else
