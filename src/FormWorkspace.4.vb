@@ -707,9 +707,9 @@ Partial Public Class FormWorkspace
             Exit Sub
         End If
         Dim zoom As Decimal = y * 0.01D
-        ' Rewrites the combo text as the parsed digits plus one "%", so "150" and "150%%" both
+        ' Rewrites the combo text as the applied value plus one "%", so "150" and "150%%" both
         ' display as "150%".
-        ComboBoxZoom.Text = sb.ToString & "%"
+        ComboBoxZoom.Text = y.ToString(CultureInfo.InvariantCulture) & "%"
         m_CurrentComboZoomText = ComboBoxZoom.Text
         MySettings.AppSettings.Zoom = zoom
         ActiveActivity.Zoom = zoom
