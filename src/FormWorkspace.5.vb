@@ -546,9 +546,9 @@ Partial Public Class FormWorkspace
 
         For Each fi As FileInfo In fileArray
 
-            ' The extension comparison is case-sensitive, so a file ending in ".VWS" is skipped
-            ' here, although SaveAllActivities accepts that ending in any case.
-            If fi.Extension = ".vws" Then
+            ' The extension comparison ignores case, matching SaveAllActivities, which accepts
+            ' the ".vws" ending in any case.
+            If String.Equals(fi.Extension, ".vws", StringComparison.OrdinalIgnoreCase) Then
                 OpenDocument(fi.FullName)
                 ' Opening gets twice the usual 500 ms pause.
                 Utilities.PauseForEvents(1000)
