@@ -700,7 +700,7 @@ Public Class FrameworkActivity
             columnLeft = (currentColumnObject.Left + currentColumnObject.Width)
         Next currentColumnObject
         For Each currentRowObject In Me.ActivityDataTable.Rows
-            currentRowObject.Left = columnLeft
+            currentRowObject.Left = Me.ActivityDataTable.Left
             currentRowObject.Width = rowWidth
             currentRowObject.Height = cellSize
             currentRowObject.Top = columnTop
