@@ -15,6 +15,7 @@ Public Class Header
     Private _left As Int32
     Private _top As Int32
     Private _visible As Boolean
+    Private _templates As String()
 
 #Region "Properties"
 
@@ -104,6 +105,7 @@ Public Class Header
         Field1 = myProperties.Fields.Field1
         Field2 = myProperties.Fields.Field2
         Field3 = myProperties.Fields.Field3
+        _templates = New String() {Field1, Field2, Field3}
 
         ' Clearing first keeps exactly three labels. The index-based Select Cases here and in
         ' SetPageNumber rely on positions 0, 1 and 2 matching Field1, Field2 and Field3.
@@ -175,6 +177,9 @@ Public Class Header
         For Each myLabel As XLabel In _labels
             myLabel.Text = Regex.Replace(myLabel.Text, myPattern, myDate)
         Next
+        For i As Int32 = 0 To 2
+            _templates(i) = _labels.Item(i).Text
+        Next
 
 
         ' The header counts as empty only when all three texts are blank or whitespace after date
@@ -230,7 +235,7 @@ Public Class Header
 
     ''' <summary>
     ''' Each field containing the exact lowercase "&lt;p&gt;" has its label text rebuilt from the
-    ''' raw field string, not from the label's current text. Labels for other fields keep the text
+    ''' field text as Build left it after date substitution. Labels for other fields keep the text
     ''' Build gave them. myIndex starts at 0 by default.
     ''' </summary>
     Public Sub SetPageNumber(ByVal pageNumber As Int32)
@@ -243,15 +248,15 @@ Public Class Header
             Select Case myIndex
                 Case 0
                     If Field1.Contains(myPattern) = True Then
-                        myLabel.Text = Regex.Replace(Field1, myPattern, myPageNumber, RegexOptions.IgnoreCase)
+                        myLabel.Text = Regex.Replace(_templates(0), myPattern, myPageNumber, RegexOptions.IgnoreCase)
                     End If
                 Case 1
                     If Field2.Contains(myPattern) = True Then
-                        myLabel.Text = Regex.Replace(Field2, myPattern, myPageNumber, RegexOptions.IgnoreCase)
+                        myLabel.Text = Regex.Replace(_templates(1), myPattern, myPageNumber, RegexOptions.IgnoreCase)
                     End If
                 Case 2
                     If Field3.Contains(myPattern) = True Then
-                        myLabel.Text = Regex.Replace(Field3, myPattern, myPageNumber, RegexOptions.IgnoreCase)
+                        myLabel.Text = Regex.Replace(_templates(2), myPattern, myPageNumber, RegexOptions.IgnoreCase)
                     End If
             End Select
 
