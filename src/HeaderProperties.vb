@@ -79,8 +79,10 @@ Public Class HeaderProperties
     ''' current 10pt font plus a new 14pt Bold Arial gives 10pt Bold Arial.
     ''' </summary>
     Public Sub ApplyFontChange(ByVal newFont As Font)
-        Me.Fields.MyFont = New Font(newFont.Name, Me.Fields.MyFont.Size, _
+        Dim oldFont As Font = Me.Fields.MyFont
+        Me.Fields.MyFont = New Font(newFont.Name, oldFont.Size, _
                                     newFont.Style)
+        oldFont.Dispose()
     End Sub
 
     ''' <summary>
