@@ -838,6 +838,7 @@ ReRandomize:
                         ' Get the list of random numbers.
                         ReDim randomNumberList(newWordLength - 1)
                         rn.RandomNumbers(randomNumberList)
+                        Array.Sort(randomNumberList, 0, letterCount)
                         hiddenLetterString = String.Empty
                         For letterCounter = 0 To letterCount - 1
                             If letterCounter = 0 Then
