@@ -851,6 +851,10 @@ Public Class LetterPatternsActivity
                     ' net fall.
                     secondDifference = CInt(Int(difference + Int(maximum * Rnd() + 1)))
                     multiplier = alphabetLetters.Length - ((secondDifference - difference) * 3) - difference
+                    If multiplier < 1 Then
+                        thisQuestion -= 1
+                        GoTo nextItem
+                    End If
                     ' The lowest letter is the last one, 3k below the start, and the highest is
                     ' the second one, difference above it. With 26 letters, difference 2 and
                     ' secondDifference 3 (k = 1), the start is 3 to 23; a start of 3 gives 3, 5,
@@ -879,6 +883,10 @@ Public Class LetterPatternsActivity
                     maximum = 5
                     secondDifference = CInt(Int(difference + Int(maximum * Rnd() + 1)))
                     multiplier = alphabetLetters.Length - ((secondDifference - difference) * 3) - difference
+                    If multiplier < 1 Then
+                        thisQuestion -= 1
+                        GoTo nextItem
+                    End If
                     ' This mirrors cases 2 to 4 with a net rise. The lowest letter is the second
                     ' one, difference below the start, and the highest is the last one, 3k above
                     ' it. With 26 letters, difference 2 and secondDifference 5, the start is 2 to
@@ -935,6 +943,7 @@ Public Class LetterPatternsActivity
             End If
 nextItem:
         Next
+        qLB.Dispose()
         cell = 0
         ' Cells are matched to questions by position, so BuildActivityDataTable must have run with
         ' the same NumberOfQuestions. The numbers written here are replaced in ActivityLayout.
