@@ -577,7 +577,7 @@ Public Class LinedActivity
                 line.Style = AnswerLines.Style
             Next
 
-            totalHeight += textHeight
+            totalHeight += activityCell.Height
 
         Next activityCell
 
