@@ -77,7 +77,10 @@ Public MustInherit Class MiscActivity
 
         ' Each call makes a new bitmap at the zoomed size and binds PageGraphics to it. RedrawPage
         ' reuses that PageGraphics, so DrawPage must run after any size or zoom change.
+        Dim oldImage As Image = Display.PictureBoxPage.Image
+        If PageGraphics IsNot Nothing Then PageGraphics.Dispose()
         Display.PictureBoxPage.Image = New Bitmap(Display.PictureBoxPage.Width, Display.PictureBoxPage.Height, Imaging.PixelFormat.Format24bppRgb)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         PageGraphics = Graphics.FromImage(Display.PictureBoxPage.Image)
         ' Clamps CurrentPage to the last page. With an empty Pages it becomes -1.
         If Me.CurrentPage > Me.Pages.Count - 1 Then Me.CurrentPage = Me.Pages.Count - 1
