@@ -590,7 +590,7 @@ Public Class MissingLettersActivity
             line.Color = AnswerLines.LineColor
 
             'calculate total height
-            totalHeight += cellHeight
+            totalHeight += c.Height
         Next c
 
         'set activity table height
@@ -1051,7 +1051,7 @@ Public Class MissingLettersActivity
                             Else
                                 MySingleLetterString = RandomizeString
                             End If
-                            MyWord = MyWord.Replace(LetterChar, MySingleLetterString)
+                            If MyWord <> String.Empty Then MyWord = Microsoft.VisualBasic.Strings.Replace(MyWord, LetterChar, MySingleLetterString, 1, -1, Microsoft.VisualBasic.CompareMethod.Text)
 
                         End If
                     Next i
