@@ -367,8 +367,8 @@ Public Class MissingLettersTextActivity : Inherits TextActivity
 
         ' In the loop below, lineLength still holds the previous line's height plus spacing (0
         ' before the first line), so a new page starts once the space left is less than that. Tops
-        ' are currentTop + lineLength × lineCount: with a top of 50, a 20-unit line and
-        ' VerticalSpacing 15, the third line on a page sits at 50 + 35 × 2 = 120.
+        ' are currentTop plus the height and spacing of each earlier line on the page: with a top
+        ' of 50, 20-unit lines and VerticalSpacing 15, the third line sits at 50 + 35 + 35 = 120.
         Dim currentTopOffset As Single = 0
 
         ' each line of text
@@ -412,11 +412,15 @@ Public Class MissingLettersTextActivity : Inherits TextActivity
             ' get a line of text to format
             richTextLine = richTextLineCollection(counter)
 
+            ' move past the previous line on this page, or start at the page top
+            If lineCount = 0 Then
+                currentTopOffset = currentTop
+            Else
+                currentTopOffset += lineLength
+            End If
+
             ' get the length of the line
             lineLength = richTextLine.Height + VerticalSpacing
-
-            ' increment the on-page line position with the line height 
-            currentTopOffset = currentTop + (lineLength * lineCount)
 
             ' set the top margin offset 
             richTextLine.Top = currentTopOffset
@@ -555,11 +559,15 @@ Public Class MissingLettersTextActivity : Inherits TextActivity
             ' get a line of text to format
             richTextLine = richTextLineCollection(counter)
 
+            ' move past the previous line on this page, or start at the page top
+            If lineCount = 0 Then
+                currentTopOffset = currentTop
+            Else
+                currentTopOffset += lineLength
+            End If
+
             ' get the length of the line
             lineLength = richTextLine.Height + VerticalSpacing
-
-            ' increment the on-page line position with the line height 
-            currentTopOffset = currentTop + (lineLength * lineCount)
 
             ' set the top margin offset 
             richTextLine.Top = currentTopOffset
@@ -625,6 +633,12 @@ Public Class MissingLettersTextActivity : Inherits TextActivity
                 ' get the custom letters to delete
                 Dim customLetters As String() = GetCustomLetters()
 
+                ' answer key position of each worksheet character
+                Dim keyIndices As New List(Of Integer)
+                For position As Integer = 0 To m_WorksheetRichText.Text.Length - 1
+                    keyIndices.Add(position)
+                Next
+
                 ' remove all letters in the custom letter list from the text
                 For counter = 0 To customLetters.Length - 1
                     Dim letter As String = customLetters(counter)
@@ -648,21 +662,29 @@ Public Class MissingLettersTextActivity : Inherits TextActivity
                         ' replace all occurrences of the custom letter
                         Do
                             ' Each search starts from the beginning again and ignores case, so
-                            ' every occurrence is found until none is left. The index found in the
-                            ' worksheet is also used on the answer key; the two line up only while
-                            ' every earlier replacement kept the length of the letters it
-                            ' replaced.
+                            ' every occurrence is found until none is left. Each worksheet index is
+                            ' mapped to its answer key position through keyIndices, which follows
+                            ' every earlier replacement.
                             indexLetter = m_WorksheetRichText.Text.IndexOf(letter, StringComparison.OrdinalIgnoreCase)
 
                             If indexLetter = -1 Then
                                 Exit Do
                             End If
 
+                            ' change the color of the text
+                            For currentIndex = 0 To letter.Length - 1
+                                m_AnswerKeyRichText.ChangeColor(keyIndices(indexLetter + currentIndex), 1, KeyColor)
+                            Next
+
                             ' replace the text
                             m_WorksheetRichText.ReplaceText(indexLetter, letter.Length, newText)
 
-                            ' change the color of the text
-                            m_AnswerKeyRichText.ChangeColor(indexLetter, letter.Length, KeyColor)
+                            ' keep the answer key position of the worksheet characters
+                            Dim keyIndex As Integer = keyIndices(indexLetter)
+                            keyIndices.RemoveRange(indexLetter, letter.Length)
+                            For currentIndex = 1 To newText.Length
+                                keyIndices.Insert(indexLetter, keyIndex)
+                            Next
                         Loop
                     End If
                 Next
