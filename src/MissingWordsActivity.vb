@@ -727,6 +727,13 @@ Public Class MissingWordsActivity
             ' least one non-space character.
             lastCharacter = wordCollection.Substring(wordCollection.Length - 1, 1)
 
+            ' A sentence ending in a word character has no closing mark to hold back, so the
+            ' parser below runs to the true end of the sentence.
+            If validCharacters.IndexOf(lastCharacter.ToLower(System.Globalization.CultureInfo.CurrentCulture), StringComparison.OrdinalIgnoreCase) <> -1 Then
+                lastCharacter = String.Empty
+                characters += 1
+            End If
+
             ' Build an array of the words in the sentence.
             fullSentence = Split(wordCollection, " ")
             ' This counts the words in the single-spaced sentence, not how many will be
@@ -862,6 +869,15 @@ Public Class MissingWordsActivity
                             sentenceNotWords += character
                             sentenceWords += character
                             characterPosition += 1
+
+                            ' A chosen word with no valid characters is passed over.
+                            If characterPosition >= characters - 1 OrElse wordCollection.Substring(characterPosition, 1) = " " Then
+                                wordNumber += 1
+
+                                If wordNumber < missingFragmentCount Then
+                                    wordPosition = wordNumbers(wordNumber) + 1
+                                End If
+                            End If
                         End If
                     Else
                         sentenceNotWords += character
