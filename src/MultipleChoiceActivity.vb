@@ -302,8 +302,12 @@ Public Class MultipleChoiceActivity
     Public Overrides Sub ApplyFontChange(ByVal newFont As System.Drawing.Font)
         MyBase.ApplyFontChange(newFont)
         ' Only the name and style follow the new font; each font keeps its own current size.
+        Dim oldTextFont As Font = Me.TextFont
         Me.TextFont = New Font(newFont.Name, Me.TextFont.Size, newFont.Style)
+        If Not oldTextFont Is Nothing AndAlso Not oldTextFont Is Me.TextFont Then oldTextFont.Dispose()
+        Dim oldChoicesFont As Font = Me.Choices.TextFont
         Me.Choices.TextFont = New Font(newFont.Name, Me.Choices.TextFont.Size, newFont.Style)
+        If Not oldChoicesFont Is Nothing AndAlso Not oldChoicesFont Is Me.Choices.TextFont Then oldChoicesFont.Dispose()
         Me.Refresh(1)
     End Sub
 #End Region
@@ -326,7 +330,7 @@ Public Class MultipleChoiceActivity
         For i = 0 To Me.WorkingWordlist.Count - 1
             cell = New Cell
             ' Labels are looked up by these names in formatting, layout and generation. Keep
-            ' "number" added first, because width calculations read it as Labels.Item(0).
+            ' "number" added first.
             cellLabel = New XLabel("number")
             cell.Labels.Add(cellLabel)
             cellLabel = New XLabel("clue")
@@ -353,6 +357,13 @@ Public Class MultipleChoiceActivity
         Dim label As XLabel
         Dim line As XLine
         Dim answerWidth As Integer
+        Dim cellNumberLeftPadding As Integer
+
+        If Me.ActivityDataTable.Cells.Count > 99 Then
+            cellNumberLeftPadding = StringUtilities.GetStringWidth("100.", Me.TextFont)
+        Else
+            cellNumberLeftPadding = StringUtilities.GetStringWidth("99.", Me.TextFont)
+        End If
 
         Me.ActivityDataTable.Width = Me.Pages.Item(0).WorkArea.Width
         Me.ActivityDataTable.Left = Me.Pages.Item(0).WorkArea.Left
@@ -394,10 +405,10 @@ Public Class MultipleChoiceActivity
             label.DrawInRectangle = True
             label.FontColor = Me.TextColor
             label.Font = Me.TextFont
-            ' Clue and choices take the width left after the number label, the answer column
-            ' and 10 units of gaps. For example, 500 - 15 - 20 - 10 = 455. Labels.Item(0) is
-            ' the number label because of the order used in BuildActivityDataTable.
-            label.Width = CInt(cell.Width - cell.Labels.Item(0).Width - answerWidth - 10)
+            ' Clue and choices take the width left after the number padding, the answer column
+            ' and 10 units of gaps. For example, 500 - 15 - 20 - 10 = 455. The padding is the
+            ' same width used for placement in ActivityLayout.
+            label.Width = CInt(cell.Width - cellNumberLeftPadding - answerWidth - 10)
             label.Height = CInt(StringUtilities.GetLabelHeight(label) + 4)
 
             ' format choices
@@ -405,7 +416,7 @@ Public Class MultipleChoiceActivity
             label.DrawInRectangle = True
             label.FontColor = Me.Choices.TextColor
             label.Font = Me.Choices.TextFont
-            label.Width = CInt(cell.Width - cell.Labels.Item(0).Width - answerWidth - 10)
+            label.Width = CInt(cell.Width - cellNumberLeftPadding - answerWidth - 10)
             label.Height = CInt(StringUtilities.GetLabelHeight(label) + 4)
 
             ' set line properties
