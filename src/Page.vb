@@ -138,6 +138,7 @@ Public Class Page
     ''' Nothing is allowed and gives height 0.
     ''' </summary>
     Public Sub AddHeader(ByVal header As Header)
+        If Me._header IsNot Nothing AndAlso Me._header IsNot header Then Me._header.Dispose()
         Me.Header = header
         If Me.Header Is Nothing Then
             Me.HeaderHeight = 0
@@ -150,10 +151,12 @@ Public Class Page
     ''' once.
     ''' </summary>
     Public Sub AddTitleGroup(ByVal titleGroup As TitleGroup)
+        If Me._titleGroup IsNot Nothing AndAlso Me._titleGroup IsNot titleGroup Then Me._titleGroup.Dispose()
         Me.TitleGroup = titleGroup
         Me.TitleGroupHeight = Me.TitleGroup.Height
     End Sub
     Public Sub AddFooter(ByVal footer As Footer)
+        If Me._footer IsNot Nothing AndAlso Me._footer IsNot footer Then Me._footer.Dispose()
         Me.Footer = footer
         If Me.Footer Is Nothing Then
             Me.FooterHeight = 0
