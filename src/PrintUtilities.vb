@@ -36,7 +36,8 @@ Friend Module PrintUtilities
                     ' Papers are matched by PaperKind name, the same form
                     ' SaveApplicationPrinterAndPageSettings stores. If enumeration throws,
                     ' paperSizeSet stays False and the custom size below is used.
-                    If CType(candidateSize.Kind, PaperKind).ToString = MySettings.AppSettings.CurrentPageSettings.PaperName.Trim Then
+                    ' Custom papers are not matched here; they are rebuilt below from the stored size.
+                    If candidateSize.Kind <> PaperKind.Custom AndAlso CType(candidateSize.Kind, PaperKind).ToString = MySettings.AppSettings.CurrentPageSettings.PaperName.Trim Then
                         MySettings.AppPrinterSettings.DefaultPageSettings.PaperSize = candidateSize
                         paperSizeSet = True
                         Exit For
@@ -55,9 +56,13 @@ Friend Module PrintUtilities
         '2. PaperSource
         Try
             If MySettings.AppSettings.CurrentPageSettings.PaperSource <> String.Empty Then
-                ' Only the name of the current paper source is written; its kind is left
-                ' unchanged.
-                MySettings.AppPrinterSettings.DefaultPageSettings.PaperSource.SourceName = MySettings.AppSettings.CurrentPageSettings.PaperSource
+                ' The printer's paper source with the stored name is selected, if present.
+                For Each candidateSource As PaperSource In MySettings.AppPrinterSettings.PaperSources
+                    If candidateSource.SourceName = MySettings.AppSettings.CurrentPageSettings.PaperSource Then
+                        MySettings.AppPrinterSettings.DefaultPageSettings.PaperSource = candidateSource
+                        Exit For
+                    End If
+                Next
             End If
         Catch ex As Drawing.Printing.InvalidPrinterException
         Catch ex As AccessViolationException
@@ -92,8 +97,10 @@ Friend Module PrintUtilities
         'Paper Size
         Try
             ' Stored as a kind name such as "Letter" so it can be matched against PaperKind names
-            ' when the settings are loaded.
-            MySettings.AppSettings.CurrentPageSettings.PaperName = CType(MySettings.AppPrinterSettings.DefaultPageSettings.PaperSize.Kind, PaperKind).ToString
+            ' when the settings are loaded; a custom paper is stored under its own name.
+            MySettings.AppSettings.CurrentPageSettings.PaperName = If(MySettings.AppPrinterSettings.DefaultPageSettings.PaperSize.Kind = PaperKind.Custom, MySettings.AppPrinterSettings.DefaultPageSettings.PaperSize.PaperName, CType(MySettings.AppPrinterSettings.DefaultPageSettings.PaperSize.Kind, PaperKind).ToString)
+            MySettings.AppSettings.CurrentPageSettings.PaperWidth = MySettings.AppPrinterSettings.DefaultPageSettings.PaperSize.Width
+            MySettings.AppSettings.CurrentPageSettings.PaperHeight = MySettings.AppPrinterSettings.DefaultPageSettings.PaperSize.Height
         Catch ex As Drawing.Printing.InvalidPrinterException
         Catch ex As AccessViolationException
         End Try
