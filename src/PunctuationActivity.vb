@@ -308,9 +308,9 @@ Public Class PunctuationActivity
             lineHeight = thisRichTextLine.Height + VerticalSpacing
 
             'position richtextline
-            position = thisPagePosition + (lineHeight * lineCount)
-            ' Lines are placed by count times the current slot height. For example, with page top
-            ' 100 and slot 35, the fourth line (lineCount 3) sits at 205.
+            position = thisPagePosition + m_WorksheetTextPages(pageCount).Height
+            ' Lines are placed below the running total of earlier slot heights on this page. For
+            ' example, with page top 100 and slots of 35, the fourth line sits at 205.
             thisRichTextLine.Top = position
             thisRichTextLine.Left = RichTextPage.Left
 
@@ -384,7 +384,7 @@ Public Class PunctuationActivity
             lineHeight = thisRichTextLine.Height + VerticalSpacing
 
             'position richtextline
-            position = thisPagePosition + (lineHeight * lineCount)
+            position = thisPagePosition + m_AnswerKeyTextPages(pageCount).Height
             thisRichTextLine.Top = position
             thisRichTextLine.Left = RichTextPage.Left
 
@@ -471,6 +471,8 @@ Public Class PunctuationActivity
 
         plainText.Rtf = Me.RichTextBlock.RtfText
         plainText2.Rtf = Me.RichTextBlock.RtfText
+        plainText.Dispose()
+        plainText2.Dispose()
 
         m_PunctuationCounts.Clear()
 
@@ -488,6 +490,7 @@ Public Class PunctuationActivity
             ' Read once before any removal, so the later checks test the original character even
             ' after it has left the worksheet.
             character = m_WorksheetRichText.Characters(index).Text
+            Dim charCount As Integer = m_WorksheetRichText.Characters.Count
             'do selected periods
             If PunctuationRemovals.Periods = True And character = "." Then
                 'remove period from text but keep it in the answer key
@@ -572,7 +575,7 @@ Public Class PunctuationActivity
             'do custom
             If Not removals Is Nothing AndAlso removals.Length > 0 Then
                 For index1 As Integer = 0 To removals.Length - 1
-                    If character = removals(index1) Then
+                    If character = removals(index1) AndAlso m_WorksheetRichText.Characters.Count = charCount Then
                         'remove custom marks from text but keep it in the answer key
                         m_WorksheetRichText.RemoveText(index, 1)
                         m_AnswerKeyRichText.Characters(index).Emphasis = True
