@@ -190,6 +190,9 @@ Public Class RichTextLine
         For Each item As RichTextCharacter In Me.Characters
 
             ' Font size scales with zoom: a 12-point character at zoom 1.5 is drawn at 18.
+            If Not stringFont Is Nothing Then
+                stringFont.Dispose()
+            End If
             stringFont = New Font(item.Font.Name, item.Font.Size * zoom, item.Font.Style)
             Dim x1 = ((Me.Left + item.Left) * zoom) - leftOffset
             Dim y1 As Single
@@ -322,6 +325,10 @@ Public Class RichTextLine
                             ' recorded. Substituted text is drawn 0.75 smaller, e.g. 12
                             ' becomes 11.25.
                             Try
+                                If Not eachFont Is Nothing Then
+                                    eachFont.Dispose()
+                                    eachFont = Nothing
+                                End If
                                 eachFont = FontUtilities.GetFullStyleSansSerifFont(item.Font.Size)
                                 MyPdfFont = New dbAutoTrack.PDFWriter.PDFFont(eachFont, True)
                                 ' The cache records the substitute's name, so each later
