@@ -210,7 +210,10 @@ Partial Public MustInherit Class SentenceActivity
         Display.ButtonBottomMargin.Left = Display.PictureBoxPage.Left + Display.PictureBoxPage.Width + 10
         ' A new bitmap is made at the zoomed size on every DrawPage. PageGraphics is bound to it,
         ' and RedrawPage reuses that binding.
+        If PageGraphics IsNot Nothing Then PageGraphics.Dispose()
+        Dim oldImage As Image = Display.PictureBoxPage.Image
         Display.PictureBoxPage.Image = New Bitmap(Display.PictureBoxPage.Width, Display.PictureBoxPage.Height, Imaging.PixelFormat.Format24bppRgb)    'set up the page
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         PageGraphics = Graphics.FromImage(Display.PictureBoxPage.Image)
         ' CurrentPage is pulled back to the last page. Pages must hold at least one page, or the
         ' index becomes -1.
@@ -251,6 +254,7 @@ Partial Public MustInherit Class SentenceActivity
                 RemoveHandler Display.LoadActivitySentences, AddressOf LoadSentenceCollection
                 RemoveHandler Display.MyPropertyGrid.OnRefresh, AddressOf OnDocumentRefresh
                 RemoveHandler Display.MyPropertyGrid.OnGenerate, AddressOf OnExerciseSetGenerate
+                RemoveHandler Display.MyPropertyGrid.OnEditTitleGroup, AddressOf OnEditTitleGroup
                 If _activeSentences IsNot Nothing Then
                     _activeSentences.Dispose()
                 End If
