@@ -299,8 +299,12 @@ Public Class SentenceSpellingActivity
         MyBase.ApplyFontChange(newFont)
 
         ' Only the name and style come from the new font. The activity keeps its own text size.
+        Dim oldFont As Font = TextFont
         TextFont = New Font(newFont.Name, TextFont.Size, newFont.Style)
         Refresh(1)
+        If oldFont IsNot Nothing AndAlso oldFont IsNot TextFont Then
+            oldFont.Dispose()
+        End If
     End Sub
 
     Private Sub BuildActivityDataTable()
