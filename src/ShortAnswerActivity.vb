@@ -453,7 +453,7 @@ Public Class ShortAnswerActivity
             label.DrawInRectangle = True
             label.FontColor = Me.TextColor
             label.Font = Me.TextFont
-            label.Width = CType(cell.Width - numberWidth, Integer)
+            label.Width = CType(cell.Width - numberWidth - 5, Integer)
             ' Width and font are assigned before this point because the height of the wrapped
             ' sentence is measured from the label. The extra 4 is padding below the text.
             label.Height = StringUtilities.GetLabelHeight(label) + 4
