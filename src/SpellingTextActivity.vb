@@ -268,10 +268,10 @@ Public Class SpellingTextActivity
             SetupDocument()
 
             If Me.RichTextBlock.RtfText.Trim <> String.Empty Then
-                If level = 2 Then
+                If level = 2 AndAlso Not m_originalLines Is Nothing Then
                     ' Level 2 rebuilds both sheets from the stored original lines, so key font and
-                    ' color changes apply with the same misspellings. Other levels only lay out
-                    ' again.
+                    ' color changes apply with the same misspellings. Other levels, and lines read
+                    ' from a file, only lay out again.
                     m_AnswerKeyLines = FormatLines(m_originalLines, True)
                     m_WorksheetLines = FormatLines(m_originalLines, False)
                 End If
