@@ -145,17 +145,20 @@ Friend Module SpellingUtilities
             ' tries.
             numTimes = 0
             ' The whole-word table is consulted once per entry, outside the retry loops. A
-            ' listed word gives the same table entry at each index unless the duplicate flag
-            ' forces regeneration.
+            ' table entry that repeats an earlier entry sets the duplicate flag, which forces
+            ' regeneration.
             returnValue = WordEqualsErrors(originalWord)
+            If returnValue <> String.Empty AndAlso System.Array.IndexOf(myReturnValue, returnValue, 0, i) >= 0 Then
+                duplicateMisspelling = True
+            End If
 
             Do
                 ' This loop caps the search at 26 passes per candidate. If every pass still
                 ' hits a duplicate, the last candidate is used as it stands.
                 For j As Integer = 0 To 25
                     ' A candidate is regenerated only while it is empty or flagged as a
-                    ' duplicate. When the Do loop repeats after a bad word with the flag
-                    ' clear, returnValue keeps its last value.
+                    ' duplicate. When the Do loop repeats after a bad word, returnValue has
+                    ' been cleared, so a new candidate is built.
                     If returnValue = String.Empty OrElse duplicateMisspelling Then
                         'Try to create an error for the random word by first replacing the entire word.                
                         duplicateMisspelling = False
@@ -259,6 +262,9 @@ Friend Module SpellingUtilities
                 If numTimes = 40 Then
                     returnValue = originalWord
                     Exit Do
+                End If
+                If boolBadWord Then
+                    returnValue = String.Empty
                 End If
 
             Loop While boolBadWord
