@@ -821,7 +821,7 @@ Public Class SpiralActivity : Inherits WordlistActivity
 
 
 		ActivityDataTable.Height += BottomPadding 'turn off n pages later
-		ActivityDataTable.ActualHeight = ActivityDataTable.Height + BottomPadding
+		ActivityDataTable.ActualHeight = ActivityDataTable.Height
 
 		' Clues are added before the word bank because AddWordBank takes the last page and the
 		' last clue table, which exist only after AddClues has run.
@@ -881,7 +881,6 @@ Public Class SpiralActivity : Inherits WordlistActivity
             ' p is the last page index and is also used to pick the clue table, so this assumes
             ' one clue table per page, in page order.
             Dim lastTable As Table = m_MyClues.Tables(p)
-            lastTable.ActualHeight += Clues.BottomPadding
 
             bottomSpace = m_MyClues.Tables(p).Height - m_MyClues.Tables(p).ActualHeight
             topPos = m_MyClues.Tables(p).Top + m_MyClues.Tables(p).ActualHeight
@@ -926,7 +925,7 @@ Public Class SpiralActivity : Inherits WordlistActivity
             ' "oclock". With it off, ModifiedWord equals Word.
             If Concatenate Then
                 'remove punctuation and replace on the fly
-                While tempString.IndexOfAny(del) > 0
+                While tempString.IndexOfAny(del) >= 0
                     tempString = tempString.Remove(tempString.IndexOfAny(del), 1)
                 End While
             End If
