@@ -37,7 +37,7 @@ Public Class Startup
             ' The watermark's left edge never goes below 460, so it doesn't slide over the content
             ' to its left. For example, a panel 700 wide with a 300 wide watermark gives 400, so
             ' Left becomes 460.
-            If PanelBorder.Width - PictureBoxWatermark.Width < 460 Then
+            If PanelBorder.Width - PictureBoxWatermark.Width < 470 Then
                 PictureBoxWatermark.Left = 460
             Else
                 ' Otherwise it sits 10 pixels in from the right. For example, 1000 - 300 - 10
