@@ -49,7 +49,7 @@ Module StringUtilities
 		stringPosition.X = 0
 		stringPosition.Y = 0
 
-		Dim strFormat As New StringFormat
+		Dim strFormat As StringFormat
 		Dim sz As SizeF
 
 		strFormat = StringFormat.GenericDefault
@@ -136,10 +136,12 @@ Module StringUtilities
 			Return 0
 		End If
 
-		Dim strFormat As New StringFormat
+		Dim strFormat As StringFormat
 		Dim sz As SizeF
 
 		strFormat = StringFormat.GenericDefault
+		strFormat.Alignment = StringAlignment.Near
+		strFormat.LineAlignment = StringAlignment.Near
 		strFormat.FormatFlags = StringFormatFlags.NoClip
 
 		MyGraphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
@@ -171,7 +173,7 @@ Module StringUtilities
 		stringPosition.X = 0
 		stringPosition.Y = 0
 
-		Dim strFormat As New StringFormat
+		Dim strFormat As StringFormat
 		Dim sz As New SizeF
 
 		' GenericTypographic adds no padding, so this width is tighter than the GenericDefault
