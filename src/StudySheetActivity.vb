@@ -359,6 +359,13 @@ Public Class StudySheetActivity
             End With
         Next
 
+        Dim maxNumberWidth As Int32
+        If ActivityDataTable.Cells.Count > 99 Then
+            maxNumberWidth = StringUtilities.GetStringWidth("100.", TextFont)
+        Else
+            maxNumberWidth = StringUtilities.GetStringWidth("99.", TextFont)
+        End If
+
         For Each cell As Cell In ActivityDataTable.Cells
             cell.Width = cellWidth
 
@@ -381,10 +388,9 @@ Public Class StudySheetActivity
                 .DrawInRectangle = True
                 .FontColor = TextColor
                 .Font = TextFont
-                ' Labels(0) is the "number" label, since BuildActivityDataTable adds number, word
-                ' and clue in that order. The clue takes whatever width remains after the number,
-                ' the widest word and the gaps.
-                .Width = cell.Width - cell.Labels(0).Width - maxWordLength - 10
+                ' The clue takes whatever width remains after the reserved number width, the
+                ' widest word and the gaps used in ActivityLayout.
+                .Width = cell.Width - maxNumberWidth - maxWordLength - 20
                 ' Height is measured only after Font and Width are set on the label, so the
                 ' measurement sees the current values.
                 .Height = StringUtilities.GetLabelHeight(cell.Labels("clue")) + 4
