@@ -138,6 +138,9 @@ Public MustInherit Class TextActivity
         Catch ex As IOException
             Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
             Exit Sub
+        Catch ex As UnauthorizedAccessException
+            Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
+            Exit Sub
         End Try
         ' The extension is upper-cased so ".rtf" and ".Rtf" both match. Every other extension,
         ' including none, is treated as plain text and converted to RTF.
@@ -186,7 +189,10 @@ Public MustInherit Class TextActivity
         Display.ButtonBottomMargin.Left = Display.PictureBoxPage.Left + Display.PictureBoxPage.Width + 10
         ' A fresh bitmap is made on every draw. PageGraphics stays bound to it so RedrawPage
         ' can paint onto it again without resizing.
+        Dim oldImage As Image = Display.PictureBoxPage.Image
+        If PageGraphics IsNot Nothing Then PageGraphics.Dispose()
         Display.PictureBoxPage.Image = New Bitmap(Display.PictureBoxPage.Width, Display.PictureBoxPage.Height, Imaging.PixelFormat.Format24bppRgb)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         PageGraphics = Graphics.FromImage(Display.PictureBoxPage.Image)
 
         ' Determine which page is being displayed - silently sets to the last page
