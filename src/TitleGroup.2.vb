@@ -104,6 +104,7 @@ End Module
             Return _fieldsFont
         End Get
         Set(ByVal Value As System.Drawing.Font)
+            If _fieldsFont IsNot Nothing AndAlso _fieldsFont IsNot Value Then _fieldsFont.Dispose()
             _fieldsFont = Value
         End Set
     End Property
@@ -253,6 +254,7 @@ End Class
             Return _titleFont
         End Get
         Set(ByVal Value As System.Drawing.Font)
+            If _titleFont IsNot Nothing AndAlso _titleFont IsNot Value Then _titleFont.Dispose()
             _titleFont = Value
         End Set
     End Property
@@ -402,6 +404,7 @@ End Class
             Return _textFont
         End Get
         Set(ByVal Value As System.Drawing.Font)
+            If _textFont IsNot Nothing AndAlso _textFont IsNot Value Then _textFont.Dispose()
             _textFont = Value
         End Set
     End Property
@@ -554,6 +557,7 @@ End Class
             Return _instructionsFont
         End Get
         Set(ByVal Value As System.Drawing.Font)
+            If _instructionsFont IsNot Nothing AndAlso _instructionsFont IsNot Value Then _instructionsFont.Dispose()
             _instructionsFont = Value
         End Set
     End Property
@@ -845,7 +849,9 @@ End Class
                         ' the chosen file stays locked while this group holds the picture. The
                         ' True argument applies any colour management data embedded in the
                         ' file.
+                        Dim oldPicture As System.Drawing.Image = _picture
                         Picture = System.Drawing.Image.FromFile(m_ImagePath, True)
+                        If oldPicture IsNot Nothing AndAlso oldPicture IsNot _picture Then oldPicture.Dispose()
                     Catch e As OutOfMemoryException
                         Utilities.ShowWarningMessage(My.Resources.MessagePictureCouldNotBeOpened)
                         m_ImagePath = String.Empty
