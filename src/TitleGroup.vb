@@ -274,7 +274,9 @@ Public Class TitleGroup
 
                     End Try
                 Else
-                    bitmap = CType(objProperties.Picture.Picture, Bitmap)
+                    If objProperties.Picture.Picture IsNot Nothing Then
+                        bitmap = CType(objProperties.Picture.Picture.Clone, Bitmap)
+                    End If
                 End If
             End If
 
