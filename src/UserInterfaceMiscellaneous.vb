@@ -67,6 +67,7 @@ Public Class UserInterfaceMiscellaneous
         ' 19 pixels in from the left and 18 down.
         e.Graphics.DrawString("Options", fnt, brush, 18, -19)
         brush.Dispose()
+        fnt.Dispose()
     End Sub
 
     ' make sure that the form's size doesn't lock
