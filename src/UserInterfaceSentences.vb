@@ -63,6 +63,7 @@ Public Class UserInterfaceSentences
         ' and the text runs top to bottom.
         e.Graphics.DrawString("Options", Font, MySolidBrush, 18, -19)
         MySolidBrush.Dispose()
+        Font.Dispose()
 
     End Sub
 #End Region
@@ -210,9 +211,9 @@ Public Class UserInterfaceSentences
 
         'unselect all files
         Me.ListSentenceCollections.SelectedItems.Clear()
-        ' FindString matches the first item that starts with the text, ignoring case; the list is
+        ' FindStringExact matches the first item equal to the text, ignoring case; the list is
         ' sorted.
-        Index = Me.ListSentenceCollections.FindString(SentenceFileName)
+        Index = Me.ListSentenceCollections.FindStringExact(SentenceFileName)
         If Index = -1 Then
             Utilities.ShowWarningMessage(My.Resources.Resources.MessageSentenceCollectionNotAvailable)
         Else
