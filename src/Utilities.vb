@@ -896,6 +896,7 @@ Module Utilities
 		ImageGraphics.DrawImage(img, ImageRectangle, 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, ImageAttributes)
 
 		'Cleanup
+		ImageAttributes.Dispose()
 		ImageGraphics.Dispose()
 
 		'Return the return image
