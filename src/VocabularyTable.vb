@@ -209,11 +209,12 @@ Public Class Table
             ' 200 by 100 table at zoom 1 fills 202 by 102, starting at (left - 1, top - 1).
             Dim backgroundRect As New RectangleF(left - 1, top - 1, _
                                                     Width + 2, height + 2)
-            Dim backgroundBrush As New System.Drawing.SolidBrush(Me.BackgroundColor)
+            Using backgroundBrush As New System.Drawing.SolidBrush(Me.BackgroundColor)
 
-            ' The fill comes first so that capsules, columns, rows, cells, lines and borders
-            ' all paint over it.
-            graphics.FillRectangle(backgroundBrush, backgroundRect)
+                ' The fill comes first so that capsules, columns, rows, cells, lines and borders
+                ' all paint over it.
+                graphics.FillRectangle(backgroundBrush, backgroundRect)
+            End Using
 
         End If
 
