@@ -179,7 +179,7 @@ Public Class WordCountsActivity
             ' The spacing is added to every line's own height. For example, a 20-high line with
             ' spacing 15 takes 35, so the third row on a page starts 70 below the page top.
             LineHeight = rtLine.Height + VerticalSpacing
-            [sTop] = sngDocTop + (LineHeight * RowIndex)
+            [sTop] = sngDocTop + m_WorksheetTextPages(PageIndex).Height
             rtLine.Top = CInt([sTop])
             rtLine.Left = CInt(textPage.Left)
             m_WorksheetTextPages(PageIndex).RichTextLines.Add(rtLine)
@@ -225,7 +225,7 @@ Public Class WordCountsActivity
             End If
             rtLine = lines(x)
             LineHeight = rtLine.Height + VerticalSpacing
-            [sTop] = sngDocTop + (LineHeight * RowIndex)
+            [sTop] = sngDocTop + m_AnswerKeyTextPages(PageIndex).Height
             rtLine.Top = CInt([sTop])
             rtLine.Left = CInt(textPage.Left)
             m_AnswerKeyTextPages(PageIndex).RichTextLines.Add(rtLine)
@@ -409,9 +409,8 @@ Public Class WordCountsActivity
                         LineArray(LineArray.GetUpperBound(0) - 1) = WorkingArea
                         For j As Integer = i - (LineArray.GetUpperBound(0) - 1) To i
                             CurrentChar = RichText.Characters(j)
-                            CurrentChar.Font = Font
                             CurrentChar.Left = CInt(LineArray(j - i + (LineArray.GetUpperBound(0) - 1)).Left)
-                            CurrentChar.Width = partialLineWidth
+                            CurrentChar.Width = CInt(StringUtilities.GetStringWidthExactSize(CurrentChar.Text, CurrentChar.Font).Width * 1.03)
                             r.Characters.Add(CurrentChar)
                         Next
                         ReDim LineArray(0)
