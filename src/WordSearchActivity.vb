@@ -313,6 +313,7 @@ Public Class WordSearchActivity
                     ' The grid must be rebuilt after the table is loaded, so that it refers to the
                     ' loaded cells.
                     CreateWordSearchGrid()
+                    SetGridOverlay()
                     ApplyActivityTableFormatting()
                     ActivityLayout()
                 Else 'Search directions are not selected.
@@ -406,7 +407,7 @@ Public Class WordSearchActivity
             If WorkingWordlist.Count > 0 Then
                 CreateWordSearchGrid()
                 ApplyActivityTableFormatting()
-                If level = 2 Then FillWordBankList(WorkingWordlist, WordBank.WordOrder)
+                If level = 2 Then FillWordBankList(PlacedWordlist, WordBank.WordOrder)
                 ActivityLayout()
             End If
             DrawPage()
@@ -1068,9 +1069,6 @@ Public Class WordSearchActivity
         wordBankWidth = pageMarginBoundary.Width
 
         If m_MyClues.Visible Then
-            'Adjust last clue table ActualHeight to include extra bottom padding.
-            Dim clueTable = m_MyClues.Tables.Item(pageNumber)
-            clueTable.ActualHeight += Clues.BottomPadding
             ' m_MyClues.Tables is indexed by page number here, which assumes one clue table per
             ' page.
             wordBankHeight = m_MyClues.Tables.Item(pageNumber).Height - m_MyClues.Tables.Item(pageNumber).ActualHeight
@@ -1436,7 +1434,7 @@ Public Class WordSearchActivity
                 Select Case Concatenate
                     Case ConcatenationEnumeration.Concatenation
                         charPosition = placed.IndexOfAny(charactersToRemove)
-                        While charPosition > 0
+                        While charPosition >= 0
                             placed = placed.Remove(charPosition, 1)
                             charPosition = placed.IndexOfAny(charactersToRemove)
                         End While
@@ -1444,7 +1442,7 @@ Public Class WordSearchActivity
 
                     Case ConcatenationEnumeration.NoConcatenationWithFill
                         charPosition = placed.IndexOfAny(charactersToRemove)
-                        While charPosition > 0
+                        While charPosition >= 0
                             ' Replace swaps every occurrence of that character at once, so all
                             ' hyphens in a phrase, for example, get the same random letter.
                             placed = placed.Replace(placed.Chars(charPosition), Utilities.AcquireRandomLetter)
@@ -1519,7 +1517,7 @@ Public Class WordSearchActivity
 
                 ' For each word, up to 17 random directions are tried, and within each up to 21
                 ' random lines.
-                For N = 0 To 16
+                For N = 0 To 17
                     If success Then
                         TempWordlist(M).Placed = True
                         ' Removal is matched by WordNumber, so WordNumber must be unique within
@@ -1532,6 +1530,7 @@ Public Class WordSearchActivity
                         Next
                         Exit For
                     End If
+                    If N = 17 Then Exit For
 
                     randomIndex = CInt(Int(MyBox.Items.Count * Rnd()))
                     ' CInt unboxes the direction code stored in MyBox.
