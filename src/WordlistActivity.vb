@@ -364,7 +364,10 @@ Public MustInherit Class WordlistActivity : Inherits Activity
         Display.ButtonBottomMargin.Top = Display.PictureBoxPage.Top + Display.PictureBoxPage.Height + 10
         Display.ButtonBottomMargin.Left = Display.PictureBoxPage.Left + Display.PictureBoxPage.Width + 10
         ' A new bitmap is made on each draw, and PageGraphics draws onto it.
+        If PageGraphics IsNot Nothing Then PageGraphics.Dispose()
+        Dim oldImage As Image = Display.PictureBoxPage.Image
         Display.PictureBoxPage.Image = New Bitmap(Display.PictureBoxPage.Width, Display.PictureBoxPage.Height, Imaging.PixelFormat.Format24bppRgb)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         PageGraphics = Graphics.FromImage(Display.PictureBoxPage.Image)
         If CurrentPage > Pages.Count - 1 Then CurrentPage = Pages.Count - 1
         If CurrentPage < 0 Then CurrentPage = 0
