@@ -652,7 +652,9 @@ Public Module XmlUtilities
                 ' throwing.
                 bytes = Convert.FromBase64String(base64)
                 ms = New System.IO.MemoryStream(bytes)
-                img = New Bitmap(ms)
+                Using src As New Bitmap(ms)
+                    img = New Bitmap(src)
+                End Using
                 Return img
 
             Catch ex As ArgumentNullException
