@@ -361,7 +361,7 @@ Public Class DictationActivity
             line = lines(j)
             lineHeight = line.Height + Me.VerticalSpacing
 
-            newTop = CSng(top + (lineHeight * count))
+            newTop = CSng(top + m_WorksheetTextPages(page).Height)
 
             line.Top = CInt(newTop)
             line.Left = CInt(textPage.Left())
@@ -435,7 +435,7 @@ Public Class DictationActivity
             line = lines(k)
             lineHeight = line.Height + Me.VerticalSpacing
 
-            newTop = CSng(top + (lineHeight * count))
+            newTop = CSng(top + m_AnswerKeyTextPages(page).Height)
 
             line.Top = CInt(newTop)
             line.Left = CInt(textPage.Left())
