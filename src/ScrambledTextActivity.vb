@@ -317,9 +317,9 @@ Public Class ScrambledTextActivity
 
             rtLine = worksheetLines(i)
             lineHeight = rtLine.Height + VerticalSpacing
-            ' Position is the index on the page times the current line's height. With 35-unit
-            ' lines, the third line on a page sits 70 below the top.
-            newPosition = startPosition + (lineHeight * lineNumFromTop)
+            ' Position is the height of the lines already on the page. With 35-unit lines, the
+            ' third line on a page sits 70 below the top.
+            newPosition = startPosition + m_WorksheetTextPages(pageCount).Height
             rtLine.Top = CInt(newPosition)
             rtLine.Left = CInt(newPage.Left)
 
@@ -397,7 +397,7 @@ Public Class ScrambledTextActivity
             End If
             rtLine = lines(i)
             lineHeight = rtLine.Height + VerticalSpacing
-            newPosition = startPosition + (lineHeight * lineNumFromTop)
+            newPosition = startPosition + m_AnswerKeyTextPages(pageCount).Height
             rtLine.Top = CInt(newPosition)
             rtLine.Left = CInt(newPage.Left)
             m_AnswerKeyTextPages(pageCount).RichTextLines.Add(rtLine)
