@@ -339,7 +339,7 @@ Public Class SpellingTextActivity
             lineHeight = textLine.Height + VerticalSpacing
 
             ' Calculate the Y position of the line
-            currentY = (nextY + lineHeight * answerBankIndex)
+            currentY = nextY + m_WorksheetTextPages(nextPageIndex).Height
             textLine.Top = currentY
             textLine.Left = textPage.Left
 
@@ -394,7 +394,7 @@ Public Class SpellingTextActivity
             lineHeight = textLine.Height + VerticalSpacing
 
             ' Calculate the Y position of the line
-            currentY = (nextY + lineHeight * answerBankIndex)
+            currentY = nextY + m_AnswerKeyTextPages(nextPageIndex).Height
             textLine.Top = currentY
             textLine.Left = textPage.Left
 
