@@ -767,12 +767,12 @@ Public Class SecretTrailsActivity : Inherits WordlistActivity
             Select Case Concatenate
                 Case ConcatenationEnumeration.Concatenation
                     ' Separators are removed one at a time, so "ice-cream" becomes "icecream".
-                    Do While item.Word.IndexOfAny(characters) > 0
+                    Do While item.Word.IndexOfAny(characters) >= 0
                         item.Word = item.Word.Remove(item.Word.IndexOfAny(characters), 1)
                     Loop
                 Case ConcatenationEnumeration.NoConcatenation
                 Case ConcatenationEnumeration.NoConcatenationWithFill
-                    Do While item.Word.IndexOfAny(characters) > 0
+                    Do While item.Word.IndexOfAny(characters) >= 0
                         ' String.Replace changes every occurrence of that separator character, and
                         ' all of them get the same random letter.
                         item.Word = item.Word.Replace(item.Word(item.Word.IndexOfAny(characters)), Utilities.AcquireRandomLetter)
