@@ -63,6 +63,7 @@ Public Class UserInterfaceText
         ' and the text runs top to bottom.
         e.Graphics.DrawString("Options", Font, MySolidBrush, 18, -19)
         MySolidBrush.Dispose()
+        Font.Dispose()
 
     End Sub
 #End Region
