@@ -111,6 +111,7 @@ Public Class UserInterfaceWordlists
         ' and the text runs top to bottom.
         e.Graphics.DrawString("Options", Font, MySolidBrush, 18, -19)
         MySolidBrush.Dispose()
+        Font.Dispose()
 
     End Sub
 #End Region
