@@ -348,9 +348,9 @@ Public Class UserInterfaceWordlists
 
         'unselect all files
         Me.ListWordlists.SelectedItems.Clear()
-        ' FindString matches the first item that starts with the text, ignoring case; the list is
+        ' FindStringExact matches the first item equal to the text, ignoring case; the list is
         ' sorted.
-        Index = Me.ListWordlists.FindString(WordlistFileName)
+        Index = Me.ListWordlists.FindStringExact(WordlistFileName)
         If Index = -1 Then
             Utilities.ShowWarningMessage(My.Resources.Resources.MessageWordlistNotAvailable)
         Else
