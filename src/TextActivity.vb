@@ -240,6 +240,7 @@ Public MustInherit Class TextActivity
                 RemoveHandler Display.LoadActivityText, AddressOf LoadTextFile
                 RemoveHandler Display.MyPropertyGrid.OnRefresh, AddressOf OnDocumentRefresh
                 RemoveHandler Display.MyPropertyGrid.OnGenerate, AddressOf OnExerciseSetGenerate
+                RemoveHandler Display.MyPropertyGrid.OnEditTitleGroup, AddressOf OnEditTitleGroup
 
                 If Me._richTextBlock IsNot Nothing Then
                     Me._richTextBlock.Dispose()
