@@ -398,6 +398,7 @@ Public MustInherit Class WordlistActivity : Inherits Activity
                 RemoveHandler Display.LoadActivityWordlist, AddressOf LoadActivityWordlist
                 RemoveHandler Display.MyPropertyGrid.OnRefresh, AddressOf OnDocumentRefresh
                 RemoveHandler Display.MyPropertyGrid.OnGenerate, AddressOf OnExerciseSetGenerate
+                RemoveHandler Display.MyPropertyGrid.OnEditTitleGroup, AddressOf OnEditTitleGroup
                 If _activeWordlist IsNot Nothing Then _activeWordlist.Dispose()
                 If _activityWordlist IsNot Nothing Then _activityWordlist.Dispose()
                 If _cluesList IsNot Nothing Then _cluesList.Dispose()
