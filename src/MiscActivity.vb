@@ -133,6 +133,7 @@ Public MustInherit Class MiscActivity
 
                 RemoveHandler Me.Display.MyPropertyGrid.OnRefresh, AddressOf OnDocumentRefresh
                 RemoveHandler Me.Display.MyPropertyGrid.OnGenerate, AddressOf OnExerciseSetGenerate
+                RemoveHandler Me.Display.MyPropertyGrid.OnEditTitleGroup, AddressOf OnEditTitleGroup
 
 
                 If _display IsNot Nothing Then
