@@ -473,7 +473,7 @@ Public Class ScrambledSentencesActivity
       activityLabel.DrawInRectangle = True
       activityLabel.FontColor = TextColor
       activityLabel.Font = TextFont
-      activityLabel.Width = CInt(activityCell.Width - numberWidth)
+      activityLabel.Width = CInt(activityCell.Width - numberWidth - 5)
       ' Adds 4 units of padding below the wrapped text.
       activityLabel.Height = GetLabelHeight(activityLabel) + 4
       activityLabel = CType(activityCell.Labels.Item("sentence"), XLabel)
@@ -486,7 +486,7 @@ Public Class ScrambledSentencesActivity
       ' wide on a 600-wide area gives 1.5, rounded to 2, plus 1 = 3 lines. A sentence 400 wide
       ' gives 0.67, rounded to 1, plus 1 = 2 lines.
       linesPerCell = CInt(sentenceWidth / availableWidth) + 1
-      activityLabel.Width = CInt(activityCell.Width - numberWidth)
+      activityLabel.Width = CInt(activityCell.Width - numberWidth - 5)
       activityLabel.Height = GetLabelHeight(activityLabel) + 4
       ' Create cell line objects
       activityCell.Lines.Clear()
