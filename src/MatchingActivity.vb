@@ -386,6 +386,13 @@ Public Property Columns() As ColumnsEnumeration = ColumnsEnumeration.Columns1
                 answerLineLength = CInt(longestAnswerWidth * 1.4)
         End Select
 
+        Dim maxNumberWidth As Integer
+        If MyBase.ActivityDataTable.Cells.Count > 99 Then
+            maxNumberWidth = StringUtilities.GetStringWidth("100.", Me.TextFont)
+        Else
+            maxNumberWidth = StringUtilities.GetStringWidth("99.", Me.TextFont)
+        End If
+
         For Each cell In MyBase.ActivityDataTable.Cells
             cell.Width = cellWidth
             lbl = cell.Labels("number")
@@ -406,8 +413,9 @@ Public Property Columns() As ColumnsEnumeration = ColumnsEnumeration.Columns1
             lbl.DrawInRectangle = True
             lbl.FontColor = Me.TextColor
             lbl.Font = Me.TextFont
-            ' Labels(0) is the number label only because BuildActivityDataTable adds it first.
-            lbl.Width = CInt(cell.Width - cell.Labels(0).Width - answerLineLength - 10)
+            ' The question takes the width left after the reserved number width, the answer
+            ' line and the gaps used in ActivityLayout.
+            lbl.Width = CInt(cell.Width - maxNumberWidth - answerLineLength - 20)
             ' Row height follows the question label, so a clue that wraps makes its row taller.
             ' The 4 is extra room below the text.
             lbl.Height = StringUtilities.GetLabelHeight(lbl) + 4
@@ -596,7 +604,7 @@ Public Property Columns() As ColumnsEnumeration = ColumnsEnumeration.Columns1
                     ' the number's own width.
                     cell.Labels("number").Left = cell.Left + spaceWidth - cell.Labels("number").Width
                     ' Gaps of 5 between number and answer and 10 between answer and question. The
-                    ' question width at 378 subtracts the same 10.
+                    ' question width subtracts the same gaps.
                     cell.Labels("answer").Left = cell.Labels("number").Left + cell.Labels("number").Width + 5
                     cell.Labels("question").Left = cell.Labels("answer").Left + cell.Labels("answer").Width + 10
                     ' The answer line spans exactly the answer label, which is answerLineLength +
