@@ -251,7 +251,7 @@ Public Class FormHeaderFooter
         If ff.IsStyleAvailable(FontStyle.Bold) = True Then
             ComboBoxStyle.Items.Add(FontStyle.Bold.ToString)
         End If
-        If ff.IsStyleAvailable(FontStyle.Italic) = True And ff.IsStyleAvailable(FontStyle.Bold) = True Then
+        If ff.IsStyleAvailable(FontStyle.Bold Or FontStyle.Italic) = True Then
             ' "Bold, Italic" matches FontStyle's flags ToString for Bold Or Italic, and
             ' GetFontStyleFromString parses this exact text.
             ComboBoxStyle.Items.Add(FontStyle.Bold.ToString + ", " + FontStyle.Italic.ToString)
