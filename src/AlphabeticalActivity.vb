@@ -578,7 +578,7 @@ Public Class AlphabeticalActivity
             numberLine = questionRecord.Lines(0)
             numberLine.LineWidth = AnswerLines.LineWidth
             numberLine.Color = AnswerLines.LineColor
-            totalHeight += labelHeight
+            totalHeight += questionRecord.Height
         Next
 
         ActivityDataTable.Height = totalHeight
