@@ -483,7 +483,7 @@ Public Class JumblesActivity
             line.LineWidth = AnswerLines.LineWidth
             line.Color = AnswerLines.LineColor
 
-            height = height + labelHeight
+            height = height + cell.Height
 
         Next
         Me.ActivityDataTable.Height = height
