@@ -411,7 +411,7 @@ Public Class LetterPatternsActivity
             thisLine.LineWidth = AnswerLines.LineWidth
             thisLine.Color = AnswerLines.LineColor
 
-            Height += rowHeight
+            Height += thisCell.Height
         Next
 
         'Set the table height
