@@ -422,6 +422,8 @@ Friend Module FolderFileUtilities
             If Not noErrorMessage Then Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
         Catch ex As IOException
             If Not noErrorMessage Then Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
+        Catch ex As UnauthorizedAccessException
+            If Not noErrorMessage Then Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
         End Try
         Return doesStreamReaderExist
 
@@ -444,6 +446,8 @@ Friend Module FolderFileUtilities
         Catch ex As FileNotFoundException
             If Not noErrorMessage Then Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
         Catch ex As IOException
+            If Not noErrorMessage Then Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
+        Catch ex As UnauthorizedAccessException
             If Not noErrorMessage Then Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
         End Try
         Return doesStreamWriterExist
