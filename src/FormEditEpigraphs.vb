@@ -646,6 +646,9 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
                     Catch ex As IOException
                         Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
                         Exit Sub
+                    Catch ex As UnauthorizedAccessException
+                        Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
+                        Exit Sub
                     End Try
                     Cursor.Current = Cursors.WaitCursor
                     m_BlockGridEvents = True
