@@ -583,6 +583,9 @@ Public Class FormSentenceEditor
             Catch ex As IOException
                 ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
                 Exit Sub
+            Catch ex As UnauthorizedAccessException
+                ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
+                Exit Sub
             End Try
 
             Try
