@@ -67,6 +67,7 @@ Public Class FormFont
         For n = 0 To CInt(aFontFamily.Length - 1)
             ComboBoxFonts.Items.Add(aFontFamily(n).Name)
         Next
+        topUnderlineNames.Dispose()
         ' In a DropDownList this selects the matching item, or nothing if the name is absent.
         ComboBoxFonts.Text = fontName
     End Sub
