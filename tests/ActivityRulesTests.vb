@@ -10,10 +10,21 @@ Imports System.Xml.XPath
 Public Class ActivityRulesTests
 
     ''' <summary>Generates the activity from a sample data file, closing any message it shows.</summary>
-    Private Shared Function Generated(ByVal activityName As String, ByVal folder As String, ByVal fileName As String) As Activity
+    Private Shared Function Generated(ByVal activityName As String, ByVal folder As String, ByVal fileName As String,
+                                      Optional ByVal beforeData As Action(Of Activity) = Nothing) As Activity
         Dim activity As Activity = Nothing
-        ActivityTests.RunWithMessageBoxes(Sub() activity = ActivityTests.Generate(activityName, folder, fileName))
+        ActivityTests.RunWithMessageBoxes(Sub() activity = ActivityTests.Generate(activityName, folder, fileName, beforeData))
         Return activity
+    End Function
+
+    ''' <summary>A new folder holding Data.vwl (words) or Data.vsc (sentences) with these items.</summary>
+    Private Shared Function DataFolder(ByVal extension As String, ByVal ParamArray items() As String) As String
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "t2-" & Guid.NewGuid.ToString("N"))).FullName
+        Dim root As String = If(extension = ".vwl", "Wordlist", "Sentences")
+        File.WriteAllText(Path.Combine(folder, "Data" & extension), "<?xml version=""1.0""?><" & root & " xmlns=""Schoolhouse Technologies"">" &
+            String.Concat(items.Select(Function(i) If(extension = ".vwl", "<Item><Word>" & i & "</Word><Level>1</Level><Classification>n</Classification><Clue>a clue</Clue></Item>", "<Item>" & i & "</Item>"))) &
+            "</" & root & ">")
+        Return folder
     End Function
 
     <Fact>
@@ -76,6 +87,25 @@ Public Class ActivityRulesTests
     End Sub
 
     <Fact>
+    Public Sub AlphabetSoupStripsALeadingSeparator()
+        Dim activity As Activity = Generated("Alphabet Soup", DataFolder(".vwl", "-ice cream"), "Data.vwl")
+        Assert.Contains("icecream", activity.ActivityDataTable.Cells(0).Labels("question").Text)
+    End Sub
+
+    <Fact>
+    Public Sub AlphabeticalOrderKeepsEachRepeatedWordOnce()
+        Dim activity As Activity = Generated("Alphabetical Order", DataFolder(".vwl", "dog", "cat", "dog", "emu"), "Data.vwl")
+        Assert.Equal({"cat", "dog", "dog", "emu"}, activity.ActivityDataTable.Cells.Cast(Of Cell).Select(Function(c) c.Labels("answer").OriginalTextCase))
+    End Sub
+
+    <Fact>
+    Public Sub MissingWordsTakesTheLastWordWholeAndPassesOverANumber()
+        Dim activity As Activity = Generated("Missing Words", DataFolder(".vsc", "I saw 5 red cats"), "Data.vsc")
+        ' Four words go by default; the first always stays.
+        Assert.Equal("I [saw] 5 [red] [cats]", activity.ActivityDataTable.Cells(0).Labels("sentence").Text)
+    End Sub
+
+    <Fact>
     Public Sub CryptogramCodesEveryLetterByItsKey()
         Dim activity As CryptogramActivity = CType(Generated("Cryptogram", "Text Files", "The Hare and the Tortoise.rtf"), CryptogramActivity)
         Dim codes As String() = activity.Decoder.DecoderKey.Split(","c), letters As String() = activity.Decoder.DecoderScript.Split(","c)
@@ -92,6 +122,30 @@ Public Class ActivityRulesTests
             ' The RichTextBox may end the re-written text with one more paragraph mark.
             Assert.Equal(expected.TrimEnd(ControlChars.Lf), coded.Text.TrimEnd(ControlChars.Lf))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub PunctuationRemovesAPeriodAlsoInTheCustomListOnce()
+        Dim activity As PunctuationActivity = CType(Generated("Punctuation", "Text Files", "The Hare and the Tortoise.rtf",
+                                                              Sub(a) CType(a, PunctuationActivity).PunctuationRemovals.CustomRemove = "."), PunctuationActivity)
+        Dim worksheet As RichText = CType(GetType(PunctuationActivity).GetField("m_WorksheetRichText", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(activity), RichText)
+        ' Periods and commas go and capitals are lowered; every other character stays.
+        Dim text As String = RichTextUtilities.ProcessText(activity.RichTextBlock.RtfText).AcquireText
+        Assert.Equal(text.Replace(".", "").Replace(",", "").ToLowerInvariant, worksheet.AcquireText.ToLowerInvariant)
+    End Sub
+
+    <Fact>
+    Public Sub ClozeDropsTheWordBankWithANewText()
+        Dim activity As ClozeActivity = CType(Generated("Cloze", "Text Files", "The Hare and the Tortoise.rtf"), ClozeActivity)
+        ActivityTests.RunWithMessageBoxes(
+            Sub()
+                activity.MyProperties.ClozeCutWords = "hare|tortoise"
+                activity.Refresh(2)
+                Assert.Equal(2, activity.WordBankList.Count)
+                activity.RichTextBlock.RtfText = RichTextUtilities.ConvertPlaintextToRichText("The fox wanted the grapes.")
+                activity.Regenerate()
+            End Sub)
+        Assert.Empty(activity.WordBankList)
     End Sub
 
     <Fact>
@@ -145,6 +199,28 @@ Public Class ActivityRulesTests
                 Next
             Next
             Return pixels
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub PageNumberKeepsTheDateInFooterAndHeader()
+        Assert.Equal(PageOneDrawn("1 " & Now.Date.ToString("d")), PageOneDrawn("<p> <d>"))
+    End Sub
+
+    ''' <summary>A footer and a header whose first field is text, drawn as page 1.</summary>
+    Private Shared Function PageOneDrawn(ByVal text As String) As Byte()
+        Dim footerProperties As New FooterProperties, headerProperties As New HeaderProperties
+        footerProperties.Fields.Field1 = text : headerProperties.Fields.Field1 = text
+        Dim footer As New Footer, header As New Header
+        footer.Build(0, 100, 400, footerProperties) : header.Build(0, 0, 400, headerProperties)
+        footer.SetPageNumber(1) : header.SetPageNumber(1)
+        Using image As New Bitmap(400, 100), stream As New MemoryStream
+            Using graphics As Graphics = Graphics.FromImage(image)
+                footer.Draw(graphics, 0, 0, 1.0F, StringFormat.GenericDefault)
+                header.Draw(graphics, 0, 0, 1.0F, StringFormat.GenericDefault)
+            End Using
+            image.Save(stream, Imaging.ImageFormat.Png)
+            Return stream.ToArray
         End Using
     End Function
 
