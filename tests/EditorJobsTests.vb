@@ -654,6 +654,28 @@ Public Class EditorJobsTests
         Assert.Equal("house zorbex|||;zorbex house|||", result)
     End Sub
 
+    ''' <summary>Spell check: Change with no suggestion selected leaves the word and moves on to the next one.</summary>
+    <Fact>
+    Public Sub GridSpellCheckChangeWithoutASuggestionMovesOn()
+        Dim nextSuggestions As Boolean
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        AddWords(editor, {"zorbex hosue", "", "", ""})
+                        editor.ToolStripButtonSpellchecker.PerformClick()
+                    End Sub),
+               Use(Of FormSpellCheck)(Function(check)
+                                          check.BeginInvoke(New MethodInvoker(
+                                              Sub()
+                                                  check.ListBoxSuggestions.SelectedIndex = -1
+                                                  check.ButtonChange.PerformClick()
+                                                  nextSuggestions = check.ListBoxSuggestions.Items.Contains("house")
+                                                  check.ButtonCancel.PerformClick()
+                                              End Sub))
+                                          Return True
+                                      End Function))
+        Assert.True(nextSuggestions)
+    End Sub
+
     ''' <summary>J42: the thesaurus lists meanings and synonyms and copies the chosen one.</summary>
     <Fact>
     Public Sub ThesaurusFindsSynonymsAndCopiesOne()
@@ -743,6 +765,33 @@ Public Class EditorJobsTests
                PickFile(first), Answer("Text-Only", DialogResult.No), PickFile(second), Answer("Text-Only", DialogResult.Yes))
         Assert.False(File.Exists(first))
         Assert.Equal("Plain words.", File.ReadAllText(second).TrimEnd)
+    End Sub
+
+    ''' <summary>Text editor: Save As with an extension other than rtf or txt says the file cannot be saved and keeps the document unsaved.</summary>
+    <Fact>
+    Public Sub TextEditorRefusesToSaveAnUnknownExtension()
+        Dim file As String = TempFile(".doc"), path As String = Nothing
+        RunJob(Sub() WithForm(New FormRichTextEditor,
+                    Sub(editor)
+                        editor.MySpellingRichTextBoxPrintControl.Text = "Plain words."
+                        editor.MenuItemSaveAs.PerformClick()
+                        path = editor.CurrentFilePath
+                    End Sub),
+               PickFile(file), Answer(Res.MessageFileCannotBeSaved, DialogResult.OK))
+        Assert.Equal("", path)
+    End Sub
+
+    ''' <summary>Text editor: Paste Unformatted pastes plain text from the clipboard.</summary>
+    <Fact>
+    Public Sub TextEditorPastesPlainTextUnformatted()
+        Dim result As String = Nothing
+        RunJob(Sub() WithForm(New FormRichTextEditor,
+                    Sub(editor)
+                        Clipboard.SetText("Plain words.")
+                        editor.MenuItemPasteUnformatted.PerformClick()
+                        result = editor.MySpellingRichTextBoxPrintControl.Text
+                    End Sub))
+        Assert.Equal("Plain words.", result)
     End Sub
 
     ''' <summary>J45: Check Spelling shows CustomGUIView and Change corrects the text; a context-menu synonym replaces a word.</summary>
