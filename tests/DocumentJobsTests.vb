@@ -371,11 +371,11 @@ Public Class DocumentJobsTests
 
     ''' <summary>
     ''' A changed worksheet asks first: Cancel, or Yes with the Save As dialog cancelled, keeps it;
-    ''' Yes with a file saved, or No, closes it.
+    ''' Yes with a file saved, or No, closes it. A name typed with an upper-case ".VWS" is kept as typed.
     ''' </summary>
     <Fact>
     Public Sub AChangedWorksheetAsksBeforeClosing()
-        Dim file As String = TempFile(".vws")
+        Dim file As String = TempFile(".VWS")
         RunJob(Sub() WithWorkspace(
             Sub(workspace)
                 Dim first As Activity = NewWorksheet(workspace)

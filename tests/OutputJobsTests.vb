@@ -64,8 +64,8 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ''' <summary>A page range prints only those pages; a range outside the document is refused
-    ''' with a warning and the dialog stays open.</summary>
+    ''' <summary>A page range prints only those pages; a range outside the document, or one
+    ''' running backwards, is refused with a warning and the dialog stays open.</summary>
     <Fact>
     Public Sub PrintKeepsToThePageRange()
         OnUi(Sub(w)
@@ -80,19 +80,22 @@ Partial Public Class WorksheetJobsTests
                                                       d.ButtonPrint.PerformClick()
                                                   End Sub)
                  Assert.Equal(1, printed)
-                 Dim stayedOpen As Boolean
-                 printed = PrintedPages(w, a, Sub(d)
-                                                  d.RadioButtonPages.Checked = True
-                                                  d.TextBoxFromPage.Text = "1"
-                                                  d.TextBoxToPage.Text = "9"
-                                                  d.ButtonPrint.PerformClick()
-                                                  Application.DoEvents()
-                                                  stayedOpen = d.Visible
-                                                  d.ButtonCancel.PerformClick()
-                                              End Sub)
-                 Assert.Equal(0, printed)
-                 Assert.True(stayedOpen)
-                 Assert.Contains(Messages, Function(m) m.StartsWith(Global.ZallaLor.VocabularyWF4.My.Resources.Resources.MessageValueNotWithinPageRange) AndAlso m.EndsWith(" 2."))
+                 For Each range As String() In {({"1", "9"}), ({"2", "1"})}
+                     Dim stayedOpen As Boolean
+                     Messages.Clear()
+                     printed = PrintedPages(w, a, Sub(d)
+                                                      d.RadioButtonPages.Checked = True
+                                                      d.TextBoxFromPage.Text = range(0)
+                                                      d.TextBoxToPage.Text = range(1)
+                                                      d.ButtonPrint.PerformClick()
+                                                      Application.DoEvents()
+                                                      stayedOpen = d.Visible
+                                                      d.ButtonCancel.PerformClick()
+                                                  End Sub)
+                     Assert.Equal(0, printed)
+                     Assert.True(stayedOpen)
+                     Assert.Contains(Messages, Function(m) m.StartsWith(Global.ZallaLor.VocabularyWF4.My.Resources.Resources.MessageValueNotWithinPageRange) AndAlso m.EndsWith(" 2."))
+                 Next
              End Sub)
     End Sub
 

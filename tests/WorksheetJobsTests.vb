@@ -516,6 +516,10 @@ Partial Public Class WorksheetJobsTests
                  Press(w.ToolStripButtonSelectPicture)
                  Assert.Equal(picture, a.MyTitleGroupProperties.Picture.ImagePath)
                  Assert.NotEqual(before, Shown(a))
+                 ' Once the file is gone the stored picture is used, and a new build leaves it usable.
+                 File.Delete(picture)
+                 Press(w.ToolStripButtonGenerate)
+                 Assert.Equal(New Size(40, 30), a.MyTitleGroupProperties.Picture.Picture.Size)
              End Sub)
     End Sub
 
