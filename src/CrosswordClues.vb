@@ -306,7 +306,7 @@ Public Class CrosswordClues
         Dim objCurrentTable As Table
         Dim intCurrentTopX As Single
         Dim intCurrentHeightX As Single
-        Dim intValu As Integer
+        Dim intPageNumber As Integer
         Dim intFirstClueInColumnXTwo As Integer
         Dim dblFirstClueInColumnHeight As Single
 
@@ -338,7 +338,7 @@ Public Class CrosswordClues
         intCurrentHeightX = objTable.Height                     ' height of current table, reducing as new cell added.
         Dim intColumnCount As Integer = 0                       ' Column number for this page (0 or 1)
         ' Tables(n) is drawn as page n. Each new page adds exactly one table, so the table
-        ' index and the page index in intValu rise together.
+        ' index and the page index in intPageNumber rise together.
         objCurrentTable = Tables(intColumnCount)
         intCurrentTopX = objCurrentTable.Top                    ' Top of shape to hold this cell
 
@@ -357,11 +357,11 @@ Public Class CrosswordClues
                     ' There is not sufficient height to add cell so fill new page
 
                     ' Increment page number
-                    intValu = intValu + 1
+                    intPageNumber = intPageNumber + 1
 
                     ' Add new page 
                     objParent.AddNewPage()
-                    objWorkArea = objParent.Pages(intValu).WorkArea
+                    objWorkArea = objParent.Pages(intPageNumber).WorkArea
 
                     ' Add new table                        
                     objTable = New Table
@@ -390,11 +390,11 @@ Public Class CrosswordClues
                 ' There is not sufficient height to add cell so fill new page
 
                 ' Increment page number
-                intValu = intValu + 1
+                intPageNumber = intPageNumber + 1
 
                 ' Add new page 
                 objParent.AddNewPage()
-                objWorkArea = objParent.Pages(intValu).WorkArea
+                objWorkArea = objParent.Pages(intPageNumber).WorkArea
 
                 ' Add new table                        
                 objTable = New Table
@@ -462,11 +462,11 @@ Public Class CrosswordClues
 
                 If intColumnCount + 1 >= Tables.Count Then
                     ' Increment page number
-                    intValu = intValu + 1
+                    intPageNumber = intPageNumber + 1
 
                     ' Add new page 
                     objParent.AddNewPage()
-                    objWorkArea = objParent.Pages(intValu).WorkArea
+                    objWorkArea = objParent.Pages(intPageNumber).WorkArea
 
                     ' Add new table                        
                     objTable = New Table

@@ -61,13 +61,13 @@ Public Class FormFont
     End Sub
 
     Private Sub GetFontNames(ByVal fontName As String)
-        Dim topUnderlineNames As New InstalledFontCollection
-        Dim aFontFamily() As FontFamily = topUnderlineNames.Families
+        Dim installedFonts As New InstalledFontCollection
+        Dim aFontFamily() As FontFamily = installedFonts.Families
         Dim n As Integer
         For n = 0 To CInt(aFontFamily.Length - 1)
             ComboBoxFonts.Items.Add(aFontFamily(n).Name)
         Next
-        topUnderlineNames.Dispose()
+        installedFonts.Dispose()
         ' In a DropDownList this selects the matching item, or nothing if the name is absent.
         ComboBoxFonts.Text = fontName
     End Sub
