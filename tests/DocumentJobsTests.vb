@@ -3,8 +3,8 @@ Imports Crownwood.DotNetMagic.Controls
 Imports ZallaLor.VocabularyWF4.My.Resources
 
 ''' <summary>
-''' Jobs J05 (sentence collections; Letter Patterns, the only miscellaneous activity, has no data
-''' file), J06 (data files in the activity panels), J11-J12 (closing worksheets) and J13 (exit),
+''' Sentence collections (Letter Patterns, the only miscellaneous activity, has no data file), data
+''' files in the activity panels, closing worksheets and exit,
 ''' driven through the main window as the program shows it.
 ''' </summary>
 Public Class DocumentJobsTests
@@ -89,9 +89,9 @@ Public Class DocumentJobsTests
         End Try
     End Sub
 
-#Region "J05 load a sentence collection"
+#Region "Load a sentence collection"
 
-    ''' <summary>J05: double-clicking a collection in the panel loads its sentences and regenerates the worksheet.</summary>
+    ''' <summary>Double-clicking a collection in the panel loads its sentences and regenerates the worksheet.</summary>
     <Fact>
     Public Sub DoubleClickingACollectionLoadsItIntoTheWorksheet()
         Dim folder As String = NewFolder()
@@ -133,10 +133,10 @@ Public Class DocumentJobsTests
 
 #End Region
 
-#Region "J06 manage data files"
+#Region "Manage data files"
 
     ''' <summary>
-    ''' J06 in each panel: Refresh lists a file added to the family's folder; Delete asks first
+    ''' In each panel: Refresh lists a file added to the family's folder; Delete asks first
     ''' (Cancel keeps the file) and on OK deletes the file and drops it from the list.
     ''' </summary>
     <Theory>
@@ -179,7 +179,7 @@ Public Class DocumentJobsTests
         End Try
     End Sub
 
-    ''' <summary>J06 folder button: the folder picked is listed, stored, and is the one Refresh reads later.</summary>
+    ''' <summary>Folder button: the folder picked is listed, stored, and is the one Refresh reads later.</summary>
     <Fact>
     Public Sub PanelFolderButtonShowsAndKeepsThePickedFolder()
         Dim folder As String = NewFolder()
@@ -210,7 +210,7 @@ Public Class DocumentJobsTests
     End Sub
 
     ''' <summary>
-    ''' J06 editor button: the selected collection opens in the sentence editor; after saving a
+    ''' Editor button: the selected collection opens in the sentence editor; after saving a
     ''' change to the loaded collection, Yes to "Reload" puts the change in the worksheet.
     ''' </summary>
     <Fact>
@@ -235,7 +235,7 @@ Public Class DocumentJobsTests
         Assert.Equal("The cat sat.;A dog ran.", opened)
     End Sub
 
-    ''' <summary>J06 editor button in the word list panel: a saved change to the loaded list reloads into the worksheet.</summary>
+    ''' <summary>Editor button in the word list panel: a saved change to the loaded list reloads into the worksheet.</summary>
     <Fact>
     Public Sub WordlistEditorChangeToTheLoadedListReloads()
         Dim folder As String = NewFolder()
@@ -258,7 +258,7 @@ Public Class DocumentJobsTests
             Answer("Reload the word list?", DialogResult.Yes))
     End Sub
 
-    ''' <summary>J06 editor button in the text panel: a saved change to the loaded text reloads into the worksheet.</summary>
+    ''' <summary>Editor button in the text panel: a saved change to the loaded text reloads into the worksheet.</summary>
     <Fact>
     Public Sub TextEditorChangeToTheLoadedTextReloads()
         Dim folder As String = NewFolder()
@@ -322,9 +322,9 @@ Public Class DocumentJobsTests
 
 #End Region
 
-#Region "J11 close a worksheet"
+#Region "Close a worksheet"
 
-    ''' <summary>J11: File > Close closes the selected, unchanged worksheet without asking; the one after it becomes current (also after closing the first).</summary>
+    ''' <summary>File > Close closes the selected, unchanged worksheet without asking; the one after it becomes current (also after closing the first).</summary>
     <Fact>
     Public Sub FileCloseClosesTheCurrentWorksheet()
         RunJob(Sub() WithWorkspace(
@@ -422,10 +422,10 @@ Public Class DocumentJobsTests
 
 #End Region
 
-#Region "J12 close several"
+#Region "Close several"
 
     ''' <summary>
-    ''' J12: a right-click on the tab strip (not below it) opens the tab menu, whose Close All
+    ''' A right-click on the tab strip (not below it) opens the tab menu, whose Close All
     ''' closes every unchanged worksheet; with one tab left Close All is disabled.
     ''' </summary>
     <Fact>
@@ -502,9 +502,9 @@ Public Class DocumentJobsTests
 
 #End Region
 
-#Region "J13 exit"
+#Region "Exit"
 
-    ''' <summary>J13: File > Exit closes the worksheets and the window and writes the window bounds, pane width and tree folders to appsettings.xml.</summary>
+    ''' <summary>File > Exit closes the worksheets and the window and writes the window bounds, pane width and tree folders to appsettings.xml.</summary>
     <Fact>
     Public Sub ExitWritesTheSettings()
         KeepingSettingsFile(

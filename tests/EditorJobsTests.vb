@@ -176,7 +176,7 @@ Public MustInherit Class UiJobTestBase
 End Class
 
 ''' <summary>
-''' Jobs J32-J45: the word list, sentence and epigraph editors, clue dictionary, spell check,
+''' The word list, sentence and epigraph editors, clue dictionary, spell check,
 ''' thesaurus, editor options and the text editor.
 ''' </summary>
 Public Class EditorJobsTests
@@ -188,7 +188,7 @@ Public Class EditorJobsTests
         Next
     End Sub
 
-    ''' <summary>J32: Save (through Save As), New, Open of a word list.</summary>
+    ''' <summary>Save (through Save As), New, Open of a word list.</summary>
     <Fact>
     Public Sub WordlistEditorSavesNewsAndOpensAList()
         Dim file As String = TempFile(".vwl")
@@ -245,7 +245,7 @@ Public Class EditorJobsTests
         Assert.Equal("Word Lists", title)
     End Sub
 
-    ''' <summary>J33: Insert Row, Fill Down and Delete Selected Rows.</summary>
+    ''' <summary>Insert Row, Fill Down and Delete Selected Rows.</summary>
     <Fact>
     Public Sub WordlistEditorInsertsFillsDownAndDeletesRows()
         Dim result As String = Nothing, changed As Boolean
@@ -270,7 +270,7 @@ Public Class EditorJobsTests
         Assert.True(changed)
     End Sub
 
-    ''' <summary>J34: Export List writes the delimited text that Import List reads back.</summary>
+    ''' <summary>Export List writes the delimited text that Import List reads back.</summary>
     <Fact>
     Public Sub WordlistEditorExportsAndImportsDelimitedText()
         Dim exported As String = TempFile(".txt")
@@ -318,7 +318,7 @@ Public Class EditorJobsTests
         End Try
     End Sub
 
-    ''' <summary>J35: Magic Distiller lists each word once, lower-cased, in first-seen order.</summary>
+    ''' <summary>Magic Distiller lists each word once, lower-cased, in first-seen order.</summary>
     <Fact>
     Public Sub MagicDistillerListsEachLongEnoughWordOnce()
         Dim source As String = TempFile(".txt")
@@ -360,7 +360,7 @@ Public Class EditorJobsTests
         End Try
     End Sub
 
-    ''' <summary>J36: Print Preview lays every row out over as many pages as needed.</summary>
+    ''' <summary>Print Preview lays every row out over as many pages as needed.</summary>
     <Fact>
     Public Sub WordlistPreviewPrintsAllRowsOverSeveralPages()
         Dim pages As Integer, lastHasMore As Boolean = True
@@ -451,7 +451,7 @@ Public Class EditorJobsTests
         Assert.DoesNotContain(seen, Function(window) window.Contains("Do you want to save"))
     End Sub
 
-    ''' <summary>J37: Search finds matching words in the chosen lists and adds them sorted.</summary>
+    ''' <summary>Search finds matching words in the chosen lists and adds them sorted.</summary>
     <Fact>
     Public Sub WordlistSearchAddsMatchingWordsFromSelectedLists()
         Dim folder As String = Directory.CreateDirectory(TempFile("")).FullName
@@ -518,7 +518,7 @@ Public Class EditorJobsTests
         End Try
     End Sub
 
-    ''' <summary>J38: entering the Clue column with Auto Dictionary looks the word up; OK inserts the definition.</summary>
+    ''' <summary>Entering the Clue column with Auto Dictionary looks the word up; OK inserts the definition.</summary>
     <Fact>
     Public Sub AutoDictionaryPutsTheChosenDefinitionInTheClue()
         Dim clue As String = Nothing
@@ -539,7 +539,7 @@ Public Class EditorJobsTests
         Assert.Equal("a slow river of ice", clue)
     End Sub
 
-    ''' <summary>J39: sentence collection Save As, New and Open.</summary>
+    ''' <summary>Sentence collection Save As, New and Open.</summary>
     <Fact>
     Public Sub SentenceEditorSavesNewsAndOpensACollection()
         Dim file As String = TempFile(".vsc")
@@ -571,7 +571,7 @@ Public Class EditorJobsTests
         Assert.DoesNotContain(seen, Function(window) window.StartsWith("DialogForm"))
     End Sub
 
-    ''' <summary>J40: quotation and riddle collection Save As, New and Open.</summary>
+    ''' <summary>Quotation and riddle collection Save As, New and Open.</summary>
     <Fact>
     Public Sub EpigraphEditorSavesNewsAndOpensACollection()
         Dim file As String = TempFile(".vqr")
@@ -610,7 +610,7 @@ Public Class EditorJobsTests
         Assert.Equal({True, True}, enabled)
     End Sub
 
-    ''' <summary>J41: Check Spelling walks the grid; Change puts the suggestion in the cell.</summary>
+    ''' <summary>Check Spelling walks the grid; Change puts the suggestion in the cell.</summary>
     <Fact>
     Public Sub GridSpellCheckChangesAMisspeltWord()
         Dim result As String = Nothing
@@ -676,7 +676,7 @@ Public Class EditorJobsTests
         Assert.True(nextSuggestions)
     End Sub
 
-    ''' <summary>J42: the thesaurus lists meanings and synonyms and copies the chosen one.</summary>
+    ''' <summary>The thesaurus lists meanings and synonyms and copies the chosen one.</summary>
     <Fact>
     Public Sub ThesaurusFindsSynonymsAndCopiesOne()
         Dim meanings As Integer, picked As String = Nothing, copied As String = Nothing
@@ -699,7 +699,7 @@ Public Class EditorJobsTests
         Assert.Equal(picked, copied)
     End Sub
 
-    ''' <summary>J43: the word list editor options store delimiter and Magic Distiller minimum.</summary>
+    ''' <summary>The word list editor options store delimiter and Magic Distiller minimum.</summary>
     <Fact>
     Public Sub EditorOptionsStoreDelimiterAndMinimumLength()
         Dim delimiter As Char = MySettings.AppSettings.Delimiter
@@ -726,7 +726,7 @@ Public Class EditorJobsTests
         End Try
     End Sub
 
-    ''' <summary>J44: the text editor saves as RTF, starts a new document, opens the file and previews it.</summary>
+    ''' <summary>The text editor saves as RTF, starts a new document, opens the file and previews it.</summary>
     <Fact>
     Public Sub TextEditorSavesOpensAndPreviewsText()
         Dim file As String = TempFile(".rtf")
@@ -794,7 +794,7 @@ Public Class EditorJobsTests
         Assert.Equal("Plain words.", result)
     End Sub
 
-    ''' <summary>J45: Check Spelling shows CustomGUIView and Change corrects the text; a context-menu synonym replaces a word.</summary>
+    ''' <summary>Check Spelling shows CustomGUIView and Change corrects the text; a context-menu synonym replaces a word.</summary>
     <Fact>
     Public Sub TextEditorSpellCheckAndSynonymsChangeTheText()
         Dim result As String = Nothing, synonym As String = Nothing, withSynonym As String = Nothing

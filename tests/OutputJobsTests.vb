@@ -11,7 +11,7 @@ Partial Public Class WorksheetJobsTests
         Return CType(f.Controls.Find(name, True).First, T)
     End Function
 
-    ' ---- J27 ----
+    ' ---- Page setup ----
     <Fact>
     Public Sub PageSetupTurnsThePage()
         OnUi(Sub(w)
@@ -49,7 +49,7 @@ Partial Public Class WorksheetJobsTests
         Return count
     End Function
 
-    ' ---- J28 ----
+    ' ---- Print ----
     <Fact>
     Public Sub PrintSendsWorksheetAndKeyPages()
         OnUi(Sub(w)
@@ -125,7 +125,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J29 ----
+    ' ---- Printer options ----
     <Fact>
     Public Sub PrinterDialogShowsTheWorksheetsPrinter()
         OnUi(Sub(w)
@@ -159,7 +159,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J30 ----
+    ' ---- Export PDF ----
     <Fact>
     Public Sub ExportPdfWritesWorksheetAndKey()
         OnUi(Sub(w)
@@ -202,7 +202,7 @@ Partial Public Class WorksheetJobsTests
         End Using
     End Function
 
-    ' ---- J31 ----
+    ' ---- Export image ----
     <Fact>
     Public Sub ExportImageWritesThePage()
         OnUi(Sub(w)

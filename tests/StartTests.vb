@@ -7,7 +7,7 @@ Public Class StartCollection
 End Class
 
 ''' <summary>
-''' The start of the program (J01-J04, J52) through FormWorkspace as the program joins it. Each test
+''' The start of the program through FormWorkspace as the program joins it. Each test
 ''' starts as a new user: the settings folder (XDG_CONFIG_HOME under Mono) and the document folders
 ''' are a fresh temporary folder. Needs a display (xvfb-run -a) and MONO_IOMAP=all under Mono.
 ''' </summary>
@@ -167,7 +167,7 @@ Public Class StartTests
     End Function
 
     <Fact>
-    Public Sub J01_StartShowsTreeStartPageAndSeedsTheUsersFolders()
+    Public Sub StartShowsTreeStartPageAndSeedsTheUsersFolders()
         ' The program: a first run copies the sample files into the user's folders; a second start
         ' hands its file to the first instance and ends.
         Dim folder As String = NewUser(True, False)
@@ -209,7 +209,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J02_OpensTheWorksheetNamedOnTheCommandLine()
+    Public Sub OpensTheWorksheetNamedOnTheCommandLine()
         Dim root As String = NewUser(False)
         Dim filePath As String = Path.Combine(root, "My Sheets", "Weather search.vws")
         Directory.CreateDirectory(Path.GetDirectoryName(filePath))
@@ -236,7 +236,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J03_TheTreeMakesANewWorksheetOfEachActivity()
+    Public Sub TheTreeMakesANewWorksheetOfEachActivity()
         NewUser(True)
         Dim form As FormWorkspace = StartWorkspace()
         Try
@@ -259,7 +259,7 @@ Public Class StartTests
     <InlineData("Sentence", "Scrambled Sentences", "existing")>
     <InlineData("Text", "Missing Letters in Text", "existing")>
     <InlineData("Text", "Missing Letters in Text", "typed")>
-    Public Sub J04_TheWizardMakesAGeneratedWorksheet(ByVal category As String, ByVal activity As String, ByVal data As String)
+    Public Sub TheWizardMakesAGeneratedWorksheet(ByVal category As String, ByVal activity As String, ByVal data As String)
         Dim root As String = NewUser(False)
         Dim form As FormWorkspace = StartWorkspace()
         Try
@@ -318,7 +318,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub J52_TheStartPageOpensTheDiagramAndTheWizard()
+    Public Sub TheStartPageOpensTheDiagramAndTheWizard()
         NewUser(False)
         Dim form As FormWorkspace = StartWorkspace()
         Try

@@ -1,8 +1,9 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Jobs J46-J55 started from the main window's Tools and Help menus, the hidden test dialog and the
-''' error report. J49 (Mono's Help.ShowHelp does nothing) and J50 (opens a browser) are not tested.
+''' The jobs started from the main window's Tools and Help menus, the hidden test dialog and the
+''' error report. Help contents (Mono's Help.ShowHelp does nothing) and the web links (they open a
+''' browser) are not tested.
 ''' </summary>
 Public Class ToolJobsTests
     Inherits UiJobTestBase
@@ -17,7 +18,7 @@ Public Class ToolJobsTests
         End Try
     End Sub
 
-    ''' <summary>J46: a word added in the Bad Word Filter is caught in a generated worksheet.</summary>
+    ''' <summary>A word added in the Bad Word Filter is caught in a generated worksheet.</summary>
     <Fact>
     Public Sub BadWordFilterCatchesAnAddedWordAfterGenerating()
         Dim saved As List(Of BadWord) = MySettings.AppSettings.BadWordlist.Cast(Of BadWord).ToList
@@ -74,7 +75,7 @@ Public Class ToolJobsTests
         Assert.False(Utilities.IsBadWord("qqq"))
     End Sub
 
-    ''' <summary>J47: Tools ▸ Calendar shows a month calendar on today's date.</summary>
+    ''' <summary>Tools ▸ Calendar shows a month calendar on today's date.</summary>
     <Fact>
     Public Sub CalendarShowsToday()
         Dim shown As Date
@@ -86,7 +87,7 @@ Public Class ToolJobsTests
         Assert.Equal(Date.Today, shown.Date)
     End Sub
 
-    ''' <summary>J48: Preferences stores the Start Page choice and a custom alphabet.</summary>
+    ''' <summary>Preferences stores the Start Page choice and a custom alphabet.</summary>
     <Fact>
     Public Sub PreferencesStoreStartPageAndCustomAlphabet()
         Dim settings As ApplicationSettings = MySettings.AppSettings
@@ -131,7 +132,7 @@ Public Class ToolJobsTests
         Assert.Equal(alphabet, MySettings.AppSettings.Alphabet)
     End Sub
 
-    ''' <summary>J51: Help ▸ About names the product, version and about text.</summary>
+    ''' <summary>Help ▸ About names the product, version and about text.</summary>
     <Fact>
     Public Sub AboutShowsProductVersionAndText()
         Dim version As String = Nothing, about As String = Nothing
@@ -146,7 +147,7 @@ Public Class ToolJobsTests
         Assert.False(String.IsNullOrWhiteSpace(about))
     End Sub
 
-    ''' <summary>J54: Ctrl+Shift+Alt+F9 opens the test dialog; its batch loads the word list activities and saves each.</summary>
+    ''' <summary>Ctrl+Shift+Alt+F9 opens the test dialog; its batch loads the word list activities and saves each.</summary>
     <Fact>
     Public Sub TestDialogBatchLoadsAndSavesActivities()
         Dim folder As String = Directory.CreateDirectory(TempFile("")).FullName
@@ -176,7 +177,7 @@ Public Class ToolJobsTests
         End Try
     End Sub
 
-    ''' <summary>J55: an unexpected error (with its inner error) opens the report, its stack from the frame that threw; Send records it through the FogBugz client.</summary>
+    ''' <summary>An unexpected error (with its inner error) opens the report, its stack from the frame that threw; Send records it through the FogBugz client.</summary>
     <Fact>
     Public Sub ErrorReportSendsTheReport()
         Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "FogBugz", "BugReports")

@@ -224,7 +224,7 @@ Partial Public Class WorksheetJobsTests
         Return String.Join(",", Display(a).PlacedWordlist.Cast(Of Object).Select(Function(x) CStr(x.Word)))
     End Function
 
-    ' ---- J14 ----
+    ' ---- Generate ----
     <Fact>
     Public Sub GenerateMakesANewVersion()
         OnUi(Sub(w)
@@ -238,7 +238,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J15 ----
+    ' ---- Show answers ----
     <Fact>
     Public Sub ShowAnswersTogglesTheKey()
         OnUi(Sub(w)
@@ -253,7 +253,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J16 ----
+    ' ---- Page navigation ----
     <Fact>
     Public Sub PagesAreStepped()
         OnUi(Sub(w)
@@ -278,7 +278,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J17 ----
+    ' ---- Zoom ----
     <Fact>
     Public Sub ZoomInAndOutStepThroughTheLevels()
         OnUi(Sub(w)
@@ -319,7 +319,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J18 ----
+    ' ---- Rearrange panes ----
     <Fact>
     Public Sub PanesHideShowCollapseAndExpand()
         OnUi(Sub(w)
@@ -335,7 +335,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J19 ----
+    ' ---- Property grid ----
     <Fact>
     Public Sub GridChangeRegenerates()
         OnUi(Sub(w)
@@ -383,7 +383,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J20 ----
+    ' ---- Title group dialog ----
     <Fact>
     Public Sub TitleGroupDialogChangesTheTitle()
         OnUi(Sub(w)
@@ -422,7 +422,7 @@ Partial Public Class WorksheetJobsTests
         End Try
     End Sub
 
-    ' ---- J21 ----
+    ' ---- Header and footer dialog ----
     <Fact>
     Public Sub HeaderDialogAddsAHeader()
         OnUi(Sub(w)
@@ -487,7 +487,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J22 ----
+    ' ---- Worksheet font ----
     <Fact>
     Public Sub FontDialogChangesTheWorksheetFont()
         OnUi(Sub(w)
@@ -505,7 +505,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J23 ----
+    ' ---- Select picture ----
     <Fact>
     Public Sub PictureIsChosenForTheTitleGroup()
         OnUi(Sub(w)
@@ -523,7 +523,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J24 ----
+    ' ---- Select quotation or riddle ----
     <Fact>
     Public Sub QuotationIsChosen()
         OnUi(Sub(w)
@@ -542,7 +542,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J25 ----
+    ' ---- Border ----
     <Fact>
     Public Sub BorderIsDrawn()
         OnUi(Sub(w)
@@ -559,7 +559,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J26 ----
+    ' ---- Background ----
     <Fact>
     Public Sub BackgroundIsDrawn()
         OnUi(Sub(w)
@@ -576,7 +576,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J53 ----
+    ' ---- Switch worksheet tab ----
     <Fact>
     Public Sub SwitchingTabsActivatesThatWorksheet()
         OnUi(Sub(w)
@@ -592,7 +592,7 @@ Partial Public Class WorksheetJobsTests
              End Sub)
     End Sub
 
-    ' ---- J56 ----
+    ' ---- Remember activity options ----
     <Fact>
     Public Sub SavedOptionsComeBackOnTheNextWorksheet()
         OnUi(Sub(w)
