@@ -20,10 +20,11 @@ Public Class ActivityRulesTests
     ''' <summary>A new folder holding Data.vwl (words) or Data.vsc (sentences) with these items.</summary>
     Private Shared Function DataFolder(ByVal extension As String, ByVal ParamArray items() As String) As String
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "t2-" & Guid.NewGuid.ToString("N"))).FullName
-        Dim root As String = If(extension = ".vwl", "Wordlist", "Sentences")
-        File.WriteAllText(Path.Combine(folder, "Data" & extension), "<?xml version=""1.0""?><" & root & " xmlns=""Schoolhouse Technologies"">" &
-            String.Concat(items.Select(Function(i) If(extension = ".vwl", "<Item><Word>" & i & "</Word><Level>1</Level><Classification>n</Classification><Clue>a clue</Clue></Item>", "<Item>" & i & "</Item>"))) &
-            "</" & root & ">")
+        If extension = ".vwl" Then
+            EditorJobsTests.WriteWordlist(Path.Combine(folder, "Data.vwl"), items.Select(Function(word) {word, "1", "n", "a clue"}).ToArray)
+        Else
+            DocumentJobsTests.WriteCollection(Path.Combine(folder, "Data.vsc"), items)
+        End If
         Return folder
     End Function
 

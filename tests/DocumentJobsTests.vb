@@ -47,7 +47,7 @@ Public Class DocumentJobsTests
         Return Directory.CreateDirectory(TempFile("")).FullName
     End Function
 
-    Private Shared Sub WriteCollection(ByVal filePath As String, ByVal ParamArray sentences() As String)
+    Friend Shared Sub WriteCollection(ByVal filePath As String, ByVal ParamArray sentences() As String)
         File.WriteAllText(filePath, "<?xml version=""1.0""?><Sentences xmlns=""Schoolhouse Technologies"">" &
                           String.Concat(sentences.Select(Function(s) "<Item>" & s & "</Item>")) & "</Sentences>")
     End Sub

@@ -422,7 +422,7 @@ Public Class EditorJobsTests
     End Sub
 
     ''' <summary>Writes a word list file as the word list editor saves it.</summary>
-    Private Shared Sub WriteWordlist(ByVal file As String, ByVal ParamArray items()() As String)
+    Friend Shared Sub WriteWordlist(ByVal file As String, ByVal ParamArray items()() As String)
         Dim root As New XElement(XName.Get("Wordlist", "Schoolhouse Technologies"))
         For Each item As String() In items
             root.Add(New XElement(root.Name.Namespace + "Item",
