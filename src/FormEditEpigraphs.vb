@@ -315,7 +315,7 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
     Public Sub SelectText(ByVal text As String)
         'Move focus if string exists in grid
         For Each r As DataGridViewRow In Me.DataGridView1.Rows
-            If r.Cells(0).Value.ToString = text Then
+            If CStr(r.Cells(0).Value) = text Then
                 Me.DataGridView1.CurrentCell = Me.DataGridView1.Rows(r.Index).Cells(0)
                 Exit For
             End If
@@ -672,7 +672,10 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
                             End If
 
                         Catch ex As IOException
-                            'pass
+                            ' Reading stops at a read error, which would otherwise come again on
+                            ' every pass.
+                            Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
+                            Exit Do
                         Catch ex As OutOfMemoryException
                             'pass
                         End Try
@@ -951,7 +954,7 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
         ' declarations 
         Static colLefts As ArrayList = New ArrayList
         ' Static locals keep their values between PrintPage calls, so later pages reuse the column
-        ' positions and widths filled in on page 1.
+        ' positions and widths filled in on page 1, and the width that rows are measured at.
         Static colWidths As ArrayList = New ArrayList
         Static colTypes As ArrayList = New ArrayList
         Static rowHeight As Integer
@@ -961,7 +964,7 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
         ' Columns start 10 units left of the margin. The title and footer use the same offset so
         ' their left edges line up.
         Dim colRight As Integer = e.MarginBounds.Left - 10
-        Dim width As Integer
+        Static width As Integer
 
         If m_PageNumber = 1 Then
             For Each dgvc As DataGridViewColumn In DataGridView1.Columns
@@ -1036,7 +1039,7 @@ ToolStripMenuItemCheckSpelling.Click, ToolStripButtonSpellchecker.Click
                     i = 0
                     For Each cell As DataGridViewCell In row.Cells
                         Try
-                            e.Graphics.DrawString(cell.Value.ToString, cell.InheritedStyle.Font, _
+                            e.Graphics.DrawString(CStr(cell.Value), cell.InheritedStyle.Font, _
                                 New SolidBrush(cell.InheritedStyle.ForeColor), New RectangleF(colLefts(i), headerHeight, colWidths(i), rowHeight), m_StringFormat)
                             e.Graphics.DrawRectangle(Pens.Black, New Rectangle(colLefts(i), headerHeight, colWidths(i), rowHeight))
                             i += 1

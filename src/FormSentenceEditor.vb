@@ -245,7 +245,7 @@ Public Class FormSentenceEditor
     ''' </summary>
     Public Sub SelectText(ByVal text As String)
         For Each row As DataGridViewRow In DataGridView1.Rows
-            If row.Cells(0).Value.ToString = text Then
+            If CStr(row.Cells(0).Value) = text Then
                 DataGridView1.CurrentCell = DataGridView1.Rows(row.Index).Cells(0)
                 Exit Sub
             End If
@@ -611,7 +611,10 @@ Public Class FormSentenceEditor
                             entryCount += 1
                         End If
                     Catch ex As IOException
-                        ' do nothing;
+                        ' Reading stops at a read error, which would otherwise come again on
+                        ' every pass.
+                        ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed & " " & ex.Message)
+                        Exit Do
                     Catch ex As OutOfMemoryException
                         ' do nothing
                     End Try
@@ -906,7 +909,9 @@ Public Class FormSentenceEditor
 
         Dim i As Integer
         Dim currentXOffset As Integer
-        Dim currentColumnWidth As Integer
+        ' Static like the lists above, so rows on later pages are measured at the width worked
+        ' out on page 1.
+        Static currentColumnWidth As Integer
 
         Dim yOffset As Integer = e.MarginBounds.Top
         currentXOffset = e.MarginBounds.Left - 10
@@ -981,7 +986,7 @@ Public Class FormSentenceEditor
                 i = 0
                 For Each gridCell As DataGridViewCell In gridRow.Cells
                     Try
-                        e.Graphics.DrawString(gridCell.Value.ToString(), gridCell.InheritedStyle.Font, New SolidBrush(gridCell.InheritedStyle.ForeColor), New RectangleF(CSng(columnPosition(i)), yOffset, CSng(columnWidth(i)), rowHeight), m_StringFormat)
+                        e.Graphics.DrawString(CStr(gridCell.Value), gridCell.InheritedStyle.Font, New SolidBrush(gridCell.InheritedStyle.ForeColor), New RectangleF(CSng(columnPosition(i)), yOffset, CSng(columnWidth(i)), rowHeight), m_StringFormat)
 
                         e.Graphics.DrawRectangle(Pens.Black, New Rectangle(CInt(columnPosition(i)), yOffset, CInt(columnWidth(i)), rowHeight))
                         i += 1

@@ -72,7 +72,6 @@ Public Class FormSpellCheck
                 TextBoxCheck.Text = CStr(m_CurrentCell.Value)
             End If
             m_StartPosition = 0
-            CheckString()
 
         End If
 
@@ -87,6 +86,9 @@ Public Class FormSpellCheck
         Dim alSuggestions As New ArrayList
         m_NewWord = String.Empty
 
+        ' A clean cell and a Change All replacement come back here instead of calling CheckString
+        ' again, so a long grid does not deepen the stack.
+CheckAgain:
         ' Check runs again on the current text on every pass because each replacement shifts the
         ' positions of the words after it.
         Spellchecker.Check(TextBoxCheck.Text)
@@ -98,7 +100,9 @@ Public Class FormSpellCheck
                 m_CurrentCell.Value = CStr(TextBoxCheck.Text)
             End If
             GetNextGridString()
-            Exit Sub
+            ' The new-row placeholder ends the grid.
+            If DataGrid.Rows(m_RowCounter).IsNewRow Then Exit Sub
+            GoTo CheckAgain
         End If
 
         '---- Existing Change All is changed ----
@@ -111,8 +115,7 @@ Public Class FormSpellCheck
                 TextBoxCheck.SelectionColor = Color.Black
                 TextBoxCheck.SelectedText = objChangeAll.NewWord
                 m_StartPosition = CType(Spellchecker.CurrentBadWord, WordOccurrence).StartPosition + objChangeAll.NewWord.Length - 1
-                CheckString()
-                Exit Sub
+                GoTo CheckAgain
             End If
         Next
 

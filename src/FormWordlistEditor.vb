@@ -683,7 +683,7 @@ Public Class FormWordlistEditor
         Try
             Cursor.Current = Cursors.WaitCursor
             OpenWordlist(file, append)          'open the wordlist
-            Me.DocumentChanged = False           'Document is unchanged
+            If Not append Then Me.DocumentChanged = False 'Document is unchanged, a combined list is not
         Finally
             ' Runs even if OpenWordlist throws, so the folder is remembered and grid events are
             ' unblocked.
@@ -817,6 +817,10 @@ Public Class FormWordlistEditor
                         counter += 1
                     End If
                 Catch ex As IO.IOException
+                    ' Reading stops at a read error, which would otherwise come again on every
+                    ' pass.
+                    Utilities.ShowWarningMessage(My.Resources.MessageFileCannotBeAccessed)
+                    Exit Do
                 Catch ex As OutOfMemoryException
                 End Try
             Loop Until line Is Nothing
@@ -1430,7 +1434,7 @@ Public Class FormWordlistEditor
                 For Each cell As DataGridViewCell In row.Cells
                     Try
 
-                        e.Graphics.DrawString(cell.Value.ToString, cell.InheritedStyle.Font,
+                        e.Graphics.DrawString(CStr(cell.Value), cell.InheritedStyle.Font,
                                         New SolidBrush(cell.InheritedStyle.ForeColor), New RectangleF(CType(headerBounds(x), Int32), top, CType(widthList(x), Int32), rowHeight),
                                          m_StringFormat)
                         e.Graphics.DrawRectangle(Pens.Black,

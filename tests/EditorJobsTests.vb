@@ -230,7 +230,7 @@ Public Class EditorJobsTests
     Public Sub WordlistOpenAppendsAndForgetsThePath()
         Dim file As String = TempFile(".vwl")
         WriteWordlist(file, {"dog", "2", "n", "a hound"})
-        Dim rows As String = Nothing, path As String = Nothing, title As String = Nothing
+        Dim rows As String = Nothing, path As String = Nothing, title As String = Nothing, changed As Boolean
         RunJob(Sub() WithForm(New FormWordlistEditor,
                     Sub(editor)
                         AddWords(editor, {"cat", "1", "n", "a pet"})
@@ -238,11 +238,14 @@ Public Class EditorJobsTests
                         rows = GridText(editor.DataGridView1)
                         path = editor.CurrentFilePath
                         title = editor.Text
+                        changed = editor.DocumentChanged
                     End Sub),
                Answer(Res.MessageCloseTheCurrentWordlist1, DialogResult.No), PickFile(file))
         Assert.Equal("cat|1|n|a pet;dog|2|n|a hound", rows)
         Assert.Equal("", path)
         Assert.Equal("Word Lists", title)
+        ' The combined list is unsaved, so closing it asks first.
+        Assert.True(changed)
     End Sub
 
     ''' <summary>Insert Row, Fill Down and Delete Selected Rows.</summary>
@@ -419,6 +422,78 @@ Public Class EditorJobsTests
         Dim printed As String = WorksheetJobsTests.ToolOutput("ps2ascii", """" & file & """")
         Assert.Contains("glacier", printed)
         Assert.Contains("river", printed)
+    End Sub
+
+    ''' <summary>A printed row whose level was never filled keeps its other cells in their own columns.</summary>
+    <Fact>
+    Public Sub WordlistPrintKeepsEachCellInItsColumn()
+        Dim file As String = TempFile(".ps")
+        RunJob(Sub() WithForm(New FormWordlistEditor,
+                    Sub(editor)
+                        AddWords(editor, {"cat", "1", "n", "a pet"}, {"dog", Nothing, "n", "a hound"})
+                        editor.PrintDocument1.PrinterSettings.PrintFileName = file
+                        editor.ToolStripMenuItemPrint.PerformClick()
+                    End Sub),
+               New Reply With {
+                   .Match = Function(f, text) f.GetType.Name = "DialogForm",
+                   .Act = Function(f)
+                              f.Controls.OfType(Of GroupBox).SelectMany(Function(g) g.Controls.OfType(Of CheckBox)).First(Function(c) c.Text = "Print to fil&e").Checked = True
+                              Return Click(f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK"))
+                          End Function})
+        WorksheetJobsTests.ToolOutput("ps2pdf", """" & file & """ """ & file & ".pdf""")
+        Dim words As String = WorksheetJobsTests.ToolOutput("pdftotext", "-bbox """ & file & ".pdf"" -")
+        Dim left As Func(Of String, String) = Function(word) Text.RegularExpressions.Regex.Match(words, "xMin=""([0-9.]+)""[^>]*>" & word & "<").Groups(1).Value
+        Assert.NotEqual("", left("pet"))
+        Assert.Equal(left("pet"), left("hound"))
+    End Sub
+
+    ''' <summary>The sentence and the quotation editors measure each printed row at the column width on every page, so full pages of the same row hold as many rows.</summary>
+    <Fact>
+    Public Sub CollectionPrintMeasuresRowsAlikeOnEveryPage()
+        Dim rowsPrinted As New List(Of List(Of Integer))
+        Dim lastHasMore As Boolean = True
+        Dim preview As Action(Of Form, DataGridView, Printing.PrintDocument, ToolStripMenuItem) =
+            Sub(editor, grid, document, previewItem)
+                grid.Rows.Clear()
+                For i As Integer = 1 To 60
+                    grid.Rows.Add(String.Join(" ", Enumerable.Repeat("The tortoise kept on walking slowly.", 6)))
+                Next
+                Dim position As FieldInfo = editor.GetType.GetField("m_RowPosition", BindingFlags.NonPublic Or BindingFlags.Instance)
+                Dim pages As New List(Of Integer)
+                rowsPrinted.Add(pages)
+                lastHasMore = True
+                AddHandler document.PrintPage, Sub(s, e)
+                                                   pages.Add(CInt(position.GetValue(editor)))
+                                                   lastHasMore = e.HasMorePages
+                                               End Sub
+                previewItem.PerformClick()
+            End Sub
+        Dim closePreview As Reply = Use(Of PrintPreviewDialog)(Function(dialog)
+                                                                   If lastHasMore Then Return False
+                                                                   dialog.BeginInvoke(New MethodInvoker(AddressOf dialog.Close))
+                                                                   Return True
+                                                               End Function)
+        RunJob(Sub()
+                   WithForm(New FormSentenceEditor, Sub(editor) preview(editor, editor.DataGridView1, editor.PrintDocument1, editor.ToolStripMenuItemPrintPreview))
+                   WithForm(New FormEditEpigraphs, Sub(editor) preview(editor, editor.DataGridView1, editor.PrintDocument1, editor.ToolStripMenuItemPrintPreview))
+               End Sub, closePreview, closePreview)
+        For Each pages As List(Of Integer) In rowsPrinted
+            Assert.True(pages.Count > 2, "pages: " & pages.Count)
+            Assert.Equal(pages(0), pages(1) - pages(0))
+        Next
+    End Sub
+
+    ''' <summary>Spell check passes over a long list of correct sentences and reports the end.</summary>
+    <Fact>
+    Public Sub GridSpellCheckPassesOverALongCorrectList()
+        RunJob(Sub() WithForm(New FormSentenceEditor,
+                    Sub(editor)
+                        For i As Integer = 1 To 5000
+                            editor.DataGridView1.Rows.Add("The cat sat.")
+                        Next
+                        editor.ToolStripMenuItemCheckSpelling.PerformClick()
+                    End Sub),
+               Answer(Res.MessageSpellCheckIsFinished, DialogResult.OK))
     End Sub
 
     ''' <summary>Writes a word list file as the word list editor saves it.</summary>
