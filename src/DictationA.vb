@@ -656,7 +656,7 @@ Public Class DictationActivity
                         selectedText = answerKeyRtf.SelectedText
                         _underline = answerKeyRtf.SelectionFont
 
-                        answerKeyRtf.SelectionColor = Color.Red
+                        answerKeyRtf.SelectionColor = Me.KeyColor
                         ' SelectionFont is Nothing when the selection mixes fonts, and some
                         ' families reject Underline with ArgumentException. In either case the
                         ' word keeps its font and only the color is applied. Underline replaces

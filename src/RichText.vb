@@ -204,7 +204,7 @@ Public Class RichText
     Public Sub RemoveText(ByVal selectionStart As Integer, ByVal selectionLength As Integer)
 
         If Me.Characters.Count < selectionStart + selectionLength Then Exit Sub
-        Me.Text = Me.Text.Remove(selectionStart, selectionLength - 1)
+        Me.Text = Me.Text.Remove(selectionStart, selectionLength)
         For i As Integer = (selectionStart + selectionLength - 1) To selectionStart Step -1
             Me.Characters.RemoveAt(i)
         Next
@@ -215,7 +215,8 @@ Public Class RichText
     ''' With an equal-length replacement, each character keeps its formatting and only its Text
     ''' changes. With a shorter one, the first replacementText.Length characters are relabelled
     ''' and the rest are removed. Example: start 2, length 4, "ab" relabels 2 and 3, then
-    ''' removes 5 and 4.
+    ''' removes 5 and 4. With a longer one, the characters past the selection are inserted as
+    ''' copies of the character before them.
     ''' </summary>
     Public Sub ReplaceText(ByVal selectionStart As Integer, ByVal selectionLength As Integer, ByVal replacementText As String)
 
@@ -235,6 +236,13 @@ Public Class RichText
             ' relabelled position.
             For sectionIndex = selectionStart + selectionLength - 1 To characterIndex Step -1
                 Characters.RemoveAt(sectionIndex)
+            Next
+        Else
+            For characterIndex = selectionStart To selectionStart + replacementText.Length - 1
+                If characterIndex >= selectionStart + selectionLength Then
+                    Characters.Insert(characterIndex, CType(Utilities.DeepClone(Characters(characterIndex - 1)), RichTextCharacter))
+                End If
+                Characters(characterIndex).Text = replacementText.Substring(characterIndex - selectionStart, 1)
             Next
         End If
 

@@ -308,12 +308,12 @@ Public Class RichTextParagraph : Implements IDisposable
       End If
       currentSentence.Characters.Add(currentChar)
       currentSentence.SentenceString += currentChar.Text
-      ' Text after the last end punctuation becomes a final sentence once the last character is
-      ' added here.
-      If myIndex = Me.Characters.Count - 1 Then
+GetNextCharacter:
+      ' Text after the last end punctuation becomes a final sentence at the last character. The
+      ' test follows the label, so a last character that is a tab or a repeated space counts too.
+      If myIndex = Me.Characters.Count - 1 AndAlso currentSentence.Characters.Count > 0 Then
         Me.Sentences.Add(currentSentence)
       End If
-GetNextCharacter:
     Next
   End Sub
 
@@ -371,13 +371,13 @@ GetNextCharacter:
       End If
       currentSentence.Characters.Add(currentChar)
       currentSentence.SentenceString += currentChar.Text
-      ' The label characters are not added to SentenceString, so this test sees only passage
-      ' text. A trailing sentence of blanks after the last full stop is dropped together with
-      ' its label.
-      If myIndex = Me.Characters.Count - 1 AndAlso currentSentence.SentenceString.Trim <> String.Empty Then
+GetNextCharacter:
+      ' As in CreateSentences, the test follows the label. The label characters are not added to
+      ' SentenceString, so this test sees only passage text (Trim gives "" while it is unset). A
+      ' trailing sentence of blanks after the last full stop is dropped together with its label.
+      If myIndex = Me.Characters.Count - 1 AndAlso Trim(currentSentence.SentenceString) <> String.Empty Then
         Me.Sentences.Add(currentSentence)
       End If
-GetNextCharacter:
     Next
   End Sub
 

@@ -352,6 +352,7 @@ Public Class SentenceSpellingActivity
         Dim rowIndex As Integer
         Dim cell As Cell
         Dim lbl As XLabel
+        Dim aLin As XLine
         Dim numberOfRows As Integer
 
         ActivityDataTable.Cells.Clear()
@@ -367,14 +368,19 @@ Public Class SentenceSpellingActivity
             lbl = New XLabel("number")
             cell.Labels.Add(lbl)
 
-            lbl = New XLabel("sentence")
+            ' The labels and the line carry the names that ApplyActivityTableFormatting reads, in
+            ' the order that the legacy file's labels are loaded.
+            lbl = New XLabel("answerModifiedSentence")
             cell.Labels.Add(lbl)
 
             lbl = New XLabel("modifiedsentence")
             cell.Labels.Add(lbl)
 
-            lbl = New XLabel("missingwords")
+            lbl = New XLabel("misspelledwords")
             cell.Labels.Add(lbl)
+
+            aLin = New XLine()
+            cell.Lines.Add(aLin)
 
             ActivityDataTable.Cells.Add(cell)
 

@@ -133,6 +133,25 @@ Public Class ActivityRulesTests
         ' Periods and commas go and capitals are lowered; every other character stays.
         Dim text As String = RichTextUtilities.ProcessText(activity.RichTextBlock.RtfText).AcquireText
         Assert.Equal(text.Replace(".", "").Replace(",", "").ToLowerInvariant, worksheet.AcquireText.ToLowerInvariant)
+        ' The text kept beside the characters loses the same marks.
+        Assert.Equal(worksheet.AcquireText.ToLowerInvariant, worksheet.Text.ToLowerInvariant)
+    End Sub
+
+    <Fact>
+    Public Sub MixedUpTextKeepsTheLastSentenceBeforeATrailingTabOrSpace()
+        Dim activity As ScrambledTextActivity = CType(Generated("Mixed-Up Text", "Text Files", "The Hare and the Tortoise.rtf"), ScrambledTextActivity)
+        Dim sentences As New List(Of String)
+        ActivityTests.RunWithMessageBoxes(
+            Sub()
+                activity.RichTextBlock.RtfText = RichTextUtilities.ConvertPlaintextToRichText("The hare ran. It lost" & vbTab & vbLf & "The end  ")
+                For Each order As ReorderTypeEnumeration In {ReorderTypeEnumeration.NumericOrder, ReorderTypeEnumeration.Rewrite}
+                    activity.ReorderType = order
+                    activity.Regenerate()
+                    Dim key As RichTextParagraphCollection = CType(GetType(ScrambledTextActivity).GetField("m_ParagraphsAnswerKey", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(activity), RichTextParagraphCollection)
+                    sentences.Add(String.Join("|", key.SelectMany(Function(p) p.Sentences).Select(Function(s) s.SentenceString.Trim).OrderBy(Function(s) s)))
+                Next
+            End Sub)
+        Assert.All(sentences, Sub(s) Assert.Equal("It lost|The end|The hare ran.", s))
     End Sub
 
     <Fact>
