@@ -387,6 +387,16 @@ Public Class EditorJobsTests
         Assert.False(lastHasMore)
     End Sub
 
+    ''' <summary>Mono's PrintDialog: Print to file writes the printer's PostScript to PrintFileName.</summary>
+    Private Shared Function PrintToFile() As Reply
+        Return New Reply With {
+            .Match = Function(f, text) f.GetType.Name = "DialogForm",
+            .Act = Function(f)
+                       f.Controls.OfType(Of GroupBox).SelectMany(Function(g) g.Controls.OfType(Of CheckBox)).First(Function(c) c.Text = "Print to fil&e").Checked = True
+                       Return Click(f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK"))
+                   End Function}
+    End Function
+
     ''' <summary>Preview, Print, Preview, Preview: the printed page holds the rows, and every preview has a page.</summary>
     <Fact>
     Public Sub WordlistPrintAndPreviewShowTheRowsEveryTime()
@@ -411,14 +421,7 @@ Public Class EditorJobsTests
                         editor.ToolStripMenuItemPrintPreview.PerformClick()
                     End Sub),
                closePreview,
-               New Reply With {
-                   .Match = Function(f, text) f.GetType.Name = "DialogForm",
-                   .Act = Function(f)
-                              ' Mono's PrintDialog: Print to file writes the printer's PostScript to PrintFileName.
-                              f.Controls.OfType(Of GroupBox).SelectMany(Function(g) g.Controls.OfType(Of CheckBox)).First(Function(c) c.Text = "Print to fil&e").Checked = True
-                              Return Click(f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK"))
-                          End Function},
-               closePreview, closePreview)
+               PrintToFile(), closePreview, closePreview)
         Dim printed As String = WorksheetJobsTests.ToolOutput("ps2ascii", """" & file & """")
         Assert.Contains("glacier", printed)
         Assert.Contains("river", printed)
@@ -434,12 +437,7 @@ Public Class EditorJobsTests
                         editor.PrintDocument1.PrinterSettings.PrintFileName = file
                         editor.ToolStripMenuItemPrint.PerformClick()
                     End Sub),
-               New Reply With {
-                   .Match = Function(f, text) f.GetType.Name = "DialogForm",
-                   .Act = Function(f)
-                              f.Controls.OfType(Of GroupBox).SelectMany(Function(g) g.Controls.OfType(Of CheckBox)).First(Function(c) c.Text = "Print to fil&e").Checked = True
-                              Return Click(f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK"))
-                          End Function})
+               PrintToFile())
         WorksheetJobsTests.ToolOutput("ps2pdf", """" & file & """ """ & file & ".pdf""")
         Dim words As String = WorksheetJobsTests.ToolOutput("pdftotext", "-bbox """ & file & ".pdf"" -")
         Dim left As Func(Of String, String) = Function(word) Text.RegularExpressions.Regex.Match(words, "xMin=""([0-9.]+)""[^>]*>" & word & "<").Groups(1).Value
